@@ -1,0 +1,19 @@
+Public Class ConnStringTests
+
+    <Fact>
+    Public Sub ServidorConBaseDeDatosYMalFormado()
+        Dim parte As Type = GetType(connBralador.ConnString)
+        Try
+            PonSetting(parte, "Servidor", "db1|ventas")
+            Assert.Equal("Server=db1;Database=ventas;Uid=connbralador;Pwd=connbralador;Port=3306;", connBralador.ConnString.getConnString())
+            Assert.StartsWith("Server=db1;Database=catalogossat;", connBralador.ConnString.getConnStringCatSAT())
+            PonSetting(parte, "Servidor", "db1|")
+            Dim ex = Assert.Throws(Of Exception)(Function() connBralador.ConnString.getConnString())
+            Assert.Contains("Servidor de acceso a base de datos", ex.Message)
+        Finally
+            PonSetting(parte, "Servidor", "127.0.0.1")
+        End Try
+        Assert.StartsWith("Server=127.0.0.1;Database=connBralador;", connBralador.ConnString.getConnString())
+    End Sub
+
+End Class
