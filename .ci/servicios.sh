@@ -1,8 +1,25 @@
 #!/bin/bash
 # Starts what the programs need on this machine, without systemd: MariaDB on 127.0.0.1:3306 with
-# the databases and the user that the programs' settings name, and the schema of UtileriasBuzon.
+# the databases and the user that the programs' settings name, and the schema of UtileriasBuzon;
+# then, once the solution is built, the stand-in server on 127.0.0.1:8090 (stubs/Servidor).
+# `bash .ci/servicios.sh servidor` starts only the server.
 set -euo pipefail
 cd "$(dirname "$0")/.."
+servidor() {
+  local exe=$PWD/stubs/Servidor/bin/Debug/net48/Servidor.exe pidf=/tmp/servidor-sustitutos.pid pid
+  [ -f "$exe" ] || { echo "stand-in server not built yet ($exe)"; return 0; }
+  if [ -f $pidf ] && pid=$(cut -d' ' -f1 $pidf) && kill -0 "$pid" 2>/dev/null; then
+    # Kept unless it is another checkout's server or an older build of this one.
+    if [ "$(cut -d' ' -f2- $pidf)" = "$exe" ] && [ ! "$exe" -nt $pidf ]; then echo "servidor de sustitutos ya corre (pid $pid)"; return 0; fi
+    kill "$pid"; sleep 1
+  fi
+  nohup mono "$exe" http://127.0.0.1:8090/ >/tmp/servidor-sustitutos.log 2>&1 &
+  echo "$! $exe" >$pidf
+  for i in $(seq 1 40); do (exec 3<>/dev/tcp/127.0.0.1/8090) 2>/dev/null && break; sleep 0.25; done
+  (exec 3<>/dev/tcp/127.0.0.1/8090) 2>/dev/null || { echo "stand-in server did not start: /tmp/servidor-sustitutos.log"; return 1; }
+  echo "servidor de sustitutos en http://127.0.0.1:8090/ (pid $(cut -d' ' -f1 $pidf))"
+}
+if [ "${1:-}" = servidor ]; then servidor; exit; fi
 DATADIR=${DATADIR:-/var/lib/mysql-ci}
 SOCK=/run/mysqld/mysqld.sock
 mkdir -p /run/mysqld && chown mysql:mysql /run/mysqld
@@ -31,4 +48,5 @@ for f in UtileriasBuzon/sql/*.sql; do
   [ -e "$f" ] || continue
   mariadb --socket=$SOCK -uroot < "$f"
 done
+servidor
 echo "servicios listos"
