@@ -93,6 +93,16 @@ Namespace My
                 Me("confConnBralador_ActivaCred_WS_Cuentas_Oportunidades") = value
             End Set
         End Property
+
+        <Global.System.Configuration.UserScopedSettingAttribute(), Global.System.Configuration.DefaultSettingValueAttribute("http://127.0.0.1:8090/LICENCIAS")> _
+        Public Property UrlLicencias() As String
+            Get
+                Return CType(Me("UrlLicencias"), String)
+            End Get
+            Set
+                Me("UrlLicencias") = value
+            End Set
+        End Property
     End Class
 
     <Global.Microsoft.VisualBasic.HideModuleNameAttribute()> _
