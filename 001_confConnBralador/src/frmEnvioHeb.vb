@@ -124,6 +124,7 @@ Public Class frmEnvioHeb
         'novedad Usuario y Contraseña
         txtUser.Text = ""
         txtPwd.Text = ""
+        txtUrlProd.Text = ""
         'novedad Usuario y Contraseña
     End Sub
 
@@ -379,6 +380,7 @@ Public Class frmEnvioHeb
                 'Limpiamos la información
                 txtUser.Text = ""
                 txtPwd.Text = ""
+                txtUrlProd.Text = ""
                 '++++++++++++++++++ novedad Usuario y Contraseña ++++++++++++++++++
             Else
                 MessageBox.Show(mensaje, "Atención", MessageBoxButtons.OK, MessageBoxIcon.Warning)

@@ -130,8 +130,8 @@ Public Class frmLogo
                     ' A file with the same name already in the Logos folder is overwritten.
                     IO.File.Copy(txtRuta.Text, ruta + "\Logos\" + IO.Path.GetFileName(txtRuta.Text), True)
 
-                    ' Only the file name is recorded; the image itself is kept under ruta\Logos.
-                    theLogo.RutaLogo = IO.Path.GetFileName(txtRuta.Text)
+                    ' The full path of the copy under ruta\Logos is recorded, as frmMenu records it.
+                    theLogo.RutaLogo = ruta + "\Logos\" + IO.Path.GetFileName(txtRuta.Text)
 
 
                     Dim logoDal As New logoDAL

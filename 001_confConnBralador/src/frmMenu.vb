@@ -59,7 +59,7 @@ Public Class frmMenu
                 BuscarVersion.ConectarWeb.ObtenerActualizacion(beEquipo.Clave, version, "B", IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location), My.Settings.Servidor, My.Settings.Puerto, My.Settings.Usuario, My.Settings.Password)
                 numSeries = dalSerie.getNumeroSeries(conexion)
                 If numSeries < 1 Then
-                    Dim serie As New cuentaBralador.frmConfigBralador(beEquipo.Clave, beEquipo.Descripcion, Application.StartupPath, beRuta.Url)
+                    Dim serie As New cuentaBralador.frmConfigBralador(beEquipo.Clave, beEquipo.Descripcion, Application.StartupPath, If(beRuta Is Nothing, "", beRuta.Url))
                     serie.ShowDialog()
                     ' If the wizard does not finish, the menu closes rather than opening without
                     ' series.
@@ -221,9 +221,8 @@ Public Class frmMenu
         Try
             Dim FrmSeries As New frmPedirSeries
             FrmSeries.ShowDialog()
-            ' The thank-you message needs both an activation and non-empty text in lblLicencia,
-            ' which has no text in the designer.
-            If FrmSeries.Activado And lblLicencia.Text <> "" Then
+            ' The thank-you message shows after an activation.
+            If FrmSeries.Activado Then
                 MessageBox.Show("Se ha activado de forma correcta Buzón BRALADOR, muchas gracias por utilizar nuestro servicio", "Información", MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
             FrmSeries.Close()

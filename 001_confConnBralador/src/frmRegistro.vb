@@ -416,7 +416,7 @@ Public Class frmRegistro
             Dim seriesByRfc As List(Of serieBE) = serie.getSeriesByRfc(txtRfc.Text.ToString, conexion, ruta)
             ' The schema of the first series decides the layout. "CFD22" shows the upgrade button
             ' and hides the PDF backup option.
-            Dim version As String = seriesByRfc(0).Esquema
+            Dim version As String = If(seriesByRfc.Count > 0, seriesByRfc(0).Esquema, "")
 
             If version = "CFD22" Then
                 BtnActualizar.Visible = True
@@ -598,7 +598,7 @@ Public Class frmRegistro
         Dim rfcBE As New rfcBE
         Dim rfcDAL As New rfcDAL
         Dim serieDAL As New serieDAL
-        Dim document As New Xml.XmlDocument
+        Dim document As New System.Xml.XmlDocument
         Dim xmlNodeList As String = ""
         Dim series_convert As String = ""
         Dim rutaDAL As New RutaDAL
