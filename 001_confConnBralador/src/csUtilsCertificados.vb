@@ -137,7 +137,7 @@ Public Class csUtilsCertificados
                 ccResultadoArchivoPassword = False
             End If
             If ccResultadoArchivoPassword Then
-                ProcessStartInfo.FileName = """" & Application.StartupPath & "\openssl.exe"""
+                ProcessStartInfo.FileName = Application.StartupPath & "\openssl.exe"
                 ' Both commands print "Modulus=..." to standard output, so comparing the whole
                 ' outputs compares the moduli. Errors go to standard error and leave the string
                 ' empty.
