@@ -83,7 +83,7 @@ Public Class csCancelacion
                                 'obtiene el id del cfd
                                 If cdd.cancelaCFD(detalle.IdCFDI, conexion) Then
                                 Else
-                                    MessageBox.Show("No se actualizo status. ")
+                                    msg = msg & vbNewLine & "No se actualizo status. "
                                 End If
                                 ' generaPDF catches its own errors into msg, so a failed PDF for
                                 ' one UUID does not stop the others.
@@ -267,7 +267,7 @@ Public Class csCancelacion
                                 If bandera Then
                                     If cdd.cancelaCFD(detalle.IdCFDI, conexion) Then
                                     Else
-                                        MessageBox.Show("No se actualizo status. ")
+                                        msg = msg & vbNewLine & "No se actualizo status. "
                                     End If
                                     generaPDF(detalle, msg, rutaBuzon, conexion, rfc.ImprimeReporte, False, conexionBDSAT)
 
@@ -601,12 +601,16 @@ Public Class csCancelacion
                             ' The output takes the XML name plus "_CA". For example, "F-100.xml"
                             ' becomes "F-100_CA.pdf" under CANCELADO.
                             report.ExportToDisk(CrystalDecisions.Shared.ExportFormatType.PortableDocFormat, rutaBuzon & "\\CANCELADO\\" & IO.Path.GetFileNameWithoutExtension(finalPDF) & "_CA" & ".pdf")
+                            If ImprimeReporte Then
+                                report.PrintOptions.PrinterName = New System.Drawing.Printing.PrinterSettings().PrinterName
+                                report.PrintToPrinter(1, False, 0, 0)
+                            End If
                             ' This must match the path exported just above, because the move and
                             ' the upload read the file from here.
                             Dim destinoPDFCA As String = rutaBuzon & "\\CANCELADO\\" & IO.Path.GetFileNameWithoutExtension(finalPDF) & "_CA" & ".pdf"
                             ' Moving to the deposit path only happens when the RFC asks for it and
-                            ' an earlier step has left rutaPdfResultado non-empty. The
-                            ' addenda-based name plus ".pdf" is then appended to it.
+                            ' the addenda gives a RutaPdf. The addenda-based name plus ".pdf" is
+                            ' then appended to it.
                             If rfcBE.CreaTxtResp Then
                                 If IO.File.Exists(finalPDF) Then
                                     Dim efos As New System.Xml.XmlDocument
@@ -615,7 +619,9 @@ Public Class csCancelacion
                                     efos.Load(finalPDF)
                                     addendeNodo = efos.GetElementsByTagName("cfdi:Addenda")
                                     Dim resultadoAddenda As String = csUtilsCFD.formaNombreEnvio(efos)
+                                    frmVisor.RutaPdfDeposito = ""
                                     frmVisor.ObtieneRutasDeposito(addendeNodo)
+                                    rutaPdfResultado = frmVisor.RutaPdfDeposito
                                     If rutaPdfResultado <> "" Then
                                         rutaPdfResultado &= resultadoAddenda & ".pdf"
                                         frmVisor.mueveComprobantes(destinoPDFCA, rutaPdfResultado)
@@ -677,6 +683,8 @@ Public Class csCancelacion
                                     msg &= vbNewLine & "El Pdf no ha sido resguardado ya que el comprobante: " & destinoPDFCA & " no cuenta con archivo XML."
                                 End If
                             End If
+                        Else
+                            msg = msg & vbNewLine & nombre2
                         End If
 
                     End If
@@ -710,6 +718,10 @@ Public Class csCancelacion
                            rutaLogo, rfcBE)
                         If report IsNot Nothing Then
                             report.ExportToDisk(CrystalDecisions.Shared.ExportFormatType.PortableDocFormat, rutaBuzon & "\\CANCELADO\\" & IO.Path.GetFileNameWithoutExtension(finalPDF) & "_CA" & ".pdf")
+                            If ImprimeReporte Then
+                                report.PrintOptions.PrinterName = New System.Drawing.Printing.PrinterSettings().PrinterName
+                                report.PrintToPrinter(1, False, 0, 0)
+                            End If
                             Dim destinoPDFCA As String = rutaBuzon & "\\CANCELADO\\" & IO.Path.GetFileNameWithoutExtension(finalPDF) & "_CA" & ".pdf"
                             If rfcBE.CreaTxtResp Then
                                 If IO.File.Exists(finalPDF) Then
@@ -719,7 +731,9 @@ Public Class csCancelacion
                                     efos.Load(finalPDF)
                                     addendeNodo = efos.GetElementsByTagName("cfdi:Addenda")
                                     Dim resultadoAddenda As String = csUtilsCFD.formaNombreEnvio(efos)
+                                    frmVisor.RutaPdfDeposito = ""
                                     frmVisor.ObtieneRutasDeposito(addendeNodo)
+                                    rutaPdfResultado = frmVisor.RutaPdfDeposito
                                     If rutaPdfResultado <> "" Then
                                         rutaPdfResultado &= resultadoAddenda & ".pdf"
                                         frmVisor.mueveComprobantes(destinoPDFCA, rutaPdfResultado)
@@ -758,9 +772,7 @@ Public Class csCancelacion
                                     Dim resp As Resguardos.response
                                     resp = wsPDF.agregaPdf(requestPdf)
                                     If resp.status Then
-                                        ' This status update reads its key from cfdFac, which this
-                                        ' branch does not load from the database.
-                                        If Not Dct.actualizaEnviaResguardo("E", cfdFac.RfcCont, cfdFac.Serie, cfdFac.Folio, conexion) Then
+                                        If Not Dct.actualizaEnviaResguardoRet("E", ret.RFCEmisor, ret.Serie, ret.Folio, conexion) Then
                                             msg &= vbNewLine & "No se pudo actualizar el status de resguardo."
                                         End If
                                         msg &= vbNewLine & "El Pdf ha sido resguardado: " & destinoPDFCA
@@ -771,7 +783,8 @@ Public Class csCancelacion
                                     msg &= vbNewLine & "El Pdf no ha sido resguardado ya que el comprobante: " & destinoPDFCA & " no cuenta con archivo XML."
                                 End If
                             End If
-
+                        Else
+                            msg = msg & vbNewLine & nombre2
                         End If
                     End If
                 End If
