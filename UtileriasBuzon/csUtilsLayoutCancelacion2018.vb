@@ -20,6 +20,10 @@ Namespace UtileriasBuzon
                     Return False
                 End If
                 info = New PeticionesCancBE With {.IdPeticion = IO.Path.GetFileNameWithoutExtension(ruta), .RfcEmisor = registros(0)(1).ToUpper, .FechaProcesamInic = Date.Now}
+                If New rfcDAL().getRFCByRFC(info.RfcEmisor, conexion) Is Nothing Then
+                    msg = String.Format("El RFC emisor <{0}> no está registrado", info.RfcEmisor)
+                    Return False
+                End If
                 For i As Integer = 1 To registros.Count - 1
                     Dim r() As String = registros(i)
                     If r(0) <> "02" OrElse r.Length <> 7 OrElse r(3) = "" Then
