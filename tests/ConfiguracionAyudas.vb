@@ -56,6 +56,12 @@ Public Class Dialogos
         Return CType(tipo.GetField(nombre, BindingFlags.Public Or Privado).GetValue(objeto), T)
     End Function
 
+    ''' <summary>A user setting of the part whose assembly holds the type given (PonSetting sets it).</summary>
+    Public Shared Function Setting(tipoDeLaParte As Type, nombre As String) As String
+        Dim settings As Type = tipoDeLaParte.Assembly.GetTypes().First(Function(t) t.Name = "MySettings")
+        Return CStr(settings.GetProperty(nombre).GetValue(settings.GetProperty("Default", BindingFlags.Public Or BindingFlags.Static).GetValue(Nothing)))
+    End Function
+
     ''' <summary>Runs SQL on the test database (values as parameters @p0, @p1...); returns the first value.</summary>
     Public Shared Function Sql(texto As String, ParamArray valores As Object()) As Object
         Using cx As New MySqlConnection("Server=127.0.0.1;Database=connBralador;Uid=connbralador;Pwd=connbralador;Port=3306;"), cmd As New MySqlCommand(texto, cx)

@@ -1,0 +1,86 @@
+Imports System.Drawing
+Imports System.Security.Cryptography.X509Certificates
+Imports System.Windows.Forms
+Imports UtileriasBuzon
+
+''' <summary>001: the forms that store files under the data folder (setting ruta): logos and the cancellation PFX.</summary>
+Public Class ConfiguracionArchivosTests
+    Private ReadOnly conexion As String = confConnBralador.ConnString.getConnString()
+
+    ''' <summary>Runs the test with a data folder and an active RFC of its own, both removed at the end.</summary>
+    Private Sub conRfcYCarpeta(prueba As Action(Of String, String))
+        Dim rfc As String = Dialogos.RfcNuevo()
+        Dim carpeta As String = IO.Path.Combine(IO.Path.GetTempPath(), "ruta" & rfc)
+        Dim previa As String = Dialogos.Setting(GetType(confConnBralador.frmPFX), "ruta")
+        IO.Directory.CreateDirectory(carpeta)
+        PonSetting(GetType(confConnBralador.frmPFX), "ruta", carpeta)
+        Try
+            Call New rfcDAL().registraRfcBasico(New rfcBE With {.Rfc = rfc, .Contrasena = RijndaelSimple.encriptaDefault("x")}, conexion)
+            prueba(rfc, carpeta)
+        Finally
+            PonSetting(GetType(confConnBralador.frmPFX), "ruta", previa)
+            For Each tabla As String In {"logo", "pfx", "serie", "rfc"}
+                Dialogos.Sql("DELETE FROM " & tabla & " WHERE " & If(tabla = "rfc", "Rfc", "RfcCont") & " = @p0", rfc)
+            Next
+            IO.Directory.Delete(carpeta, True)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ElLogoSeCopiaALaCarpetaDeLogosYSeMuestra()
+        conRfcYCarpeta(Sub(rfc, carpeta)
+                           Dim jpg As String = IO.Path.Combine(carpeta, "logo" & rfc & ".jpg")
+                           Using imagen As New Bitmap(37, 23)
+                               imagen.Save(jpg, Imaging.ImageFormat.Jpeg)
+                           End Using
+                           Using d As New Dialogos, f As New confConnBralador.frmLogo
+                               f.Show()
+                               Dialogos.Campo(Of ComboBox)(f, "cmbRfc").SelectedValue = rfc
+                               Dialogos.Campo(Of TextBox)(f, "txtRuta").Text = jpg
+                               Dialogos.Campo(Of Button)(f, "btnGuardar").PerformClick()
+                               Assert.Equal("El Logo fue actualizado", d.Todo())
+                           End Using
+                           Dim guardado As String = CStr(Dialogos.Sql("SELECT RutaLogo FROM logo WHERE RFCCont = @p0", rfc))
+                           Assert.Equal(carpeta & "\Logos\logo" & rfc & ".jpg", guardado)
+                           Assert.True(IO.File.Exists(guardado))
+                       End Sub)
+    End Sub
+
+    ''' <summary>Runs openssl (the test's certificates are made, never committed).</summary>
+    Private Shared Sub openssl(argumentos As String)
+        Using p As Process = Process.Start(New ProcessStartInfo("openssl", argumentos) With {.UseShellExecute = False, .RedirectStandardError = True})
+            Dim errores As String = p.StandardError.ReadToEnd()
+            p.WaitForExit()
+            Assert.True(p.ExitCode = 0, errores)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ElPfxSeGeneraConElCsdDelRfcYSeRegistra()
+        conRfcYCarpeta(Sub(rfc, carpeta)
+                           Dim cer As String = IO.Path.Combine(carpeta, "csd.cer"), key As String = IO.Path.Combine(carpeta, "csd.key"), pem As String = IO.Path.Combine(carpeta, "csd.pem")
+                           openssl("req -x509 -newkey rsa:2048 -nodes -keyout """ & pem & """ -days 30 -outform DER -out """ & cer & """ -set_serial 0x3330303031303030303030353030303030303034 -subj ""/CN=EMPRESA DE PRUEBA/x500UniqueIdentifier=" & rfc & """")
+                           openssl("pkcs8 -topk8 -v2 des3 -in """ & pem & """ -outform DER -out """ & key & """ -passout pass:12345678a")
+                           Call New serieDAL().registraSerieCFDI(New serieBE With {.rfcCont = rfc, .Serie = "A", .FolioInicial = 1, .FolioFinal = 10}, conexion, carpeta)
+                           ' The key check runs openssl.exe from the program folder, which under the test host is the host's own.
+                           Dim programa As String = Application.StartupPath
+                           Dim sinOpenssl As Boolean = Not IO.File.Exists(IO.Path.Combine(programa, "openssl.exe")), sinCert As Boolean = Not IO.Directory.Exists(IO.Path.Combine(programa, "Cert"))
+                           If sinOpenssl Then IO.File.Copy("openssl.exe", IO.Path.Combine(programa, "openssl.exe"))
+                           Using d As New Dialogos, f As New confConnBralador.frmPFX
+                               f.Show()
+                               Dialogos.Campo(Of ComboBox)(f, "cmbRfc").SelectedValue = rfc
+                               Dialogos.Campo(Of TextBox)(f, "txtCert").Text = cer
+                               Dialogos.Campo(Of TextBox)(f, "txtKey").Text = key
+                               Dialogos.Campo(Of TextBox)(f, "txtPwd").Text = "12345678a"
+                               Dialogos.Campo(Of Button)(f, "btnGuardar").PerformClick()
+                               Assert.True(d.Todo().StartsWith("Archivo generado de forma exitosa"), d.Todo())
+                           End Using
+                           If sinOpenssl Then IO.File.Delete(IO.Path.Combine(programa, "openssl.exe"))
+                           If sinCert Then IO.Directory.Delete(IO.Path.Combine(programa, "Cert"), True)
+                           Dim registrado As pfxBE = New pfxDAL().getPFX(rfc, carpeta, conexion)
+                           Assert.Equal("12345678a", RijndaelSimple.desencriptaDefault(registrado.Password))
+                           Assert.True(New X509Certificate2(registrado.Ruta.Replace("\", "/"), "12345678a").HasPrivateKey)
+                       End Sub)
+    End Sub
+
+End Class
