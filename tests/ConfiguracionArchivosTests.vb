@@ -39,6 +39,8 @@ Public Class ConfiguracionArchivosTests
                                Dialogos.Campo(Of TextBox)(f, "txtRuta").Text = jpg
                                Dialogos.Campo(Of Button)(f, "btnGuardar").PerformClick()
                                Assert.Equal("El Logo fue actualizado", d.Todo())
+                               Dialogos.Campo(Of ComboBox)(f, "cmbRfc").SelectedValue = rfc
+                               Assert.Equal(New Size(37, 23), Dialogos.Campo(Of PictureBox)(f, "pcbLogo").Image.Size)
                            End Using
                            Dim guardado As String = CStr(Dialogos.Sql("SELECT RutaLogo FROM logo WHERE RFCCont = @p0", rfc))
                            Assert.Equal(carpeta & "\Logos\logo" & rfc & ".jpg", guardado)

@@ -52,8 +52,9 @@ Public Class frmLogo
 
                 If theRegistro.RutaLogo <> "" Then
                     If System.IO.File.Exists(theRegistro.RutaLogo) Then
-                        ' A Bitmap built from a path keeps the file open until it is disposed.
-                        pcbLogo.Image = New System.Drawing.Bitmap(theRegistro.RutaLogo)
+                        ' A Bitmap built from the file's stream keeps the file open until it is disposed
+                        ' (the stream, unlike a path given to GDI+, also reads "\" paths under Mono).
+                        pcbLogo.Image = New System.Drawing.Bitmap(IO.File.OpenRead(theRegistro.RutaLogo))
                     Else
                         pcbLogo.Image = My.Resources.nodisponiblenvo__Custom_
                     End If
