@@ -48,5 +48,14 @@ for f in UtileriasBuzon/sql/*.sql; do
   [ -e "$f" ] || continue
   mariadb --socket=$SOCK -uroot < "$f"
 done
+# SMTP (python3-aiosmtpd, keeps each message received in the Maildir $CORREO/new) and FTP
+# (python3-pyftpdlib, user masfactura/masfactura, writes into $FTP) on loopback, for envioMail.
+CORREO=${CORREO:-/tmp/connBralador/correo}; FTP=${FTP:-/tmp/connBralador/ftp}
+mkdir -p "$CORREO"/new "$CORREO"/cur "$CORREO"/tmp "$FTP"
+escucha() { (exec 3<>/dev/tcp/127.0.0.1/$1) 2>/dev/null; }
+escucha 2525 || setsid nohup /usr/bin/python3 -m aiosmtpd -n -l 127.0.0.1:2525 -c aiosmtpd.handlers.Mailbox "$CORREO" >/tmp/connBralador/smtp.log 2>&1 < /dev/null &
+escucha 2121 || setsid nohup /usr/bin/python3 -m pyftpdlib -i 127.0.0.1 -p 2121 -w -d "$FTP" -u masfactura -P masfactura >/tmp/connBralador/ftp.log 2>&1 < /dev/null &
+for i in $(seq 1 40); do escucha 2525 && escucha 2121 && break; sleep 0.25; done
+escucha 2525 && escucha 2121
 servidor
 echo "servicios listos"
