@@ -1,0 +1,131 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports UtileriasBuzon
+
+''' <summary>
+''' Helpers of the series tests: test CSDs made with openssl, a taxpayer with a series, the
+''' message boxes a form shows (closed and read back; with CAPTURAS set, a screenshot of each is
+''' saved there), and the controls of the program's forms by name.
+''' </summary>
+Public Module SeriesAyudas
+
+    Public ReadOnly Conexion As String = confConnBralador.ConnString.getConnString()
+
+    Public Function RfcPrueba() As String
+        Return "SER" & Guid.NewGuid.ToString("N").Substring(0, 9).ToUpper
+    End Function
+
+    ''' <summary>A fresh folder, also set as the program's ruta (certificate copies go to ruta\Cert).</summary>
+    Public Function CarpetaRuta() As String
+        Dim carpeta = Path.Combine(Path.GetTempPath(), "series-" & Guid.NewGuid.ToString("N").Substring(0, 8))
+        Directory.CreateDirectory(carpeta)
+        PonSetting(GetType(confConnBralador.frmAgregaFolios), "ruta", carpeta)
+        Return carpeta
+    End Function
+
+    Private Sub Openssl(ByVal argumentos As String)
+        Using p = Process.Start(New ProcessStartInfo("openssl", argumentos) With {.UseShellExecute = False, .RedirectStandardError = True})
+            Dim err = p.StandardError.ReadToEnd()
+            p.WaitForExit()
+            If p.ExitCode <> 0 Then Throw New Exception("openssl " & argumentos & ": " & err)
+        End Using
+    End Sub
+
+    ''' <summary>A CSD for the RFC: {.cer (DER, RFC in the subject, 20-digit number), .key (PKCS#8 DER, password pwd)}.</summary>
+    Public Function Csd(ByVal rfc As String, ByVal pwd As String, ByVal carpeta As String, ByVal numero As String) As String()
+        Dim base = Path.Combine(carpeta, rfc & numero.Substring(numero.Length - 4))
+        Dim serie = String.Concat(numero.Select(Function(c) AscW(c).ToString("x2")))
+        Openssl(String.Format("req -x509 -newkey rsa:2048 -keyout {0}.pem -passout pass:{1} -subj /CN=PRUEBA/x500UniqueIdentifier={2} -set_serial 0x{3} -days 365 -outform DER -out {0}.cer", base, pwd, rfc, serie))
+        Openssl(String.Format("pkcs8 -topk8 -in {0}.pem -passin pass:{1} -passout pass:{1} -outform DER -out {0}.key", base, pwd))
+        File.Delete(base & ".pem")
+        Return {base & ".cer", base & ".key"}
+    End Function
+
+    ''' <summary>Registers the taxpayer (password "cuenta") and, when serie is given, one CFDI32 series of it.</summary>
+    Public Sub Contribuyente(ByVal rfc As String, Optional ByVal serie As String = "", Optional ByVal csdSerie As String() = Nothing)
+        Call New rfcDAL().registraRfcBasico(New rfcBE With {.Rfc = rfc, .Contrasena = RijndaelSimple.encriptaDefault("cuenta"), .Series = True}, Conexion)
+        If serie <> "" Then
+            Call New serieDAL().registraSerieCFDI(New serieBE With {.rfcCont = rfc, .Serie = serie, .FolioInicial = 1, .FolioFinal = 100, .FolioSig = 1,
+                .Cantidad = 100, .StatusAutoriza = "A", .noAprobacion = "0", .Esquema = "CFDI32", .pwd = "12345678a",
+                .rutaCert = If(csdSerie Is Nothing, "", csdSerie(0)), .rutaKey = If(csdSerie Is Nothing, "", csdSerie(1))}, Conexion, "")
+        End If
+    End Sub
+
+    ''' <summary>Removes the test's taxpayer, its series and its folder.</summary>
+    Public Sub BorraContribuyente(ByVal rfc As String, ByVal carpeta As String)
+        Call New serieDAL().EliminaSerie(rfc, Conexion)
+        Call New rfcDAL().eliminaRfc(rfc, Conexion)
+        If Directory.Exists(carpeta) Then Directory.Delete(carpeta, True)
+    End Sub
+
+    ''' <summary>Sets the account paid in the Series stand-in that the SERIES route names.</summary>
+    Public Sub Pagada(ByVal rfc As String)
+        Dim url As New Uri(New RutaDAL().getRutaByNombre("SERIES", Conexion).Url)
+        Using cliente As New Net.WebClient
+            cliente.UploadString(url.GetLeftPart(UriPartial.Authority) & "/control/SERIES/pagado", rfc)
+        End Using
+    End Sub
+
+    Public Function SerieDe(ByVal rfc As String, ByVal serie As String) As serieBE
+        Return New serieDAL().getSerieByName(Conexion, serie, rfc, "")
+    End Function
+
+    ''' <summary>The control of the form with that name (the designers' controls are Friend).</summary>
+    Public Function Campo(Of T As Control)(ByVal f As Form, ByVal nombre As String) As T
+        Return CType(f.Controls.Find(nombre, True).First(), T)
+    End Function
+
+    Public Sub Escribe(ByVal f As Form, ByVal ParamArray pares() As String)
+        For i = 0 To pares.Length - 2 Step 2
+            Campo(Of Control)(f, pares(i)).Text = pares(i + 1)
+        Next
+    End Sub
+
+    Private _capturas As Integer
+
+    ''' <summary>
+    ''' Runs the action (e.g. a button's PerformClick) and returns the texts of the message boxes it
+    ''' showed, each answered with respuesta (Yes/OK). The key checks run openssl.exe from the
+    ''' program's folder, under the test host the host's own: the stand-in is put there meanwhile.
+    ''' </summary>
+    Public Function Mensajes(ByVal accion As Action, Optional ByVal respuesta As DialogResult = DialogResult.Yes) As List(Of String)
+        Dim textos As New List(Of String)
+        Dim tipo = GetType(MessageBox).GetNestedType("MessageBoxForm", BindingFlags.NonPublic)
+        Dim texto = tipo.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Dim botones = tipo.GetField("msgbox_buttons", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Using reloj As New Timer With {.Interval = 150}
+            AddHandler reloj.Tick, Sub()
+                                       For Each caja In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.GetType().Name = "MessageBoxForm").ToList()
+                                           textos.Add(CStr(texto.GetValue(caja)))
+                                           Captura(caja)
+                                           caja.DialogResult = If(CType(botones.GetValue(caja), MessageBoxButtons) = MessageBoxButtons.OK, DialogResult.OK, respuesta)
+                                       Next
+                                   End Sub
+            reloj.Start()
+            Dim exe = Path.Combine(Application.StartupPath, "openssl.exe"), cert = Path.Combine(Application.StartupPath, "Cert")
+            Dim habia = File.Exists(exe), habiaCert = Directory.Exists(cert)
+            If Not habia Then File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "openssl.exe"), exe)
+            Try
+                accion()
+            Finally
+                If Not habia Then File.Delete(exe)
+                If Not habiaCert AndAlso Directory.Exists(cert) Then Directory.Delete(cert, True)
+            End Try
+        End Using
+        Return textos
+    End Function
+
+    ''' <summary>With CAPTURAS set, a screenshot of the screen (import -window root) into that folder.</summary>
+    Public Sub Captura(ByVal f As Form)
+        Dim carpeta = Environment.GetEnvironmentVariable("CAPTURAS")
+        If String.IsNullOrEmpty(carpeta) Then Return
+        f.Refresh()
+        Application.DoEvents()
+        _capturas += 1
+        Using p = Process.Start("import", "-window root " & Path.Combine(carpeta, _capturas.ToString("00") & ".png"))
+            p.WaitForExit()
+        End Using
+    End Sub
+
+End Module
