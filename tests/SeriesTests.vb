@@ -8,11 +8,19 @@ Imports confConnBralador
 ''' licence check, against the local database and the stand-in Series service (route SERIES).
 ''' </summary>
 Public Class SeriesTests
+    Implements IDisposable
 
     Private Shared ReadOnly Equipo As New equipoBE With {.Clave = "EQUIPO-PRUEBA", .Descripcion = "Equipo de prueba"}
 
     Public Sub New()
         ArrancaServidor()
+    End Sub
+
+    ''' <summary>Closes the forms the test left open.</summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each f In Application.OpenForms.Cast(Of Form)().ToList()
+            f.Dispose()
+        Next
     End Sub
 
     ' A new series with its certificate: refused while the account has not paid; once paid, the
@@ -41,6 +49,221 @@ Public Class SeriesTests
             Assert.Equal(File.ReadAllBytes(csd(1)), File.ReadAllBytes(b.rutaKey))
         Finally
             BorraContribuyente(rfc, ruta)
+        End Try
+    End Sub
+
+    ' A new certificate for a series: one of another RFC, with a wrong password and another key,
+    ' is refused with each fault named; the right one is copied under ruta\Cert and recorded.
+    <Fact>
+    Public Sub CertificadoNuevoRevisadoYRegistrado()
+        Dim rfc = RfcPrueba(), ruta = CarpetaRuta()
+        Dim nuevo = SeriesAyudas.Csd(rfc, "12345678a", ruta, "30001000000300023709")
+        Dim ajeno = SeriesAyudas.Csd(RfcPrueba(), "otra", ruta, "30001000000300023710")
+        Try
+            Contribuyente(rfc, "A")
+            Dim f As New eligeSerie With {.Serie = SerieDe(rfc, "A"), .Equipo = Equipo}
+            f.Show()
+            Escribe(f, "txtCert", ajeno(0), "txtKey", nuevo(1), "txtPwd", "mala")
+            Dim guardar = Campo(Of Button)(f, "btnGuardar")
+            Dim textos = String.Join("|", Mensajes(AddressOf guardar.PerformClick))
+            For Each falla In {"no pertenece al Contribuyente " & rfc, "La contraseña no corresponde", "El Certificado no corresponde a la Llave"}
+                Assert.Contains(falla, textos)
+            Next
+            Escribe(f, "txtCert", nuevo(0), "txtPwd", "12345678a")
+            Assert.Contains("Serie actualizada de forma correcta", String.Join("|", Mensajes(AddressOf guardar.PerformClick)))
+            Dim a = SerieDe(rfc, "A")
+            Assert.Equal("30001000000300023709", a.noCertificado)
+            Assert.Equal(File.ReadAllBytes(nuevo(0)), File.ReadAllBytes(a.rutaCert))
+            Assert.StartsWith(ruta & "\Cert\A", a.rutaKey)
+        Finally
+            BorraContribuyente(rfc, ruta)
+        End Try
+    End Sub
+
+    ' Adding folios is refused unpaid; paid, the final folio grows. Releasing lowers it again.
+    <Fact>
+    Public Sub FoliosAgregadosConPagoYLiberados()
+        Dim rfc = RfcPrueba(), ruta = CarpetaRuta()
+        Try
+            Contribuyente(rfc, "A")
+            Dim folios = Function(agrega As Boolean, cantidad As String) As String
+                             Dim f As New frmAgregaFolios With {.SerieFolio = SerieDe(rfc, "A"), .rfcFolio = New rfcDAL().getRFCByRFC(rfc, Conexion), .Equipo = Equipo, .Agrega = agrega}
+                             f.Show()
+                             Escribe(f, "txtCantidad", cantidad)
+                             Return String.Join("|", Mensajes(AddressOf Campo(Of Button)(f, "btnAceptar").PerformClick))
+                         End Function
+            Assert.Contains("no tiene un pago registrado", folios(True, "50"))
+            Assert.Equal(100, SerieDe(rfc, "A").FolioFinal)
+            Pagada(rfc)
+            Assert.Contains("Serie actualizada correctamente", folios(True, "50"))
+            Assert.Equal({150, 150}, {SerieDe(rfc, "A").FolioFinal, SerieDe(rfc, "A").Cantidad})
+            Assert.Contains("Serie actualizada correctamente", folios(False, "30"))
+            Assert.Equal({120, 120}, {SerieDe(rfc, "A").FolioFinal, SerieDe(rfc, "A").Cantidad})
+        Finally
+            BorraContribuyente(rfc, ruta)
+        End Try
+    End Sub
+
+    ' Series imported from an XML file; then a certificate attached to one of them (copied under ruta\Cert).
+    <Fact>
+    Public Sub SeriesImportadasDeXmlYCertificadoAdjunto()
+        Dim rfc = RfcPrueba(), ruta = CarpetaRuta()
+        Dim csd = SeriesAyudas.Csd(rfc, "12345678a", ruta, "30001000000300023711")
+        Dim xml = Path.Combine(ruta, "series.xml")
+        File.WriteAllText(xml, "<config><empresa><RfcCont>" & rfc & "</RfcCont><regSerie><Serie>C</Serie><FolioInicial>1</FolioInicial><FolioFinal>20</FolioFinal>" &
+                          "<FolioSig>1</FolioSig><Cantidad>20</Cantidad><Expedidos>0</Expedidos><noCertificado>30001000000300023711</noCertificado><Esquema>CFDI32</Esquema></regSerie></empresa></config>")
+        Try
+            Contribuyente(rfc)
+            Dim f As New frmImportaSeries
+            f.Show()
+            Campo(Of Button)(f, "btnShowImporta").PerformClick()
+            Escribe(f, "txtArch", xml)
+            Assert.Contains("instaladas correctamente", String.Join("|", Mensajes(AddressOf Campo(Of Button)(f, "btnImporta").PerformClick)))
+            Dim c = SerieDe(rfc, "C")
+            Assert.Equal({20, 20}, {c.FolioFinal, c.Cantidad})
+            Campo(Of ComboBox)(f, "cmbSerie").SelectedValue = c.Id
+            Escribe(f, "txtCert", csd(0), "txtKey", csd(1), "txtPwd", "12345678a")
+            Assert.Contains("se registraron correctamente", String.Join("|", Mensajes(AddressOf Campo(Of Button)(f, "btnGuardar").PerformClick)))
+            c = SerieDe(rfc, "C")
+            Assert.Equal({ruta & "\Cert\" & c.Id & ".cer", "12345678a"}, {c.rutaCert, c.pwd})
+            Assert.True(File.Exists(c.rutaKey))
+        Finally
+            BorraContribuyente(rfc, ruta)
+        End Try
+    End Sub
+
+    ' The older series editor: a series added with its certificate (files under ruta\Cert\<Id>); editing
+    ' a series of an RFC refuses a certificate of another RFC.
+    <Fact>
+    Public Sub EditorDeSeriesAltaYCertificadoAjenoRechazado()
+        Dim rfc = RfcPrueba(), ruta = CarpetaRuta()
+        Dim propio = SeriesAyudas.Csd(rfc, "12345678a", ruta, "30001000000300023712")
+        Dim ajeno = SeriesAyudas.Csd(RfcPrueba(), "12345678a", ruta, "30001000000300023713")
+        Dim nueva As String = "Z" & rfc.Substring(3, 6).Where(AddressOf Char.IsLetter).Aggregate("", Function(a, b) a & b)
+        Dim id As Integer = 0
+        Try
+            Contribuyente(rfc, "A")
+            Dim f As New frmSeries
+            f.Show()
+            Escribe(f, "txtSerie", nueva, "txtNoAprob", "1", "txtCert", propio(0), "txtKey", propio(1), "txtPwd", "12345678a")
+            Assert.Empty(Mensajes(AddressOf Campo(Of Button)(f, "btnGuardar").PerformClick))
+            Dim alta = New serieDAL().getSeries(Conexion, "").Last(Function(x) x.Serie = nueva)
+            id = alta.Id
+            Assert.Equal(ruta & "\Cert\" & id & ".cer", alta.rutaCert)
+            Assert.Equal(File.ReadAllBytes(propio(1)), File.ReadAllBytes(alta.rutaKey))
+
+            Dim grid = Campo(Of DataGridView)(f, "DataGridView1")
+            Dim fila = grid.Rows.Cast(Of DataGridViewRow).First(Function(r) CInt(r.Cells("colId").Value) = SerieDe(rfc, "A").Id)
+            f.GetType().GetMethod("DataGridView1_CellClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {grid, New DataGridViewCellEventArgs(grid.Columns("Editar").Index, fila.Index)})
+            Escribe(f, "txtCert", ajeno(0), "txtKey", ajeno(1), "txtPwd", "12345678a")
+            Assert.Contains("no pertenece al Contribuyente " & rfc, String.Join("|", Mensajes(AddressOf Campo(Of Button)(f, "btnGuardar").PerformClick)))
+        Finally
+            If id > 0 Then Call New serieDAL().EliminaSerieLib(id, "", Conexion)
+            BorraContribuyente(rfc, ruta)
+        End Try
+    End Sub
+
+    ' The folios that global invoices consumed, listed for the RFC and series.
+    <Fact>
+    Public Sub ConsumoDeFacturasGlobalesListado()
+        Dim rfc = RfcPrueba()
+        Try
+            Contribuyente(rfc, "A")
+            serieDAL.almacenaFoliosConsumidosPorFacturaGlobal(rfc, "A", 0, 3, "2024-05-01T10:00:00", 7, Conexion)
+            Dim f As New frmConsumoFacturaGlobal(rfc, "A")
+            f.Show()
+            Dim fila = Campo(Of DataGridView)(f, "dgvSeries").Rows(0)
+            Assert.Equal({rfc, "A", "7", "3"}, {"RFCCONT", "SERIE", "NoConc", "foliosConsum"}.Select(Function(c) fila.Cells(c).Value.ToString).ToArray)
+        Finally
+            csConexionBD.ejecuta(Conexion, "DELETE FROM consumofacturaglobal WHERE RfcCont=@r", "@r", rfc)
+            BorraContribuyente(rfc, "")
+        End Try
+    End Sub
+
+    ' CFD22 to CFDI32 with a new CSD: refused unpaid; paid, the RFC's series become CFDI32 and status R.
+    <Fact>
+    Public Sub EsquemaCfd22ACfdi32ConPago()
+        Dim rfc = RfcPrueba(), ruta = CarpetaRuta()
+        Dim csd = SeriesAyudas.Csd(rfc, "12345678a", ruta, "30001000000300023714")
+        Try
+            Contribuyente(rfc, "A")
+            Call New serieDAL().actualizaVersion("CFD22", rfc, Conexion)
+            Dim cambia = Function() As String
+                             Dim f As New frmActualizaEsquema(rfc, "CFD22", Equipo.Clave, New serieDAL().getSeriesByRfc(rfc, Conexion, ""))
+                             f.Show()
+                             Escribe(f, "txtCert", csd(0), "txtKey", csd(1), "txtPwd", "12345678a")
+                             Return String.Join("|", Mensajes(AddressOf Campo(Of Button)(f, "btnGuardar").PerformClick))
+                         End Function
+            Assert.Contains("no tiene un pago registrado", cambia())
+            Assert.Equal("CFD22", SerieDe(rfc, "A").Esquema)
+            Pagada(rfc)
+            Assert.Contains("Versión Actualizada de Forma Exitosa", cambia())
+            Assert.Equal({"CFDI32", "R"}, {SerieDe(rfc, "A").Esquema, SerieDe(rfc, "A").StatusAutoriza})
+        Finally
+            BorraContribuyente(rfc, ruta)
+        End Try
+    End Sub
+
+    ' An addenda offered to the account: refused unpaid; paid, activated and recorded for the RFC.
+    <Fact>
+    Public Sub AddendaActivadaConPagoYRegistrada()
+        Dim rfc = RfcPrueba()
+        Dim dal As New AddendaDAL
+        Try
+            Contribuyente(rfc)
+            Dim activa = Function() As String
+                             Dim f As New frmAddenda
+                             f.Show()
+                             Dim combo = Campo(Of ComboBox)(f, "CmbRfc")
+                             combo.SelectedValue = rfc
+                             Escribe(f, "TxtClave", "SORIANAREVERSE")
+                             Return String.Join("|", Mensajes(AddressOf Campo(Of Button)(f, "btnActivar").PerformClick))
+                         End Function
+            Assert.Contains("no tiene un pago registrado", activa())
+            Assert.Null(dal.getAddendaByDescripcionSS("SORIANAREVERSE", rfc, Conexion))
+            Pagada(rfc)
+            Assert.Contains("Addenda activada correctamente", activa())
+            Assert.Equal("A", dal.getAddendaByDescripcionSS("SORIANAREVERSE", rfc, Conexion).Estatus)
+        Finally
+            csConexionBD.ejecuta(Conexion, "DELETE FROM addenda WHERE RfcCont=@r", "@r", rfc)
+            BorraContribuyente(rfc, "")
+        End Try
+    End Sub
+
+    ' The offline request file: the workstation and the RFC's series, saved where the user chose.
+    <Fact>
+    Public Sub PeticionDeSeriesFueraDeLinea()
+        Dim rfc = RfcPrueba(), ruta = CarpetaRuta()
+        Try
+            Contribuyente(rfc, "A")
+            Dim f As New frmGeneraPeticionSeries
+            f.Show()
+            Campo(Of ComboBox)(f, "cmbRfc").SelectedValue = rfc
+            Escribe(f, "txtRuta", Path.Combine(ruta, "peticion.xml"))
+            Assert.Contains("Archivo creado de forma correcta", String.Join("|", Mensajes(AddressOf Campo(Of Button)(f, "btnGuardar").PerformClick)))
+            Dim doc = XDocument.Load(Path.Combine(ruta, "peticion.xml"))
+            Assert.Equal(rfc, doc.Root.Element("catclientescfd").Element("RfcCont").Value)
+            Assert.Equal({"A", "100"}, {doc.Descendants("Serie").Single().Value, doc.Descendants("FolFin").Single().Value})
+        Finally
+            BorraContribuyente(rfc, ruta)
+        End Try
+    End Sub
+
+    ' Offline activation with a licence file ends in the licence server's refusal; Activado stays False.
+    <Fact>
+    Public Sub ActivacionFueraDeLineaRechazada()
+        Dim ruta = CarpetaRuta()
+        Dim archivo = Path.Combine(ruta, "licencia.xml")
+        File.WriteAllText(archivo, "<Configuracion><IdEquipo>7</IdEquipo><LicenciaActivacion>ABC</LicenciaActivacion><ClaveEquipo>EQUIPO-PRUEBA</ClaveEquipo>" &
+                          "<DescripcionEquipo>Prueba</DescripcionEquipo><RfcCont>AAA010101AAA</RfcCont></Configuracion>")
+        Try
+            Dim f As New frmActivacion
+            f.Show()
+            Escribe(f, "txtRutaArchivo", archivo)
+            Assert.Contains("El servidor de licencias rechazó", String.Join("|", Mensajes(AddressOf Campo(Of Button)(f, "btnAceptar").PerformClick)))
+            Assert.False(f.Activado)
+        Finally
+            Directory.Delete(ruta, True)
         End Try
     End Sub
 

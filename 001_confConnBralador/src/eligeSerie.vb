@@ -375,7 +375,7 @@ Public Class eligeSerie
             If RutaBE IsNot Nothing Then
                 wsS.Url = RutaBE.Url
             Else
-                wsS.Url = "http://192.168.1.101/cfdipac/server_WS/WSSerieCertif.php?wsdldl"
+                wsS.Url = "http://192.168.16.101/cfdipac/server_WS/WSSerieCertif.php?wsdldl"
             End If
 
             ' SelectedItem is used because in edit mode the combo has no DataSource.

@@ -30,7 +30,7 @@ Public Class frmActivarSeries
             Dim paramXml As String = "xml="
             Dim xmlRespuesta As Xml.XmlDocument
             Dim datosRespues As Xml.XmlNodeList
-            url = "http://203.0.113.10/cfdipac/clases/series_disp_online.php"
+            url = New UtileriasBuzon.RutaDAL().getRutaByNombre("ACTIVACION", conexion).Url & "/series_disp_online.php"
             paramXml &= GetXmlString()
             dtDatos = generaDTSeries()
             dtErrores = generaDTError()
@@ -171,7 +171,7 @@ Public Class frmActivarSeries
                 End If
             Next
             params &= "</config_series>"
-            respuesta = enviaPOSTXML(params, "http://203.0.113.10/cfdipac/clases/config_series_online.php")
+            respuesta = enviaPOSTXML(params, New UtileriasBuzon.RutaDAL().getRutaByNombre("ACTIVACION", conexion).Url & "/config_series_online.php")
             Dim xmlRespSeries As Xml.XmlDocument = New Xml.XmlDocument
             xmlRespSeries.XmlResolver = Nothing
             xmlRespSeries.LoadXml(respuesta)
@@ -223,6 +223,7 @@ Public Class frmActivarSeries
                                 .rutaCert = ""
                                 .pwd = UtileriasBuzon.RijndaelSimple.encriptaDefault("")
                                 .rutaKey = ""
+                                .Esquema = (From r As DataGridViewRow In dgvSeries.Rows Where r.Cells("RFC").Value.ToString = emp.Item("RfcCont").InnerText Select CStr(r.Cells("MODELO").Value)).FirstOrDefault
                             End With
                             result &= serieDt.registraSerieCFDI(serieNueva, conexion, ruta)
                         End If

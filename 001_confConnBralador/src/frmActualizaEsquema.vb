@@ -76,6 +76,8 @@ Public Class frmActualizaEsquema
                             Dim rfc As String = BErfcs.Rfc
                             Dim pass As String = RijndaelSimple.desencriptaDefault(BErfcs.Contrasena)
                             resp = Xcertif.actualizaVersion(rfc, pass, cfdi32, _equipo, Alser)
+                        Else
+                            resp = "<Result error=""0"" status=""Solo el esquema CFD22 se actualiza a CFDI32; el RFC tiene " & esquema & """/>"
                         End If
                         Xdoc.LoadXml(resp)
                         If Xdoc.GetElementsByTagName("Result").Item(0) Is Nothing OrElse Xdoc.GetElementsByTagName("Result").Item(0).Attributes.GetNamedItem("error") Is Nothing Then

@@ -314,23 +314,23 @@ Public Class frmImportaSeries
                         ' Id 0 is the "Seleccione..." placeholder and is never saved. Only the
                         ' first series whose Id matches is processed.
                         If vSerie.Id = CInt(cmbSerie.SelectedValue) And vSerie.Id > 0 Then
-                            If Not Directory.Exists(Application.StartupPath & "\Cert\") Then
-                                Directory.CreateDirectory(Application.StartupPath & "\Cert\")
+                            If Not Directory.Exists(ruta & "\Cert\") Then
+                                Directory.CreateDirectory(ruta & "\Cert\")
                             End If
                             ' A file is copied only when the chosen path differs, ignoring case,
                             ' from the one already stored for the series. Copying overwrites
                             ' earlier files for the same series, e.g. Id 7 becomes Cert\7.cer and
                             ' Cert\7.key.
                             If txtCert.Text.ToUpper <> vSerie.rutaCert.ToUpper Then
-                                File.Copy(txtCert.Text, Application.StartupPath & "\Cert\" & vSerie.Id.ToString & ".cer", True)
+                                File.Copy(txtCert.Text, ruta & "\Cert\" & vSerie.Id.ToString & ".cer", True)
                             End If
                             If txtKey.Text.ToUpper <> vSerie.rutaKey.ToUpper Then
-                                File.Copy(txtKey.Text, Application.StartupPath & "\Cert\" & vSerie.Id.ToString & ".key", True)
+                                File.Copy(txtKey.Text, ruta & "\Cert\" & vSerie.Id.ToString & ".key", True)
                             End If
                             ' The stored paths always point into the Cert folder, whether or not a
                             ' copy happened above.
-                            vSerie.rutaCert = Application.StartupPath & "\Cert\" & vSerie.Id.ToString & ".cer"
-                            vSerie.rutaKey = Application.StartupPath & "\Cert\" & vSerie.Id.ToString & ".key"
+                            vSerie.rutaCert = ruta & "\Cert\" & vSerie.Id.ToString & ".cer"
+                            vSerie.rutaKey = ruta & "\Cert\" & vSerie.Id.ToString & ".key"
                             ' The password is saved exactly as typed, only after validaCertificado
                             ' has accepted it against the key.
                             vSerie.pwd = txtPwd.Text

@@ -242,19 +242,19 @@ Public Class frmSeries
 
                     ' The series is registered first with empty paths because the file names come
                     ' from the Id the database returns. Only then are the files copied and the row
-                    ' updated with the final paths. For example, Id 7 gives StartupPath\Cert\7.cer
-                    ' and StartupPath\Cert\7.key.
+                    ' updated with the final paths. For example, Id 7 gives ruta\Cert\7.cer
+                    ' and ruta\Cert\7.key.
                     serie.Id = serDAL.registraSerie(serie, conexion)
 
                     ' If registration returns an Id of 0 or less, no files are copied and no
                     ' update runs, but the form is still reset below.
                     If (serie.Id > 0) Then
-                        If Not System.IO.Directory.Exists(Application.StartupPath + "\Cert\") Then
-                            System.IO.Directory.CreateDirectory(Application.StartupPath + "\Cert\")
+                        If Not System.IO.Directory.Exists(ruta + "\Cert\") Then
+                            System.IO.Directory.CreateDirectory(ruta + "\Cert\")
                         End If
 
-                        serie.rutaCert = Application.StartupPath + "\Cert\" + serie.Id.ToString() + ".cer"
-                        serie.rutaKey = Application.StartupPath + "\Cert\" + serie.Id.ToString() + ".key"
+                        serie.rutaCert = ruta + "\Cert\" + serie.Id.ToString() + ".cer"
+                        serie.rutaKey = ruta + "\Cert\" + serie.Id.ToString() + ".key"
 
                         System.IO.File.Copy(txtCert.Text, serie.rutaCert, True)
                         System.IO.File.Copy(txtKey.Text, serie.rutaKey, True)
@@ -263,8 +263,8 @@ Public Class frmSeries
                     End If
                 ElseIf (oOperacion = enOperacion.Modificacion AndAlso serie.Id > 0) Then
 
-                    If Not System.IO.Directory.Exists(Application.StartupPath + "\Cert\") Then
-                        System.IO.Directory.CreateDirectory(Application.StartupPath + "\Cert\")
+                    If Not System.IO.Directory.Exists(ruta + "\Cert\") Then
+                        System.IO.Directory.CreateDirectory(ruta + "\Cert\")
                     End If
 
 
@@ -283,8 +283,8 @@ Public Class frmSeries
 
                     ' The stored paths are always rebuilt from the Id, whatever path the user
                     ' picked.
-                    serie.rutaCert = Application.StartupPath + "\Cert\" + serie.Id.ToString() + ".cer"
-                    serie.rutaKey = Application.StartupPath + "\Cert\" + serie.Id.ToString() + ".key"
+                    serie.rutaCert = ruta + "\Cert\" + serie.Id.ToString() + ".cer"
+                    serie.rutaKey = ruta + "\Cert\" + serie.Id.ToString() + ".key"
                     serie.pwd = txtPwd.Text
 
                     serDAL.actualizaSerie(serie, conexion)
@@ -390,6 +390,7 @@ Public Class frmSeries
             serie = New UtileriasBuzon.serieBE()
 
             serie.Id = CInt(DataGridView1.Rows(e.RowIndex).Cells("colId").Value)
+            rfc = CType(DataGridView1.Rows(e.RowIndex).DataBoundItem, serieBE).rfcCont
             serie.Serie = DataGridView1.Rows(e.RowIndex).Cells("colSerie").Value.ToString()
             serie.noAprobacion = DataGridView1.Rows(e.RowIndex).Cells("colNoAprob").Value.ToString()
             serie.rutaCert = DataGridView1.Rows(e.RowIndex).Cells("colCert").Value.ToString()
