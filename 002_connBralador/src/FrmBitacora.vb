@@ -163,8 +163,8 @@ Public Class FrmBitacora
         If Me.ChbFecha.Checked Then
             ' In date mode the folio fields are set to empty strings, so the caller can tell the
             ' mode from Serie = "".
-            Me.FechaDesde = Me.dtpFechaDesde.Value
-            Me.FechaHasta = Me.dtpFechaHasta.Value
+            Me.FechaDesde = Me.dtpFechaDesde.Value.Date
+            Me.FechaHasta = Me.dtpFechaHasta.Value.Date
             Me.FolioDesde = ""
             Me.FolioHasta = ""
             Me.Serie = ""

@@ -88,7 +88,7 @@ Public Class Utils
             qrCodigoImagen = qrCodigo.Encode(estring)
             qrCodigoImagen.Save(ms, Imaging.ImageFormat.Jpeg)
 
-            qrCodigoBytes = ms.GetBuffer
+            qrCodigoBytes = ms.ToArray
 
             ms.Close()
             ms.Dispose()

@@ -148,7 +148,7 @@ Public Class csNum2Text
 
             Case Is < 1000000000000.0#     '10 a la 12
 
-                Num2Text = Num2Text(Int(value / 1000000)) & " MILLONES "
+                Num2Text = Num2Text(Int(value / 1000000)) & " MILLONES"
                 If (value - Int(value / 1000000) * 1000000) _
                   Then Num2Text = Num2Text & " " & Num2Text(value - Int(value / 1000000) * 1000000)
 

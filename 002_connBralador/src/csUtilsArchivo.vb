@@ -61,7 +61,7 @@ Public Class csUtilsArchivo
 
 			' RawFormat keeps the image in its original encoding.
 			myImage.Save(oMemoryStream, myImage.RawFormat)
-			data = oMemoryStream.GetBuffer
+			data = oMemoryStream.ToArray
 			oMemoryStream.Close()
 			Return data
 

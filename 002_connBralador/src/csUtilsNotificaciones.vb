@@ -113,6 +113,7 @@ Public Class csUtilsNotificaciones
 		cadena = "Notificar=1" + vbNewLine + "Frecuencia=1" + vbNewLine + "Duracion=10" + vbNewLine + "MostrarMes=N"
 		sw.WriteLine(cadena)
 		sw.Flush()
+		sw.Close()
 
 		NotificacionesActivadas = True
 		FrecuenciaMin = 1
@@ -129,7 +130,7 @@ Public Class csUtilsNotificaciones
 	End Function
 
 	''' <summary>
-	''' Always writes Notificar=1 and MostrarMes=N. frecuencia and duracion go into the file as
+	''' Always writes Notificar=1, and MostrarMes as the property holds it. frecuencia and duracion go into the file as
 	''' given, before conversion, so non-numeric text makes the next load fall back to defaults.
 	''' </summary>
 	Public Function modificaArchivoConfiguracion(ByVal frecuencia As String, ByVal duracion As String) As Boolean
@@ -140,10 +141,11 @@ Public Class csUtilsNotificaciones
 		"Notificar=1" + vbNewLine + _
 		"Frecuencia=" + frecuencia + vbNewLine + _
 		"Duracion=" + duracion + vbNewLine + _
-		"MostrarMes=N"
+		"MostrarMes=" + MostrarMes
 		Try
 			sw.WriteLine(cadena)
 			sw.Flush()
+			sw.Close()
 			NotificacionesActivadas = True
 			' If CInt fails here, the properties keep their old values while the file already
 			' holds the new text.
@@ -158,11 +160,11 @@ Public Class csUtilsNotificaciones
 		Dim sw As StreamWriter
 		Dim cadena As String
 		sw = New StreamWriter(Application.StartupPath + "/BraladorNotifier.ini")
-		' MostrarMes is left out, and the reader then defaults it to "N".
-		cadena = "Notificar=0" + vbNewLine + "Frecuencia=1" + vbNewLine + "Duracion=10"
+		cadena = "Notificar=0" + vbNewLine + "Frecuencia=1" + vbNewLine + "Duracion=10" + vbNewLine + "MostrarMes=" + MostrarMes
 		Try
 			sw.WriteLine(cadena)
 			sw.Flush()
+			sw.Close()
 			NotificacionesActivadas = False
 			FrecuenciaMin = 1
 			DuracionSeg = 10

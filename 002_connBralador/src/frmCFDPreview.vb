@@ -96,9 +96,9 @@ Public Class frmCFDPreview
             Case "C"
                 txtStatus.Text = "CANCELADO"
         End Select
-        ' Only versions "3.0" and 3.2 carry a UUID stamp. For other versions the UUID fields are
-        ' hidden.
-        If cfd.Version = "3.0" Or cfd.Version = cfdi32 Then
+        ' Only versions "3.0", 3.2 and "3.3" carry a UUID stamp. For other versions the UUID fields
+        ' are hidden.
+        If cfd.Version = "3.0" Or cfd.Version = cfdi32 Or cfd.Version = "3.3" Then
             Dim timbreDAL As New timbreDAL
             lblUUID.Visible = True
             txtUUID.Visible = True
@@ -151,7 +151,9 @@ Public Class frmCFDPreview
                     Else
                         MessageBox.Show("El CFDI fue cancelado correctamente de forma local." & vbCrLf & _
                                         "Para cancelarlo correctamente debe ingresar a la pagina del SAT ", "Atención", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                        System.Diagnostics.Process.Start("https://portalcfdi.facturaelectronica.sat.gob.mx/")
+                        ' Where no browser can be started the portal is not opened, and the local cancellation
+                        ' goes on to its PDF.
+                        Try : System.Diagnostics.Process.Start("https://portalcfdi.facturaelectronica.sat.gob.mx/") : Catch exNav As Exception : End Try
                     End If
                     Dim ImprimeReporte As Boolean
                     Dim nombreArchivo As String = ""
@@ -444,11 +446,8 @@ Public Class frmCFDPreview
                 Catch excImp As Exception
                     Throw New Exception("Ocurrio el siguiente error al imprimir comprobante: " & ruta & " " & excImp.Message)
                 End Try
-
+                IO.Directory.CreateDirectory(rutaBuzonEntrada & "\CANCELADO\")
                 reporte.ExportToDisk(ExportFormatType.PortableDocFormat, rutaBuzonEntrada & "\\CANCELADO\\" & IO.Path.GetFileName(ruta) & "_CA.pdf")
-                Dim pdfReader As Process = System.Diagnostics.Process.Start(rutaBuzonEntrada & "\\CANCELADO\\" & IO.Path.GetFileName(ruta) & "_CA.pdf")
-                ' Close only releases this Process object; the PDF viewer keeps running.
-                pdfReader.Close()
                 reporte = Nothing
                 path = Nothing
             End If

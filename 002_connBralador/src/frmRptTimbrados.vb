@@ -67,8 +67,7 @@ Public Class frmRptTimbrados
         Else
             Dim nombreArchivo As String = ""
             Dim datos As String = ""
-            ' As a Short, the counter overflows after 32,767 rows.
-            Dim contRows As Short = 0
+            Dim contRows As Integer = 0
 
             For Each row As DataRow In cfdis.Rows
                 contRows += 1
