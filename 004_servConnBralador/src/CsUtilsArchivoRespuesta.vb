@@ -144,7 +144,7 @@ Public Class csUtilsArchivoRespuesta
         listaAddendas = xmlCfdi.GetElementsByTagName("cfdi:Addenda")
         strNombreArchivo = formaNombreEnvio(xmlCfdi)
 
-        If boolCreaTxtResp And (listaAddendas Is Nothing = False) And (strNombreArchivo = "") = False Then
+        If boolCreaTxtResp And listaAddendas.Count > 0 And (strNombreArchivo = "") = False Then
             rutaXmlAddenda = ""
             rutaPdfAddenda = ""
             rutaTxtAddenda = ""

@@ -81,12 +81,12 @@ Public Class csServicio
             End If
 
             If Not (equipoBE.esValido(infoEquipo, strError, csUtilsServicio.conexionBD()) And strError = "") Then
-                Call csUtBuzones.mueveLayoutABuzon(pRutaLayout, csUtilsBuzones.tipoBuzon.Erroneos, strTipoDocto, numFolio.ToString(), False, strError, rfc.CreaTxtResp)
+                Call csUtBuzones.mueveLayoutABuzon(pRutaLayout, csUtilsBuzones.tipoBuzon.Erroneos, strSerieLayout, numFolio.ToString(), False, strError, rfc.CreaTxtResp)
                 Exit Sub
             End If
 
-            If (strSerieLayout = demos.CfdiDemo And timbrador = enTimbrador.Bralador) Or
-                strSerieLayout <> demos.CfdiDemo Then
+            If (rfc.Rfc = demos.CfdiDemo And timbrador = enTimbrador.Bralador) Or
+                rfc.Rfc <> demos.CfdiDemo Then
 
                 If boolFoliosConsumidosPorCantConceptos Then
                     Dim cantFacturasMax As Short = 1
@@ -119,7 +119,7 @@ Public Class csServicio
                     End If
 
                     If numFolio <= 0 Then
-                        Call csUtBuzones.mueveLayoutABuzon(pRutaLayout, csUtilsBuzones.tipoBuzon.Erroneos, strTipoDocto, numFolio.ToString, False,
+                        Call csUtBuzones.mueveLayoutABuzon(pRutaLayout, csUtilsBuzones.tipoBuzon.Erroneos, strSerieLayout, numFolio.ToString, False,
                                   "No se obtuvio Folio válido desde el WS Bralador. Favor de contactar al administrador del Sistema", rfc.CreaTxtResp)
                         Exit Sub
                     Else
@@ -134,7 +134,7 @@ Public Class csServicio
                         ret = SAT2017.UtilsXml.sellaComprobante33(doc, serieaux.rutaCert, serieaux.rutaKey, serieaux.pwd, False, infoServ.RutaXsdCfdi3_3, infoServ.RutaXsltCfdi3_3, infoServ.RutaOpenssl, Comp33)
                         If Not ret.EstaSellado Then
                             cancela = True
-                            Call csUtBuzones.mueveLayoutABuzon(pRutaLayout, csUtilsBuzones.tipoBuzon.Erroneos, strTipoDocto, numFolio.ToString, False,
+                            Call csUtBuzones.mueveLayoutABuzon(pRutaLayout, csUtilsBuzones.tipoBuzon.Erroneos, strSerieLayout, numFolio.ToString, False,
                                   String.Format("No se obtuvo el Sello Digital: {0}-{1}", ret.ErrorCodigo, ret.ErrorDetalle), rfc.CreaTxtResp)
                         Else
                             infoCFDadicional.CadenaOriginal = ret.CadenaOriginal
@@ -146,13 +146,13 @@ Public Class csServicio
                                 cancela = True
                                 Throw New Exception("No se pudo calcular el nombre asignado al cfdi")
                             End If
-                            rutaCfdi = csUtBuzones.getRutaCompletaSubFolderEntrada(infoCFDadicional.TipoDocumento, Comp33.Emisor.Rfc, Comp33.Serie)
+                            rutaCfdi = csUtBuzones.getRutaCompletaSubFolderEntrada(infoCFDadicional.TipoDocumento, Comp33.Emisor.Rfc, Comp33.Serie, Comp33.Fecha)
                             strError = ""
                             registros = m_xmlGen.almacenaCFDI33enBD(strError, conexionBD(), Comp33, infoCFDadicional)
 
                             If registros = 0 Then
                                 cancela = True
-                                Call csUtBuzones.mueveLayoutABuzon(pRutaLayout, csUtilsBuzones.tipoBuzon.Erroneos, strTipoDocto, numFolio.ToString, False,
+                                Call csUtBuzones.mueveLayoutABuzon(pRutaLayout, csUtilsBuzones.tipoBuzon.Erroneos, strSerieLayout, numFolio.ToString, False,
                                                                    String.Format("Error al guardar el CFDI {0}: {1}", strFolio, strError), rfc.CreaTxtResp)
                             Else
                                 Me.actualizaFolioEnAddendaREFERENCIA724(ret.XML, Convert.ToInt64(Comp33.Folio), Comp33.Serie)
@@ -169,7 +169,7 @@ Public Class csServicio
                                         "Se obtuvo un CFDI aun sin timbrar para el Layout", rfc.CreaTxtResp, csUtilsBuzones.tipoArchivoEntrada.TxtParcial)
 
                                 If timbrador = enTimbrador.Bralador Then
-                                    Call timbraCfdi33_Bralador(rfc, infoEquipo, strTipoDocto, registros, numFolio, infoCFDadicional, rutaCfdi, strFolio, csUtBuzones.getMaximoConceptosMetodoNormal())
+                                    Call timbraCfdi33_Bralador(rfc, infoEquipo, strSerieLayout, registros, numFolio, infoCFDadicional, rutaCfdi, strFolio, csUtBuzones.getMaximoConceptosMetodoNormal())
                                 Else
                                     Throw New NotImplementedException("No se ha definido timbrado de 3.3 hacia EDICOM")
                                 End If
@@ -181,8 +181,8 @@ Public Class csServicio
                     Throw New NotImplementedException("No se ha definido timbrado de 3.3 hacia FACTURADOR WEB")
                 End If
 
-            Else  'If strSerieLayout = demos.CfdiDemo Then
-                Call csUtBuzones.mueveLayoutABuzon(pRutaLayout, csUtilsBuzones.tipoBuzon.Erroneos, strTipoDocto, numFolio.ToString(), False,
+            Else  'If rfc.Rfc = demos.CfdiDemo Then
+                Call csUtBuzones.mueveLayoutABuzon(pRutaLayout, csUtilsBuzones.tipoBuzon.Erroneos, strSerieLayout, numFolio.ToString(), False,
                     "Con los RFC Demo solo se permite timbrar con bralador, por favor, verifique su timbrador.", rfc.CreaTxtResp)
             End If
 
@@ -193,7 +193,7 @@ Public Class csServicio
                 rfc.CreaTxtResp = False
             End If
             If strError <> ex.Message Then strError &= " - " & ex.Message
-            Call csUtBuzones.mueveLayoutABuzon(pRutaLayout, csUtilsBuzones.tipoBuzon.Erroneos, strTipoDocto, numFolio.ToString(), False,
+            Call csUtBuzones.mueveLayoutABuzon(pRutaLayout, csUtilsBuzones.tipoBuzon.Erroneos, strSerieLayout, numFolio.ToString(), False,
                             strError, rfc.CreaTxtResp)
         End Try
 
@@ -659,7 +659,7 @@ Public Class csServicio
                     infoCFDadicional.CantidadConceptos = Convert.ToInt32(drDeposito("cantConceptos"))
                     infoCFDadicional.Hash = drDeposito("Hash").ToString()
                     infoCFDadicional.IdPeticonFG = drDeposito("idPeticion").ToString()
-                    rutaCfdi = csUtBuzones.getRutaCompletaSubFolderEntrada(infoCFDadicional.TipoDocumento, infoRfc.Rfc, drDeposito("Serie").ToString())
+                    rutaCfdi = csUtBuzones.getRutaCompletaSubFolderEntrada(infoCFDadicional.TipoDocumento, infoRfc.Rfc, drDeposito("Serie").ToString(), Convert.ToDateTime(drDeposito("Fecha")))
                     comp33 = New SAT2017.Version3_3.Comprobante
                     If drDeposito("Serie").ToString <> "" Then
                         comp33.Serie = drDeposito("Serie").ToString
@@ -771,7 +771,7 @@ Public Class csServicio
                 infoCFDadicional.ReceptorDomicilio = drDeposito("RECliente").ToString()
                 infoCFDadicional.CantidadConceptos = Convert.ToInt32(drDeposito("cantConceptos"))
                 infoCFDadicional.Hash = drDeposito("Hash").ToString()
-                rutaCfdi = csUtBuzones.getRutaCompletaSubFolderEntrada(infoCFDadicional.TipoDocumento, infoRfc.Rfc, drDeposito("Serie").ToString())
+                rutaCfdi = csUtBuzones.getRutaCompletaSubFolderEntrada(infoCFDadicional.TipoDocumento, infoRfc.Rfc, drDeposito("Serie").ToString(), Convert.ToDateTime(drDeposito("Fecha")))
                 comp33 = New SAT2017.Version3_3.Comprobante
                 If drDeposito("Serie").ToString <> "" Then
                     comp33.Serie = drDeposito("Serie").ToString
