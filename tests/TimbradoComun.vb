@@ -50,8 +50,19 @@ Public Module TimbradoComun
         Return e
     End Function
 
+    ''' <summary>Deletes what the test left of the issuer: its CFDI, stamps, concepts, serie, RFC and CSD folder.</summary>
+    Public Sub BorraEmisor(ByVal e As Emisor)
+        Const suyos As String = "(SELECT IdCFDFacturas FROM cfdfacturas WHERE RfcCont = @rfc)"
+        For Each sentencia As String In {"DELETE FROM timbre WHERE IdCFDFacturas IN " & suyos, "DELETE FROM conceptos WHERE IdCFDFacturas IN " & suyos,
+                         "DELETE FROM cfdfacturas WHERE RfcCont = @rfc", "DELETE FROM serie WHERE rfcCont = @rfc", "DELETE FROM rfc WHERE Rfc = @rfc"}
+            csConexionBD.ejecuta(Conexion, sentencia, "@rfc", e.Rfc)
+        Next
+        If Directory.Exists(e.Carpeta) Then Directory.Delete(e.Carpeta, True)
+    End Sub
+
     ''' <summary>A 3.3 layout of an invoice for the issuer with the concepts given (each with IVA 16%), written in carpeta.</summary>
-    Public Function EscribeLayout(ByVal carpeta As String, ByVal e As Emisor, ByVal conceptos As Integer, Optional ByVal fecha As Date = Nothing) As String
+    Public Function EscribeLayout(ByVal carpeta As String, ByVal e As Emisor, ByVal conceptos As Integer, Optional ByVal fecha As Date = Nothing,
+                                  Optional ByVal addenda As String = "") As String
         Dim lineas As New List(Of String) From {
             String.Format("01|FA|3.3|{0}||{1}|01|PUE||MXN||I|06600|||N", e.Serie, If(fecha = Nothing, Date.Now, fecha).ToString("yyyy-MM-ddTHH:mm:ss")),
             "02|EMISOR|" & e.Rfc & "|Emisor de prueba|601|Calle 1, Ciudad de México|",
@@ -60,6 +71,7 @@ Public Module TimbradoComun
             lineas.Add(String.Format("04|CONCEPTO|84111506|SKU{0}|{0}|E48|Servicio|Servicio de prueba {0}|100.50|", i))
             lineas.Add("05|TRASLADO|002|Tasa|0.16")
         Next
+        If addenda <> "" Then lineas.Add("08|ADDENDA|" & addenda)
         Directory.CreateDirectory(carpeta)
         Dim ruta = Path.Combine(carpeta, e.Rfc & "_" & Guid.NewGuid().ToString("N").Substring(0, 6) & ".txt")
         File.WriteAllLines(ruta, lineas)

@@ -10,6 +10,7 @@ Public Class TimbradoFacturaTests
     Public Sub FacturaDeDosConceptosSeSellaGuardaYTimbra()
         ArrancaServidor()
         Dim e = RegistraEmisor()
+        Try
         Dim app = AppDomain.CurrentDomain.BaseDirectory
         Dim infoServ As New csInformacionServicio("", Conexion, app, ConexionSAT, Path.Combine(app, "CFDI", "Xsd", "cfdv33.xsd"),
                                                   Path.Combine(app, "CFDI", "XsltSat", "3_3", "cadenaoriginal_3_3.xslt"), "", "1.0")
@@ -37,6 +38,9 @@ Public Class TimbradoFacturaTests
         Assert.True(r.IsTimbrado, r.CodigoError & " " & r.ErrorDetalle)
         Assert.True(New csUtilsCFDI2().IsTimbreValido_11(r.Timbre, infoServ.RutaXsdTimbre))
         Assert.True(New csUtilsCFDI2().insertaTimbre11EnBD(r.Timbre, msg, id, r.Xml, Conexion), msg)
+        Finally
+            BorraEmisor(e)
+        End Try
     End Sub
 
 End Class
