@@ -180,7 +180,7 @@ Namespace UtileriasBuzon
                         Case "07"
                             totales = r
                         Case "08"
-                            addendas.Append(String.Join("|", r.Skip(1)))
+                            addendas.Append(String.Join("|", r.Skip(2)))
                     End Select
                 Next
                 If c.Conceptos.Count = 0 Then Throw New Exception("El layout no trae conceptos (04)")
