@@ -2,15 +2,13 @@ Imports System.IO
 Imports UtileriasBuzon
 
 ''' <summary>
-''' Helpers of the CFDI 3.3 stamping tests: an issuer RFC and serie registered with a test CSD made
-''' with openssl (RFC in the subject, key with password; made in a temporary folder, never kept),
-''' and 3.3 layouts for it.
+''' Helpers of the CFDI 3.3 stamping tests: an issuer RFC and serie registered with a test CSD
+''' (SeriesAyudas.Csd: openssl, RFC in the subject, key with password, in a temporary folder), and
+''' 3.3 layouts for it.
 ''' </summary>
 Public Module TimbradoComun
 
-    Public ReadOnly Conexion As String = connBralador.ConnString.getConnString()
     Public ReadOnly ConexionSAT As String = connBralador.ConnString.getConnStringCatSAT()
-    Public Const NoCertificado As String = "30001000000300023708"
     Private ReadOnly azar As New Random()
 
     Public Class Emisor
@@ -26,27 +24,15 @@ Public Module TimbradoComun
                letras(azar.Next(letras.Length)) & azar.Next(10).ToString() & azar.Next(10).ToString()
     End Function
 
-    Private Sub Openssl(ByVal carpeta As String, ByVal argumentos As String)
-        Using p = Process.Start(New ProcessStartInfo("openssl", argumentos) With {.WorkingDirectory = carpeta, .UseShellExecute = False, .RedirectStandardError = True})
-            p.StandardError.ReadToEnd()
-            p.WaitForExit()
-            If p.ExitCode <> 0 Then Throw New Exception("openssl " & argumentos)
-        End Using
-    End Sub
-
-    ''' <summary>Registers an RFC (folios assigned by the service) and its serie "T" with a new test CSD.</summary>
+    ''' <summary>Registers an RFC (folios assigned by the service, response files) and its serie "T" with a new test CSD.</summary>
     Public Function RegistraEmisor() As Emisor
         Dim e As New Emisor With {.Rfc = RfcUnico()}
         e.Carpeta = Path.Combine(Path.GetTempPath(), "timbrado_" & e.Rfc)
         Directory.CreateDirectory(e.Carpeta)
-        Openssl(e.Carpeta, "req -x509 -newkey rsa:2048 -nodes -keyout k.pem -days 30 -subj /CN=PRUEBA/x500UniqueIdentifier=" & e.Rfc &
-                " -set_serial 0x" & String.Concat(NoCertificado.Select(Function(c) AscW(c).ToString("x2"))) & " -outform DER -out csd.cer")
-        Openssl(e.Carpeta, "pkcs8 -topk8 -in k.pem -outform DER -out csd.key -passout pass:12345678a")
-        File.Delete(Path.Combine(e.Carpeta, "k.pem"))
-        Call New rfcDAL().registraRfc(New rfcBE With {.Rfc = e.Rfc, .Contrasena = RijndaelSimple.encriptaDefault("contrasena"), .Series = True, .CreaTxtResp = True}, Conexion)
-        Call New serieDAL().registraSerie(New serieBE With {.rfcCont = e.Rfc, .Serie = e.Serie, .FolioInicial = 1, .FolioFinal = 100, .FolioSig = 1, .Cantidad = 100,
-                                                            .noCertificado = NoCertificado, .rutaCert = Path.Combine(e.Carpeta, "csd.cer"),
-                                                            .rutaKey = Path.Combine(e.Carpeta, "csd.key"), .pwd = "12345678a", .Esquema = "CFDI33"}, Conexion)
+        Contribuyente(e.Rfc, e.Serie, Csd(e.Rfc, "12345678a", e.Carpeta, "30001000000300023708"))
+        Dim rfc = New rfcDAL().getRFCByRFC(e.Rfc, Conexion)
+        rfc.CreaTxtResp = True
+        Call New rfcDAL().modificaRfc(rfc, Conexion)
         Return e
     End Function
 
@@ -54,10 +40,10 @@ Public Module TimbradoComun
     Public Sub BorraEmisor(ByVal e As Emisor)
         Const suyos As String = "(SELECT IdCFDFacturas FROM cfdfacturas WHERE RfcCont = @rfc)"
         For Each sentencia As String In {"DELETE FROM timbre WHERE IdCFDFacturas IN " & suyos, "DELETE FROM conceptos WHERE IdCFDFacturas IN " & suyos,
-                         "DELETE FROM cfdfacturas WHERE RfcCont = @rfc", "DELETE FROM serie WHERE rfcCont = @rfc", "DELETE FROM rfc WHERE Rfc = @rfc"}
+                         "DELETE FROM cfdfacturas WHERE RfcCont = @rfc"}
             csConexionBD.ejecuta(Conexion, sentencia, "@rfc", e.Rfc)
         Next
-        If Directory.Exists(e.Carpeta) Then Directory.Delete(e.Carpeta, True)
+        BorraContribuyente(e.Rfc, e.Carpeta)
     End Sub
 
     ''' <summary>A 3.3 layout of an invoice for the issuer with the concepts given (each with IVA 16%), written in carpeta.</summary>
