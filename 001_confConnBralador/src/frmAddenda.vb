@@ -23,8 +23,8 @@ Public Class frmAddenda
 
         Dim sWS As New Series.WSseriescertificados
         Dim respuestaString As String = ""
-        Dim respuestaXML As New Xml.XmlDocument
-        Dim listaAddendaXML As New Xml.XmlDocument
+        Dim respuestaXML As New System.Xml.XmlDocument
+        Dim listaAddendaXML As New System.Xml.XmlDocument
         Dim objAddendaDal As New AddendaDAL
         Dim objAddendaBE As New AddendaBE
         Dim respuestaAddenda As String = ""
@@ -75,7 +75,7 @@ Public Class frmAddenda
                 If listaAddendaXML.GetElementsByTagName("Result").Item(0).Attributes.GetNamedItem("error").Value = "1" Then
 
                     'Verificamos que la cve de la addenda exista, y buscamos el emisor
-                    For Each xn As Xml.XmlNode In listaAddendaXML.ChildNodes(1).ChildNodes
+                    For Each xn As System.Xml.XmlNode In listaAddendaXML.ChildNodes(1).ChildNodes
 
                         ' This is an exact, case-sensitive comparison. TxtClave_Leave upper-cases
                         ' and trims the text, but only when the box loses focus. The first match
