@@ -36,7 +36,7 @@ Namespace BuscarVersion
 
 End Namespace
 
-Namespace My
+Namespace BuscarVersion.My
 
     ''' <summary>Settings of the update check (section BuscarVersion.My.MySettings of the program's .config).</summary>
     Friend NotInheritable Class MySettings
