@@ -28,35 +28,35 @@ Public Class frmConfigBralador
         FormBorderStyle = FormBorderStyle.FixedDialog
         StartPosition = FormStartPosition.CenterScreen
         Dim y As Integer = 12
-        txtRfc = campo("RFC de la cuenta", y, False)
-        txtPwdBralador = campo("Contraseña Bralador", y, True)
-        btnValidar = boton("Validar cuenta", 380, 12)
-        lblCuenta = New Label With {.Location = New Point(12, y), .Size = New Size(496, 20)}
+        txtRfc = campo("txtRfc", "RFC de la cuenta", y, False)
+        txtPwdBralador = campo("txtPwdBralador", "Contraseña Bralador", y, True)
+        btnValidar = boton("btnValidar", "Validar cuenta", 380, 12)
+        lblCuenta = New Label With {.Name = "lblCuenta", .Location = New Point(12, y), .Size = New Size(496, 20)}
         Controls.Add(lblCuenta)
         y += 28
-        txtCer = campo("Certificado (.cer)", y, False)
-        btnCer = boton("...", 470, txtCer.Top)
-        txtKey = campo("Llave (.key)", y, False)
-        btnKey = boton("...", 470, txtKey.Top)
-        txtPwdCSD = campo("Contraseña del CSD", y, True)
-        txtLogo = campo("Logo (opcional)", y, False)
-        btnLogo = boton("...", 470, txtLogo.Top)
-        btnAceptar = boton("Registrar", 300, 260)
-        btnCancelar = boton("Cancelar", 410, 260)
+        txtCer = campo("txtCer", "Certificado (.cer)", y, False)
+        btnCer = boton("btnCer", "...", 470, txtCer.Top)
+        txtKey = campo("txtKey", "Llave (.key)", y, False)
+        btnKey = boton("btnKey", "...", 470, txtKey.Top)
+        txtPwdCSD = campo("txtPwdCSD", "Contraseña del CSD", y, True)
+        txtLogo = campo("txtLogo", "Logo (opcional)", y, False)
+        btnLogo = boton("btnLogo", "...", 470, txtLogo.Top)
+        btnAceptar = boton("btnAceptar", "Registrar", 300, 260)
+        btnCancelar = boton("btnCancelar", "Cancelar", 410, 260)
         btnCer.Width = 38 : btnKey.Width = 38 : btnLogo.Width = 38
     End Sub
 
-    Private Function campo(ByVal etiqueta As String, ByRef y As Integer, ByVal oculto As Boolean) As TextBox
+    Private Function campo(ByVal nombre As String, ByVal etiqueta As String, ByRef y As Integer, ByVal oculto As Boolean) As TextBox
         Controls.Add(New Label With {.Text = etiqueta, .Location = New Point(12, y + 3), .Size = New Size(140, 20)})
-        Dim txt As New TextBox With {.Location = New Point(155, y), .Size = New Size(210, 20), .Name = "txt" & Controls.Count}
+        Dim txt As New TextBox With {.Location = New Point(155, y), .Size = New Size(210, 20), .Name = nombre}
         If oculto Then txt.PasswordChar = "*"c
         Controls.Add(txt)
         y += 30
         Return txt
     End Function
 
-    Private Function boton(ByVal texto As String, ByVal x As Integer, ByVal y As Integer) As Button
-        Dim btn As New Button With {.Text = texto, .Location = New Point(x, y), .Size = New Size(100, 24)}
+    Private Function boton(ByVal nombre As String, ByVal texto As String, ByVal x As Integer, ByVal y As Integer) As Button
+        Dim btn As New Button With {.Name = nombre, .Text = texto, .Location = New Point(x, y), .Size = New Size(100, 24)}
         Controls.Add(btn)
         Return btn
     End Function

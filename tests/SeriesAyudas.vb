@@ -1,19 +1,22 @@
 Imports System.IO
-Imports System.Reflection
 Imports System.Windows.Forms
 Imports UtileriasBuzon
 
 ''' <summary>
 ''' Helpers of the series tests: test CSDs made with openssl, a taxpayer with a series, the
-''' message boxes a form shows (closed and read back; with CAPTURAS set, a screenshot of each is
-''' saved there), and the controls of the program's forms by name.
+''' message boxes a form shows, and the controls of the program's forms by name.
 ''' </summary>
 Public Module SeriesAyudas
 
     Public ReadOnly Conexion As String = confConnBralador.ConnString.getConnString()
 
+    Private ReadOnly azar As New Random
+
+    ''' <summary>A well-formed RFC of a company, new to the database: SE + letter + date + 3 characters.</summary>
     Public Function RfcPrueba() As String
-        Return "SER" & Guid.NewGuid.ToString("N").Substring(0, 9).ToUpper
+        Dim letras = "ABCDEFGHIJKLMNOPQRSTUVWXYZ0123456789"
+        Return "SE" & letras(azar.Next(26)) & New Date(2000, 1, 1).AddDays(azar.Next(9000)).ToString("yyMMdd") &
+               letras(azar.Next(36)) & letras(azar.Next(36)) & letras(azar.Next(36))
     End Function
 
     ''' <summary>A fresh folder, also set as the program's ruta (certificate copies go to ruta\Cert).</summary>
@@ -82,50 +85,24 @@ Public Module SeriesAyudas
         Next
     End Sub
 
-    Private _capturas As Integer
-
     ''' <summary>
     ''' Runs the action (e.g. a button's PerformClick) and returns the texts of the message boxes it
-    ''' showed, each answered with respuesta (Yes/OK). The key checks run openssl.exe from the
+    ''' showed, each answered with its first button (OK/Yes). The key checks run openssl.exe from the
     ''' program's folder, under the test host the host's own: the stand-in is put there meanwhile.
     ''' </summary>
-    Public Function Mensajes(ByVal accion As Action, Optional ByVal respuesta As DialogResult = DialogResult.Yes) As List(Of String)
-        Dim textos As New List(Of String)
-        Dim tipo = GetType(MessageBox).GetNestedType("MessageBoxForm", BindingFlags.NonPublic)
-        Dim texto = tipo.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
-        Dim botones = tipo.GetField("msgbox_buttons", BindingFlags.NonPublic Or BindingFlags.Instance)
-        Using reloj As New Timer With {.Interval = 150}
-            AddHandler reloj.Tick, Sub()
-                                       For Each caja In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.GetType().Name = "MessageBoxForm").ToList()
-                                           textos.Add(CStr(texto.GetValue(caja)))
-                                           Captura(caja)
-                                           caja.DialogResult = If(CType(botones.GetValue(caja), MessageBoxButtons) = MessageBoxButtons.OK, DialogResult.OK, respuesta)
-                                       Next
-                                   End Sub
-            reloj.Start()
-            Dim exe = Path.Combine(Application.StartupPath, "openssl.exe"), cert = Path.Combine(Application.StartupPath, "Cert")
-            Dim habia = File.Exists(exe), habiaCert = Directory.Exists(cert)
-            If Not habia Then File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "openssl.exe"), exe)
-            Try
+    Public Function Mensajes(ByVal accion As Action) As List(Of String)
+        Dim exe = Path.Combine(Application.StartupPath, "openssl.exe"), cert = Path.Combine(Application.StartupPath, "Cert")
+        Dim habia = File.Exists(exe), habiaCert = Directory.Exists(cert)
+        If Not habia Then File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "openssl.exe"), exe)
+        Try
+            Using d As New Dialogos
                 accion()
-            Finally
-                If Not habia Then File.Delete(exe)
-                If Not habiaCert AndAlso Directory.Exists(cert) Then Directory.Delete(cert, True)
-            End Try
-        End Using
-        Return textos
+                Return d.Mensajes.ToList()
+            End Using
+        Finally
+            If Not habia Then File.Delete(exe)
+            If Not habiaCert AndAlso Directory.Exists(cert) Then Directory.Delete(cert, True)
+        End Try
     End Function
-
-    ''' <summary>With CAPTURAS set, a screenshot of the screen (import -window root) into that folder.</summary>
-    Public Sub Captura(ByVal f As Form)
-        Dim carpeta = Environment.GetEnvironmentVariable("CAPTURAS")
-        If String.IsNullOrEmpty(carpeta) Then Return
-        f.Refresh()
-        Application.DoEvents()
-        _capturas += 1
-        Using p = Process.Start("import", "-window root " & Path.Combine(carpeta, _capturas.ToString("00") & ".png"))
-            p.WaitForExit()
-        End Using
-    End Sub
 
 End Module

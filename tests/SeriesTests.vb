@@ -139,7 +139,7 @@ Public Class SeriesTests
         Dim rfc = RfcPrueba(), ruta = CarpetaRuta()
         Dim propio = SeriesAyudas.Csd(rfc, "12345678a", ruta, "30001000000300023712")
         Dim ajeno = SeriesAyudas.Csd(RfcPrueba(), "12345678a", ruta, "30001000000300023713")
-        Dim nueva As String = "Z" & rfc.Substring(3, 6).Where(AddressOf Char.IsLetter).Aggregate("", Function(a, b) a & b)
+        Dim nueva As String = "Z" & rfc
         Dim id As Integer = 0
         Try
             Contribuyente(rfc, "A")
@@ -264,6 +264,85 @@ Public Class SeriesTests
             Assert.False(f.Activado)
         Finally
             Directory.Delete(ruta, True)
+        End Try
+    End Sub
+
+    ' The account wizard (opened by frmRegistraEmpresas, which first needs the workstation record):
+    ' sign-in accepted, the CSD chosen; registering the workstation in the account is the licence
+    ' server's and is refused, so the wizard does not finish.
+    <Fact>
+    Public Sub AsistenteDeCuentaValidaYRegistroDelEquipoRechazado()
+        Dim rfc = RfcPrueba(), ruta = CarpetaRuta()
+        Dim csd = SeriesAyudas.Csd(rfc, "12345678a", ruta, "30001000000300023715")
+        Try
+            Dim empresas As New frmRegistraEmpresas
+            empresas.Show()
+            Escribe(empresas, "txtRfc", rfc)
+            Assert.Contains("no se tiene un equipo registrado", String.Join("|", Mensajes(AddressOf Campo(Of Button)(empresas, "btnAceptar").PerformClick)))
+
+            Dim f As New cuentaBralador.frmConfigBralador(Equipo.Clave, Equipo.Descripcion, ruta, New RutaDAL().getRutaByNombre("SERIES", Conexion).Url)
+            f.Show()
+            Escribe(f, "txtRfc", rfc, "txtPwdBralador", "cuenta")
+            Assert.Empty(Mensajes(AddressOf Campo(Of Button)(f, "btnValidar").PerformClick))
+            Assert.Equal({rfc, "CFDI32"}, {f.getCuenta().Rfc, f.getCuenta().ModeloFacturacion})
+            Escribe(f, "txtCer", csd(0), "txtKey", csd(1), "txtPwdCSD", "12345678a")
+            Assert.Contains("rechazó el registro del equipo " & Equipo.Clave, String.Join("|", Mensajes(AddressOf Campo(Of Button)(f, "btnAceptar").PerformClick)))
+            Assert.False(f.statusProcesoFinalizado())
+            Assert.Empty(f.getSeries())
+        Finally
+            BorraContribuyente(rfc, ruta)
+        End Try
+    End Sub
+
+    ' Online series activation: the request that frmRegistroRFC2 builds for the ticked RFCs goes to
+    ' the activation pages, which refuse it.
+    <Fact>
+    Public Sub ActivacionDeSeriesEnLineaRechazada()
+        Dim rfc = RfcPrueba()
+        Try
+            Contribuyente(rfc, "A")
+            Dim rfcs As New frmRegistroRFC2
+            rfcs.Show()
+            Dim fila = Campo(Of DataGridView)(rfcs, "dgvRFC").Rows.Cast(Of DataGridViewRow).First(Function(r) r.Cells("RFC").Value.ToString = rfc)
+            fila.Cells(0).Value = True
+            Dim peticion = rfcs.generaXML(Equipo)
+            Assert.Equal({rfc, "cuenta"}, {peticion.SelectSingleNode("//catclientescfd/RfcCont").InnerText, peticion.SelectSingleNode("//catclientescfd/Clave").InnerText})
+            Dim f As New frmActivarSeries With {.XML = peticion}
+            Assert.Contains("El servidor de licencias rechazó la solicitud del equipo " & Equipo.Clave, String.Join("|", Mensajes(AddressOf f.Show)))
+            Assert.True(f.IsDisposed OrElse Not f.Visible)
+        Finally
+            BorraContribuyente(rfc, "")
+        End Try
+    End Sub
+
+    ' The hub of the menu's "Activación de Series": lists the chosen RFC's series and opens the
+    ' windows for it; a refused activation leaves Activado False.
+    <Fact>
+    Public Sub CentroDeSeriesListaYAbreVentanas()
+        Dim rfc = RfcPrueba()
+        Dim abiertas As New List(Of String)
+        Try
+            Contribuyente(rfc, "A")
+            Dim f As New frmPedirSeries
+            f.Show()
+            Campo(Of ComboBox)(f, "cmbRfc").SelectedValue = rfc
+            Assert.Equal("A", CType(Campo(Of DataGridView)(f, "dgvSeries").Rows(0).DataBoundItem, serieBE).Serie)
+            Using cierra As New Timer With {.Interval = 100}
+                AddHandler cierra.Tick, Sub()
+                                            For Each v In Application.OpenForms.Cast(Of Form)().Where(Function(x) x IsNot f AndAlso x.Modal).ToList()
+                                                abiertas.Add(v.GetType().Name)
+                                                v.Close()
+                                            Next
+                                        End Sub
+                cierra.Start()
+                For Each boton In {"Consumo factura global", "Agregar folios", "Activar con archivo"}
+                    f.Controls.OfType(Of Button)().First(Function(b) b.Text = boton).PerformClick()
+                Next
+            End Using
+            Assert.Equal({"frmConsumoFacturaGlobal", "frmAgregaFolios", "frmActivacion"}, abiertas)
+            Assert.False(f.Activado)
+        Finally
+            BorraContribuyente(rfc, "")
         End Try
     End Sub
 
