@@ -69,15 +69,13 @@ Public Class frmCFDPreview
             Else
                 cfddal = Nothing
                 MessageBox.Show("Ocurrió un error al consultar los datos del CFD seleccionado.", "Atención", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                ' If the receipt cannot be read, the form is closed and disposed, and nothing else
-                ' runs.
+                ' If the receipt cannot be read, the form is closed, and nothing else runs (disposing
+                ' it here, inside the caller's ShowDialog, ends the whole program under Mono).
                 Me.Close()
-                Me.Dispose()
             End If
         Catch exc As Exception
             MessageBox.Show("Error al mostrar CFD por cancelar: " & vbCrLf & exc.Message, "Atención", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Me.Close()
-            Me.Dispose()
         End Try
     End Sub
 

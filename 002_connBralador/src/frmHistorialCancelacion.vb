@@ -24,13 +24,13 @@ Public Class frmHistorialCancelacion
         Try
             Dim dt As New DataTable
             dt = petCancDAL.getHistorialCancelacion(conexion, idCfdi)
-            ' An empty history shows a notice, then closes and disposes the form from within Load.
+            ' An empty history shows a notice, then closes the form from within Load (disposing it
+            ' there, inside the caller's ShowDialog, ends the whole program under Mono).
             If dt.Rows.Count > 0 Then
                 dgvHist.DataSource = dt
             Else
                 MessageBox.Show("El CFDi seleccionado no tiene historial de solicitudes de cancelación!!", "Atención", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Me.Close()
-                Me.Dispose()
             End If
         Catch ex As Exception
             MessageBox.Show("Error no controlado al cargar el historial: " & ex.Message, "Atención", MessageBoxButtons.OK, MessageBoxIcon.Error)

@@ -140,6 +140,7 @@ Public Class frmVisor
             dgvCfd.DataSource = dt
             dgvCfd.Columns("IdCFDFacturas").Visible = False
             tabVisor.SelectedTab = tabComprobantes
+            dgvCfd.AutoResizeColumns()
             lblEstado.Text = If(dt.Rows.Count = 0, "No se encontraron comprobantes con los filtros indicados", dt.Rows.Count & " comprobante(s)")
         Catch ex As Exception
             MessageBox.Show("Error al consultar los comprobantes: " & vbCrLf & ex.Message, "Atención", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -164,8 +165,6 @@ Public Class frmVisor
             Dim f As New frmCFDPreview(CInt(id), New configDAL().getConfiguracion(conexion).bznEntrada)
             f.ShowDialog()
             If f.fueCancelado() Then buscaComprobantes()
-        Catch ex As ObjectDisposedException
-            ' The dialog closes and disposes itself from Load when the document cannot be read.
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Atención", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
@@ -174,11 +173,7 @@ Public Class frmVisor
     Private Sub mnuHistorial_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuHistorial.Click
         Dim id As Object = seleccionado("IdCFDFacturas")
         If id Is Nothing Then Exit Sub
-        Try
-            Call New frmHistorialCancelacion(conexion, CInt(id)).ShowDialog()
-        Catch ex As ObjectDisposedException
-            ' With no history the dialog closes and disposes itself from Load, after its notice.
-        End Try
+        Call New frmHistorialCancelacion(conexion, CInt(id)).ShowDialog()
     End Sub
 
     Private Sub mnuRptVigentes_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuRptVigentes.Click
@@ -198,6 +193,7 @@ Public Class frmVisor
             Dim dt As DataTable = New bitacoraDAL().getBitacora(f.FechaDesde, f.FechaHasta, f.Serie, f.FolioDesde, f.FolioHasta, conexion)
             dgvBitacora.DataSource = dt
             tabVisor.SelectedTab = tabBitacora
+            dgvBitacora.AutoResizeColumns()
             lblEstado.Text = If(dt.Rows.Count = 0, "No hay registros en la bitácora para los datos indicados", dt.Rows.Count & " registro(s) de bitácora")
         Catch ex As Exception
             MessageBox.Show("Error al consultar la bitácora: " & vbCrLf & ex.Message, "Atención", MessageBoxButtons.OK, MessageBoxIcon.Error)
