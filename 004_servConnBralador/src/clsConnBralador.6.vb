@@ -15,7 +15,8 @@ Partial Public Class clsConnBralador
         ' message is then lost without a trace.
         Try
             ' There is one file per day, named log plus yyyyMMdd plus .txt in the Logs folder,
-            ' opened for appending. The Logs folder is not created here.
+            ' opened for appending. The Logs folder is created when missing.
+            Directory.CreateDirectory(ApplicationPath() & "\Logs")
             Using sw As StreamWriter = New StreamWriter(ApplicationPath() & "\Logs\log" & String.Format("{0:yyyyMMdd}", DateTime.Now) & ".txt", True)
                 ' The clock is read again here, so a write that crosses midnight can put the next
                 ' day's time into the previous day's file.

@@ -399,6 +399,7 @@ Partial Public Class clsConnBralador
                             If rfcBe Is Nothing Then
                                 Throw New Exception("No existe un RFC registrado con el valor: " & rfcemi)
                             End If
+                            Me.creaTxtResp = rfcBe.CreaTxtResp
 
                             If rfcBe.Series Then
                                 asignaFolioBralador = True

@@ -68,7 +68,7 @@ Partial Public Class clsConnBralador
 
     Friend WithEvents fswBzSalida As System.IO.FileSystemWatcher
 
-    Dim conexion As String
+    Dim conexion As String = ConnString.getConnString()
     Private DBTimer As System.Timers.Timer
     Private intTiempo As Integer
     Private strBzSalida As String
@@ -101,7 +101,7 @@ Partial Public Class clsConnBralador
     Private MuestraPorMes As String
     Private tipoRedondeo As MidpointRounding
 
-    Private versionCFDI As String
+    Private versionCFDI As String = "3.2"
     Private fechaInicio As DateTime
     Private verGlobal As String
     Private ver As String
@@ -121,12 +121,12 @@ Partial Public Class clsConnBralador
     Private creaTxtResp As Boolean
     Private idConfig As Integer
 
-    Private demos As RFCsDEMO
+    Private demos As New RFCsDEMO
 
     Private FolioLayout As String
     Private Serie As String
     Private nombreComprobanteEnviado As String
-    Private ruta As String
+    Private ruta As String = My.Settings.ruta
     Private rut As String
 
     Property Meses() As Integer

@@ -1,3 +1,4 @@
+Imports System
 Imports System.Data.SqlClient
 Imports UtileriasBuzon
 Imports UtileriasBuzon.csUtilsFacturas3_3

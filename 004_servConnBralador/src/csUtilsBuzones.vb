@@ -117,6 +117,8 @@ Public Class csUtilsBuzones
                 'Se crea la carpeta OTROS
                 System.IO.Directory.CreateDirectory(Path.Combine(cnfgSoloBuzones.bznEntrada, "OTROS"))
             End If
+            System.IO.Directory.CreateDirectory(Path.Combine(cnfgSoloBuzones.bznEntrada, "XML_PARCIAL"))
+            System.IO.Directory.CreateDirectory(Path.Combine(cnfgSoloBuzones.bznEntrada, "TXT_PARCIAL"))
 
             If System.IO.Directory.Exists(cnfgSoloBuzones.bznSalida) = False Then
                 System.IO.Directory.CreateDirectory(cnfgSoloBuzones.bznSalida)
@@ -221,7 +223,7 @@ Public Class csUtilsBuzones
     ''' destination is replaced.
     ''' </summary>
     Public Sub mueveLayoutABuzon(pRutaArchivo As String, pTipoBuzon As tipoBuzon, Serie As String, Folio As String, Cancelacion As Boolean,
-                                 pObserv As String, creaTxtRespuesta As Boolean, tipoArch As tipoArchivoEntrada, Optional infoDetalleCanc As UtileriasBuzon.PeticionesCancDetalleBE = Nothing, Optional ByVal rfcEmisorParaGlobalPendiente As String = "")
+                                 pObserv As String, Optional creaTxtRespuesta As Boolean = False, Optional tipoArch As tipoArchivoEntrada = tipoArchivoEntrada.Ninguno, Optional infoDetalleCanc As UtileriasBuzon.PeticionesCancDetalleBE = Nothing, Optional ByVal rfcEmisorParaGlobalPendiente As String = "")
         Dim strParcial As String = ""
         Dim strRutaDestino As String
 

@@ -18,13 +18,14 @@ Public Class csUtilsServicio
 
     ''' <summary>
     ''' Appends to one file per day, "log" plus yyyyMMdd, in a Logs folder beside the entry
-    ''' assembly. The folder is not created here, and every exception is swallowed, so messages are
-    ''' lost if the write fails.
+    ''' assembly, created when missing. Every exception is swallowed, so messages are lost if the
+    ''' write fails.
     ''' </summary>
     Public Shared Sub writeLog(ByVal strMsg As String)
         Try
             'El archivo de Log tendrá el siguiente formato: "log" + año + mes + día + ".txt"
             Dim archivoLog As String = ApplicationPath() & "\Logs\log" & String.Format("{0:yyyyMMdd}", Date.Now) & ".txt"
+            Directory.CreateDirectory(ApplicationPath() & "\Logs")
             Using sw As New StreamWriter(archivoLog, True)
                 sw.WriteLine(Date.Now & " - " & strMsg)
             End Using

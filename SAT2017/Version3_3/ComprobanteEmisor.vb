@@ -1,0 +1,7 @@
+Namespace SAT2017
+    Namespace Version3_3
+        Public Class ComprobanteEmisor
+            Public Property Rfc As String = ""
+        End Class
+    End Namespace
+End Namespace

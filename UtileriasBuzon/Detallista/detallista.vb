@@ -1,0 +1,7 @@
+Namespace UtileriasBuzon
+    Namespace Detallista
+        ''' <summary>Retail (detallista) complement of a CFDI 3.2 layout (issue 8).</summary>
+        Public Class detallista
+        End Class
+    End Namespace
+End Namespace

@@ -1,0 +1,7 @@
+Namespace UtileriasBuzon
+    Namespace Nomina
+        ''' <summary>Payroll 1.1 complement of a CFDI 3.2 layout (issue 8).</summary>
+        Public Class Nomina
+        End Class
+    End Namespace
+End Namespace

@@ -1,0 +1,49 @@
+Imports Microsoft.VisualBasic.FileIO
+
+Namespace UtileriasBuzon
+    ''' <summary>
+    ''' Reading of the CFDI 3.3 and stamp-verification layouts.
+    ''' </summary>
+    Public Class csUtilsLayout
+        ''' <summary>
+        ''' The folio (field 4) and serie (field 3) of the last "01" record of a layout; the folio is ""
+        ''' when it is not numeric or the file cannot be read.
+        ''' </summary>
+        Public Shared Function ObtenFolioLayout(ByVal ruta As String, ByRef serie As String) As String
+            Dim folio As String = ""
+            Try
+                Using lector As New TextFieldParser(ruta)
+                    lector.TextFieldType = FieldType.Delimited
+                    lector.SetDelimiters("|")
+                    While Not lector.EndOfData
+                        Dim campos As String() = lector.ReadFields()
+                        If campos(0) = "01" Then
+                            folio = If(IsNumeric(campos(4)), campos(4), "")
+                            serie = campos(3)
+                        End If
+                    End While
+                End Using
+                Return folio
+            Catch ex As Exception
+                Return ""
+            End Try
+        End Function
+
+        Public Shared Function obtenInformacionDeLayout3_3(ByVal ruta As String, ByRef serie As String, ByRef fecha As String, ByRef tipoDocto As String, ByRef folio As Long,
+                                                           ByRef rfc As rfcBE, ByRef regimen As regimenBE, ByRef serieBE As serieBE, ByRef msg As String,
+                                                           ByVal info As csInformacionServicio, ByRef esGlobalPorConceptos As Boolean, ByVal maxConceptosNormal As Integer) As Boolean
+            Throw New NotImplementedException("issue 7")
+        End Function
+
+        Public Shared Function generaCfdi3_3(ByVal ruta As String, ByRef doc As System.Xml.XmlDocument, ByRef comp As SAT2017.Version3_3.Comprobante, ByRef msg As String,
+                                             ByVal info As csComprobanteInformacionAdicional, ByVal rfc As rfcBE, ByVal infoServ As csInformacionServicio,
+                                             ByRef addenda As System.Xml.XmlNode, ByVal regimen As regimenBE, ByRef facturador As WSFacturadorService.FacturadorBE,
+                                             ByVal serie As serieBE, ByVal redondeo As MidpointRounding) As Boolean
+            Throw New NotImplementedException("issue 7")
+        End Function
+
+        Public Shared Function obtenInformacionDeLayoutVerificatimbrado(ByVal ruta As String, ByVal info As csInformacionServicio) As List(Of InfoVerificaTimbrado)
+            Throw New NotImplementedException("issue 9")
+        End Function
+    End Class
+End Namespace

@@ -1,0 +1,33 @@
+Imports System.IO
+
+Namespace WSBralador
+    ''' <summary>
+    ''' Client of the Bralador stamping web service at the given address.
+    ''' </summary>
+    Public Class conectaWS
+        Private ReadOnly url As String
+
+        Public Sub New(ByVal pUrl As String)
+            url = pUrl
+        End Sub
+
+        Public Function GetTimbre(ByVal usuario As String, ByVal password As String, ByRef msg As String, ByVal xml As MemoryStream, ByVal nombreArchivo As String,
+                                  ByVal serie As String, ByVal idEquipo As String, ByVal hash As String) As ReturnTimbre
+            Throw New NotImplementedException("issue 7")
+        End Function
+
+        Public Function GetXML(ByVal usuario As String, ByVal password As String, ByRef msg As String, ByVal hash As String) As ReturnTimbre
+            Throw New NotImplementedException("issue 7")
+        End Function
+
+        Public Function DepositaFacturaGlobal(ByVal usuario As String, ByVal password As String, ByRef msg As String, ByVal xml As MemoryStream, ByVal nombreArchivo As String,
+                                              ByVal serie As String, ByVal idEquipo As String) As ReturnTimbre
+            Throw New NotImplementedException("issue 7")
+        End Function
+
+        Public Function ObtenTimbreFacturaGlobalDepositada(ByVal usuario As String, ByVal password As String, ByRef msg As String, ByVal idPeticion As String,
+                                                           ByRef foliosConsumidos As Integer) As ReturnTimbre
+            Throw New NotImplementedException("issue 7")
+        End Function
+    End Class
+End Namespace
