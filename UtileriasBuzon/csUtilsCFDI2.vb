@@ -4,13 +4,9 @@ Namespace UtileriasBuzon
     ''' <summary>
     ''' Stamp (TimbreFiscalDigital) handling: checks, storage and joining the stamp to the CFDI.
     ''' </summary>
-    Public Class csUtilsCFDI2
+    Partial Public Class csUtilsCFDI2
         Public Function IsTimbreValido(ByVal tfdXml As String, ByVal xsd As String) As Boolean
             Throw New NotImplementedException("issue 8")
-        End Function
-
-        Public Function IsTimbreValido_11(ByVal tfdXml As String, ByVal xsd As String) As Boolean
-            Throw New NotImplementedException("issue 7")
         End Function
 
         Public Function validaCorrespondenciaSellosBD_XML_Timbre(ByVal tfdXml As String, ByVal xml As XmlDocument) As Boolean
@@ -19,10 +15,6 @@ Namespace UtileriasBuzon
 
         Public Function insertaTimbreEnBD(ByVal tfdXml As String, ByRef msg As String, ByVal id As Integer, ByVal xml As XmlDocument, ByVal conexion As String) As Boolean
             Throw New NotImplementedException("issue 8")
-        End Function
-
-        Public Function insertaTimbre11EnBD(ByVal tfdXml As String, ByRef msg As String, ByVal id As Integer, ByVal xml As XmlDocument, ByVal conexion As String) As Boolean
-            Throw New NotImplementedException("issue 7")
         End Function
 
         Public Function insertaTimbreEnBDRet(ByVal tfdXml As String, ByRef msg As String, ByVal id As Integer, ByVal xml As XmlDocument, ByVal conexion As String) As Boolean
