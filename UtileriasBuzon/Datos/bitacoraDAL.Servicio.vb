@@ -2,7 +2,7 @@ Namespace UtileriasBuzon
     ''' <summary>
     ''' The bitácora (table bitacora): one row per document event (serie, folio, date, state, message).
     ''' </summary>
-    Public Class bitacoraDAL
+    Partial Public Class bitacoraDAL
         ''' <summary>The highest folio logged for the serie, 0 when it has none.</summary>
         Public Function getTopBitacora(ByVal conexion As String, ByVal serie As String) As Integer
             Return Convert.ToInt32(csConexionBD.escalar(conexion, "SELECT COALESCE(MAX(CAST(Folio AS UNSIGNED)), 0) FROM bitacora WHERE Serie = @serie", "@serie", serie))

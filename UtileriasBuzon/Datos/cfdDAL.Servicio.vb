@@ -1,0 +1,64 @@
+Imports System.Xml
+
+Namespace UtileriasBuzon
+    ''' <summary>
+    ''' What the service reads and writes of the invoices and retentions it stores.
+    ''' </summary>
+    Partial Public Class cfdDAL
+        ''' <summary>The retentions in a status.</summary>
+        Public Function getRetenForTimbre(ByVal status As String, ByVal conexion As String) As DataTable
+            Return csConexionBD.consulta(conexion, "SELECT * FROM retenciones WHERE Status = @s ORDER BY IdRetenciones", "@s", status)
+        End Function
+
+        ''' <summary>Whether the issuer already stored an invoice with that serie and folio.</summary>
+        Public Function esCFDRegistrado(ByVal tipo As csUtilsCFDxml.tipoCFD, ByVal rfc As String, ByVal serie As String, ByVal folio As Long, ByVal conexion As String) As Boolean
+            Return csConexionBD.escalar(conexion, "SELECT 1 FROM cfdfacturas WHERE RfcCont = @r AND Serie = @s AND Folio = @f LIMIT 1",
+                                        "@r", rfc, "@s", serie, "@f", folio) IsNot Nothing
+        End Function
+
+        Public Function cambiaStatusRet(ByVal id As Integer, ByVal conexion As String, ByVal status As String) As Boolean
+            Throw New NotImplementedException("issue 8")
+        End Function
+
+        Public Shared Function getInformacionEsttusCfdi(ByVal conexion As String, ByVal info As InfoVerificaTimbrado) As Boolean
+            Throw New NotImplementedException("issue 9")
+        End Function
+
+        Public Function actualizaEnvioRet(ByVal envio As String, ByVal resguardo As String, ByVal id As Integer, ByVal conexion As String) As Boolean
+            Throw New NotImplementedException("issue 8")
+        End Function
+
+        Public Function eliminaCFDI(ByVal id As Integer, ByVal conexion As String) As Boolean
+            Throw New NotImplementedException("issue 8")
+        End Function
+
+        Public Function getFolioByIdCFDFacturas(ByVal id As Integer, ByVal conexion As String) As resultadoBE
+            Throw New NotImplementedException("issue 7")
+        End Function
+
+        Public Function getResultadoByIdCFDFacturas(ByVal id As Integer, ByVal conexion As String) As resultadoBE
+            Throw New NotImplementedException("issue 7")
+        End Function
+
+        Public Function ingresaGUID(ByVal id As Integer, ByVal conexion As String, ByVal guid As String) As Boolean
+            Throw New NotImplementedException("issue 8")
+        End Function
+
+        Public Function verStatusFactura(ByVal rfc As String, ByVal serie As String, ByVal fechaAprob As Date, ByVal folio As String, ByVal noAprob As String,
+                                         ByVal conexion As String) As String
+            Throw New NotImplementedException("issue 8")
+        End Function
+
+        Public Function verStatusFacturaCFDI(ByVal rfc As String, ByVal serie As String, ByVal fechaAprob As Date, ByVal noAprob As String, ByVal conexion As String) As String
+            Throw New NotImplementedException("issue 8")
+        End Function
+
+        Public Function verStatusFacturaCFDI_33(ByVal id As Integer, ByVal conexion As String) As String
+            Throw New NotImplementedException("issue 7")
+        End Function
+
+        Public Function verStatusFacturaRet(ByVal rfc As String, ByVal fecha As Date, ByVal folio As String, ByVal conexion As String) As String
+            Throw New NotImplementedException("issue 8")
+        End Function
+    End Class
+End Namespace
