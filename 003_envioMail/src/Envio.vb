@@ -119,18 +119,17 @@ Public Class Envio
                         RfcCont = objRfc.Rfc
                     Else
                         writeLog(String.Format("RFC '{0}', no cuenta con configuración de correo", row.Item("RfcCont")))
-                        EscribeErroneos(row.Item("Serie"), row.Item("Folio"), String.Format("RFC '{0}', no cuenta con configuración de correo", row.Item("RfcCont")))
+                        EscribeErroneos(row.Item("Serie").ToString, row.Item("Folio"), String.Format("RFC '{0}', no cuenta con configuración de correo", row.Item("RfcCont")))
                         mCfdi.actualizaMailEnviado("E", row.Item("IdCFDFacturas"), conexion)
-                        ' Throwing here ends the whole pass. The remaining rows, EnviaRetenciones
-                        ' and the cancellation notifications are all skipped until the next tick,
-                        ' and the outer Catch logs only an empty message.
-                        Throw New Exception("")
+                        ' Only this row is skipped: the remaining rows, EnviaRetenciones and the
+                        ' cancellation notifications still run in this pass.
+                        Continue For
                     End If
                 Else
                     writeLog(String.Format("RFC '{0}' no encontrado en la Base de datos", row.Item("RfcCont").ToString))
-                    EscribeErroneos(row.Item("Serie"), row.Item("Folio"), String.Format("RFC '{0}' no encontrado en la Base de datos", row.Item("RfcCont").ToString))
+                    EscribeErroneos(row.Item("Serie").ToString, row.Item("Folio"), String.Format("RFC '{0}' no encontrado en la Base de datos", row.Item("RfcCont").ToString))
                     mCfdi.actualizaMailEnviado("E", row.Item("IdCFDFacturas"), conexion)
-                    Throw New Exception("")
+                    Continue For
                 End If
 
                 ' Buzon is the field, passed ByRef. GeneraBuzon overwrites it per row before
@@ -152,22 +151,20 @@ Public Class Envio
                     Else
                         versionCFD = Nothing
                     End If
-                    enviaCorreo(row.Item("Mail").ToString, objRfc, file, versionCFD, row.Item("Serie"), row.Item("Folio"), row.Item("IdCFDFacturas"), strBzErroneos, file2, row.Item("Version").ToString, False)
+                    enviaCorreo(row.Item("Mail").ToString, objRfc, file, versionCFD, row.Item("Serie").ToString, row.Item("Folio"), row.Item("IdCFDFacturas"), strBzErroneos, file2, row.Item("Version").ToString, False)
                 Else
                     ' When the PDF is missing and the time limit is not reached, the row is not
                     ' marked, so a later pass can still send it.
                     Dim dif As New TimeSpan
                     Dim diferencia As Integer
-                    ' Minutes is only the minutes part of the TimeSpan, not TotalMinutes. A gap of
-                    ' 1 h 1 min gives 1, not 61, and it is negative while Fecha is under 5 minutes
-                    ' old. Under an hour, a row is marked failed only once at least 8 minutes have
-                    ' passed since Fecha.
+                    ' TotalMinutes is negative while Fecha is under 5 minutes old, so a row is
+                    ' marked failed once more than 7 minutes have passed since Fecha.
                     dif = DateTime.Now.AddMinutes(-5) - Convert.ToDateTime(row.Item("Fecha").ToString)
-                    diferencia = dif.Minutes
+                    diferencia = dif.TotalMinutes
                     writeLog(String.Format("Diferencia de minutos comparado con la fecha de generación para la serie '{0}' y Folio '{1}': {2}", row.Item("Serie"), row.Item("Folio"), diferencia.ToString))
                     If diferencia > 2 Then
                         writeLog("PDF no encontrado el cual ha superado un límite de 2 minutos")
-                        EscribeErroneos(row.Item("Serie"), row.Item("Folio"), "PDF no encontrado el cual ha superado un límite de 2 minutos")
+                        EscribeErroneos(row.Item("Serie").ToString, row.Item("Folio"), "PDF no encontrado el cual ha superado un límite de 2 minutos")
                         mCfdi.actualizaMailEnviado("E", row.Item("IdCFDFacturas"), conexion)
                     End If
 
@@ -435,10 +432,9 @@ Public Class Envio
 
         Try
 
-            ' nombreArchivoErr already ends in ".txt", so the file is named like
-            ' Error_de_Envio_A_1.txt.txt. It is opened without append, so a later error for the
-            ' same serie and folio replaces the earlier text.
-            outfile = New StreamWriter(String.Format("{0}/{1}.txt", strBzErroneos, nombreArchivoErr))
+            ' The file is opened without append, so a later error for the same serie and folio
+            ' replaces the earlier text.
+            outfile = New StreamWriter(String.Format("{0}/{1}", strBzErroneos, nombreArchivoErr))
             outfile.WriteLine(String.Format("Hubo un error al enviar el mail para la serie '{0}' con Folio '{1}' : {2}", serie, folio, mensaje))
 
         Catch exw As Exception
@@ -516,18 +512,16 @@ Public Class Envio
                         RfcCont = objRfc.Rfc
                     Else
                         writeLog(String.Format("RFC '{0}', no cuenta con configuración de correo", row.Item("RFCEmisor")))
-                        EscribeErroneos(row.Item("Serie"), row.Item("Folio"), String.Format("RFC '{0}', no cuenta con configuración de correo", row.Item("RFCEmisor")))
+                        EscribeErroneos(row.Item("Serie").ToString, row.Item("Folio"), String.Format("RFC '{0}', no cuenta con configuración de correo", row.Item("RFCEmisor")))
                         mCfdi.actualizaMailEnviadoRet("E", row.Item("IdRetenciones"), conexion)
-                        ' This throw is caught inside EnviaRetenciones, so it stops only the
-                        ' remaining retention rows. EnviaNotificacionesCancelacion2018 still runs
-                        ' afterwards.
-                        Throw New Exception("")
+                        ' Only this retention is skipped; the remaining rows still go out.
+                        Continue For
                     End If
                 Else
                     writeLog(String.Format("RFC '{0}' no encontrado en la Base de datos", row.Item("RFCEmisor").ToString))
-                    EscribeErroneos(row.Item("Serie"), row.Item("Folio"), String.Format("RFC '{0}' no encontrado en la Base de datos", row.Item("RFCEmisor").ToString))
+                    EscribeErroneos(row.Item("Serie").ToString, row.Item("Folio"), String.Format("RFC '{0}' no encontrado en la Base de datos", row.Item("RFCEmisor").ToString))
                     mCfdi.actualizaMailEnviadoRet("E", row.Item("IdRetenciones"), conexion)
-                    Throw New Exception("")
+                    Continue For
                 End If
 
                 GeneraBuzon(Buzon, row.Item("RFCEmisor").ToString, row.Item("Serie").ToString, row.Item("Fecha"))
@@ -544,16 +538,16 @@ Public Class Envio
                     Else
                         versionCFD = Nothing
                     End If
-                    enviaCorreo(row.Item("Mail").ToString, objRfc, file, versionCFD, row.Item("Serie"), row.Item("Folio"), row.Item("IdRetenciones"), strBzErroneos, file2, row.Item("Version").ToString, True)
+                    enviaCorreo(row.Item("Mail").ToString, objRfc, file, versionCFD, row.Item("Serie").ToString, row.Item("Folio"), row.Item("IdRetenciones"), strBzErroneos, file2, row.Item("Version").ToString, True)
                 Else
                     Dim dif As New TimeSpan
                     Dim diferencia As Integer
                     dif = DateTime.Now.AddMinutes(-5) - Convert.ToDateTime(row.Item("Fecha").ToString)
-                    diferencia = dif.Minutes
+                    diferencia = dif.TotalMinutes
                     writeLog(String.Format("Diferencia de minutos comparado con la fecha de generación para la serie '{0}' y Folio '{1}': {2}", row.Item("Serie"), row.Item("Folio"), diferencia.ToString))
                     If diferencia > 2 Then
                         writeLog("PDF no encontrado el cual ha superado un límite de 2 minutos")
-                        EscribeErroneos(row.Item("Serie"), row.Item("Folio"), "PDF no encontrado el cual ha superado un límite de 2 minutos")
+                        EscribeErroneos(row.Item("Serie").ToString, row.Item("Folio"), "PDF no encontrado el cual ha superado un límite de 2 minutos")
                         mCfdi.actualizaMailEnviadoRet("E", row.Item("IdRetenciones"), conexion)
                     End If
 
@@ -692,18 +686,19 @@ Public Class Envio
     ''' <summary>
     ''' CrearCarpetaRFC wins over CrearCarpetaSeries. If monthly folders are off and neither flag is
     ''' set, Buzon is left untouched and keeps the base strBzEntrada &amp; "\" set at startup. With
-    ''' monthly folders on and no flags, the result is strBzEntrada\MMyyyy.
+    ''' monthly folders on, the search starts above the month folders: the service files a CFDI under
+    ''' the month it was processed, which may follow the month of its Fecha, and the search recurses.
     ''' </summary>
     Private Sub GeneraBuzon(ByRef Buzon As String, ByVal Rfc As String, ByVal Serie As String, ByVal Fecha As Date)
         Try
             If MuestraPorMes = "S" Then
                 If CrearCarpetaRFC Then
-                    Buzon = strBzEntrada & "\" & Rfc & "\" & Fecha.ToString("MMyyyy")
+                    Buzon = strBzEntrada & "\" & Rfc
                 Else
                     If CrearCarpetaSeries Then
-                        Buzon = strBzEntrada & "\" & Rfc & "\" & Serie & "\" & Fecha.ToString("MMyyyy")
+                        Buzon = strBzEntrada & "\" & Rfc & "\" & Serie
                     Else
-                        Buzon = strBzEntrada & "\" & Fecha.ToString("MMyyyy")
+                        Buzon = strBzEntrada
                     End If
                 End If
             Else
