@@ -1,3 +1,5 @@
+Imports UtileriasBuzon
+
 Partial Class frmVisor
     ''' <summary>
     ''' Pending 2018 cancellations of the selected row's RFC. frmCancEnProceso's constructor throws
