@@ -35,12 +35,12 @@ Public Class frmConfigBralador
         Controls.Add(lblCuenta)
         y += 28
         txtCer = campo("txtCer", "Certificado (.cer)", y, False)
-        btnCer = boton("btnCer", "...", 470, txtCer.Top)
+        btnCer = boton("btnCer", "...", 372, txtCer.Top)
         txtKey = campo("txtKey", "Llave (.key)", y, False)
-        btnKey = boton("btnKey", "...", 470, txtKey.Top)
+        btnKey = boton("btnKey", "...", 372, txtKey.Top)
         txtPwdCSD = campo("txtPwdCSD", "Contraseña del CSD", y, True)
         txtLogo = campo("txtLogo", "Logo (opcional)", y, False)
-        btnLogo = boton("btnLogo", "...", 470, txtLogo.Top)
+        btnLogo = boton("btnLogo", "...", 372, txtLogo.Top)
         btnAceptar = boton("btnAceptar", "Registrar", 300, 260)
         btnCancelar = boton("btnCancelar", "Cancelar", 410, 260)
         btnCer.Width = 38 : btnKey.Width = 38 : btnLogo.Width = 38

@@ -11,21 +11,11 @@ Public Class frmPedirSeries
     Private conexion As String = ConnString.getConnString()
     Private ruta As String = My.Settings.ruta
     Private _equipo As equipoBE
-    Private _activado As Boolean = False
 
     Friend WithEvents cmbRfc As ComboBox
-    Friend WithEvents dgvSeries As DataGridView
-    Friend WithEvents btnNuevaSerie, btnCertificado, btnAgregaFolios, btnLiberaFolios, btnEsquema, btnConsumo,
-        btnImporta, btnSeries, btnEnLinea, btnPeticion, btnActivacion, btnCerrar As Button
+    Friend dgvSeries As DataGridView
 
-    Public Property Activado() As Boolean
-        Get
-            Return _activado
-        End Get
-        Set(ByVal value As Boolean)
-            _activado = value
-        End Set
-    End Property
+    Public Property Activado As Boolean = False
 
     Public Sub New()
         Text = "Bralador :: Configuración de Series y Administración de Certificados"
@@ -40,26 +30,26 @@ Public Class frmPedirSeries
         Controls.Add(cmbRfc)
         Controls.Add(dgvSeries)
         Dim y As Integer = 12
-        btnNuevaSerie = boton("Nueva serie", y)
-        btnCertificado = boton("Nuevo certificado", y)
-        btnAgregaFolios = boton("Agregar folios", y)
-        btnLiberaFolios = boton("Liberar folios", y)
-        btnEsquema = boton("Actualizar esquema", y)
-        btnConsumo = boton("Consumo factura global", y)
-        btnImporta = boton("Importar series", y)
-        btnSeries = boton("Editor de series", y)
-        btnEnLinea = boton("Solicitar series en línea", y)
-        btnPeticion = boton("Petición fuera de línea", y)
-        btnActivacion = boton("Activar con archivo", y)
-        btnCerrar = boton("Cerrar", y)
+        boton("Nueva serie", y, Sub() abre(New eligeSerie With {.Serie = Nothing, .Equipo = _equipo, .esDemo = esDemo()}))
+        boton("Nuevo certificado", y, AddressOf nuevoCertificado)
+        boton("Agregar folios", y, Sub() folios(True))
+        boton("Liberar folios", y, Sub() folios(False))
+        boton("Actualizar esquema", y, AddressOf actualizaEsquema)
+        boton("Consumo factura global", y, AddressOf consumo)
+        boton("Importar series", y, Sub() abre(New frmImportaSeries))
+        boton("Editor de series", y, Sub() abre(New frmSeries))
+        boton("Solicitar series en línea", y, Sub() abre(New frmRegistroRFC2))
+        boton("Petición fuera de línea", y, Sub() abre(New frmGeneraPeticionSeries))
+        boton("Activar con archivo", y, Sub() abre(New frmActivacion))
+        boton("Cerrar", y, AddressOf Close)
     End Sub
 
-    Private Function boton(ByVal texto As String, ByRef y As Integer) As Button
+    Private Sub boton(ByVal texto As String, ByRef y As Integer, ByVal accion As Action)
         Dim btn As New Button With {.Text = texto, .Location = New Point(545, y), .Size = New Size(165, 26)}
+        AddHandler btn.Click, Sub() accion()
         Controls.Add(btn)
         y += 31
-        Return btn
-    End Function
+    End Sub
 
     Private Sub frmPedirSeries_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
         Try
@@ -103,16 +93,9 @@ Public Class frmPedirSeries
     ''' <summary>Shows a window modally, takes its Activado if it has one, and reloads the series.</summary>
     Private Sub abre(ByVal frm As Form)
         frm.ShowDialog()
-        If TypeOf frm Is eligeSerie Then _activado = _activado Or CType(frm, eligeSerie).Activado
-        If TypeOf frm Is frmAgregaFolios Then _activado = _activado Or CType(frm, frmAgregaFolios).Activado
-        If TypeOf frm Is frmGeneraPeticionSeries Then _activado = _activado Or CType(frm, frmGeneraPeticionSeries).Activado
-        If TypeOf frm Is frmActivacion Then _activado = _activado Or CType(frm, frmActivacion).Activado
+        If frm.GetType().GetProperty("Activado") IsNot Nothing Then Activado = Activado Or CBool(CObj(frm).Activado)
         frm.Dispose()
         cargaSeries()
-    End Sub
-
-    Private Sub btnNuevaSerie_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnNuevaSerie.Click
-        abre(New eligeSerie With {.Serie = Nothing, .Equipo = _equipo, .esDemo = esDemo()})
     End Sub
 
     Private Function esDemo() As Boolean
@@ -120,7 +103,7 @@ Public Class frmPedirSeries
         Return rfcElegido() <> "" AndAlso (rfcElegido() = demos.CfdDemo Or rfcElegido() = demos.CfdiDemo)
     End Function
 
-    Private Sub btnCertificado_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnCertificado.Click
+    Private Sub nuevoCertificado()
         Dim serie As serieBE = serieElegida()
         If serie IsNot Nothing Then abre(New eligeSerie With {.Serie = serie, .Equipo = _equipo, .esDemo = esDemo()})
     End Sub
@@ -132,47 +115,15 @@ Public Class frmPedirSeries
         End If
     End Sub
 
-    Private Sub btnAgregaFolios_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnAgregaFolios.Click
-        folios(True)
-    End Sub
-
-    Private Sub btnLiberaFolios_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnLiberaFolios.Click
-        folios(False)
-    End Sub
-
-    Private Sub btnEsquema_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnEsquema.Click
+    Private Sub actualizaEsquema()
         If serieElegida() IsNot Nothing Then
             Dim series As List(Of serieBE) = seriesDelRfc()
             abre(New frmActualizaEsquema(rfcElegido(), series(0).Esquema, If(_equipo Is Nothing, "", _equipo.Clave), series))
         End If
     End Sub
 
-    Private Sub btnConsumo_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnConsumo.Click
+    Private Sub consumo()
         Dim serie As serieBE = serieElegida()
         If serie IsNot Nothing Then abre(New frmConsumoFacturaGlobal(serie.rfcCont, serie.Serie))
-    End Sub
-
-    Private Sub btnImporta_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnImporta.Click
-        abre(New frmImportaSeries)
-    End Sub
-
-    Private Sub btnSeries_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnSeries.Click
-        abre(New frmSeries)
-    End Sub
-
-    Private Sub btnEnLinea_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnEnLinea.Click
-        abre(New frmRegistroRFC2)
-    End Sub
-
-    Private Sub btnPeticion_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnPeticion.Click
-        abre(New frmGeneraPeticionSeries)
-    End Sub
-
-    Private Sub btnActivacion_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnActivacion.Click
-        abre(New frmActivacion)
-    End Sub
-
-    Private Sub btnCerrar_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnCerrar.Click
-        Close()
     End Sub
 End Class

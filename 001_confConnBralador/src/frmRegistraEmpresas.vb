@@ -176,8 +176,9 @@ Public Class frmRegistraEmpresas
                 Dim selectorSeries = New cuentaBralador.frmConfigBralador(equiposBE.Clave, equiposBE.Descripcion, Application.StartupPath, urlSeries)
                 selectorSeries.ShowDialog()
 
-                ' If the selector did not finish, nothing is registered and the form closes.
-                If selectorSeries.statusProcesoFinalizado() Then
+                ' If the selector did not finish, or finished for another RFC than the one checked
+                ' above, nothing is registered and the form closes.
+                If selectorSeries.statusProcesoFinalizado() AndAlso selectorSeries.getCuenta.Rfc = txtRfc.Text Then
                     'SE REGISTRAN LAS SERIES
                     For j As Integer = 0 To selectorSeries.getSeries().Length - 1
                         ' A fresh object per series so no field carries over from the previous
