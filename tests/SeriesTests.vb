@@ -12,10 +12,6 @@ Public Class SeriesTests
 
     Private Shared ReadOnly Equipo As New equipoBE With {.Clave = "EQUIPO-PRUEBA", .Descripcion = "Equipo de prueba"}
 
-    Public Sub New()
-        ArrancaServidor()
-    End Sub
-
     ''' <summary>Closes the forms the test left open.</summary>
     Public Sub Dispose() Implements IDisposable.Dispose
         For Each f In Application.OpenForms.Cast(Of Form)().ToList()
@@ -180,7 +176,8 @@ Public Class SeriesTests
         End Try
     End Sub
 
-    ' CFD22 to CFDI32 with a new CSD: refused unpaid; paid, the RFC's series become CFDI32 and status R.
+    ' CFD22 to CFDI32 with a new CSD: refused unpaid; paid, the RFC's series become CFDI32 and status R
+    ' (another scheme is refused plainly).
     <Fact>
     Public Sub EsquemaCfd22ACfdi32ConPago()
         Dim rfc = RfcPrueba(), ruta = CarpetaRuta()
@@ -188,16 +185,17 @@ Public Class SeriesTests
         Try
             Contribuyente(rfc, "A")
             Call New serieDAL().actualizaVersion("CFD22", rfc, Conexion)
-            Dim cambia = Function() As String
-                             Dim f As New frmActualizaEsquema(rfc, "CFD22", Equipo.Clave, New serieDAL().getSeriesByRfc(rfc, Conexion, ""))
+            Dim cambia = Function(esquema As String) As String
+                             Dim f As New frmActualizaEsquema(rfc, esquema, Equipo.Clave, New serieDAL().getSeriesByRfc(rfc, Conexion, ""))
                              f.Show()
                              Escribe(f, "txtCert", csd(0), "txtKey", csd(1), "txtPwd", "12345678a")
                              Return String.Join("|", Mensajes(AddressOf Campo(Of Button)(f, "btnGuardar").PerformClick))
                          End Function
-            Assert.Contains("no tiene un pago registrado", cambia())
+            Assert.Contains("no tiene un pago registrado", cambia("CFD22"))
             Assert.Equal("CFD22", SerieDe(rfc, "A").Esquema)
             Pagada(rfc)
-            Assert.Contains("Versión Actualizada de Forma Exitosa", cambia())
+            Assert.Contains("Solo el esquema CFD22 se actualiza a CFDI32; el RFC tiene CFD", cambia("CFD"))
+            Assert.Contains("Versión Actualizada de Forma Exitosa", cambia("CFD22"))
             Assert.Equal({"CFDI32", "R"}, {SerieDe(rfc, "A").Esquema, SerieDe(rfc, "A").StatusAutoriza})
         Finally
             BorraContribuyente(rfc, ruta)
