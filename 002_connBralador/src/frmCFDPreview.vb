@@ -69,15 +69,13 @@ Public Class frmCFDPreview
             Else
                 cfddal = Nothing
                 MessageBox.Show("Ocurrió un error al consultar los datos del CFD seleccionado.", "Atención", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                ' If the receipt cannot be read, the form is closed and disposed, and nothing else
-                ' runs.
+                ' If the receipt cannot be read, the form is closed, and nothing else runs (disposing
+                ' it here, inside the caller's ShowDialog, ends the whole program under Mono).
                 Me.Close()
-                Me.Dispose()
             End If
         Catch exc As Exception
             MessageBox.Show("Error al mostrar CFD por cancelar: " & vbCrLf & exc.Message, "Atención", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Me.Close()
-            Me.Dispose()
         End Try
     End Sub
 
@@ -96,9 +94,9 @@ Public Class frmCFDPreview
             Case "C"
                 txtStatus.Text = "CANCELADO"
         End Select
-        ' Only versions "3.0" and 3.2 carry a UUID stamp. For other versions the UUID fields are
-        ' hidden.
-        If cfd.Version = "3.0" Or cfd.Version = cfdi32 Then
+        ' Only versions "3.0", 3.2 and "3.3" carry a UUID stamp. For other versions the UUID fields
+        ' are hidden.
+        If cfd.Version = "3.0" Or cfd.Version = cfdi32 Or cfd.Version = "3.3" Then
             Dim timbreDAL As New timbreDAL
             lblUUID.Visible = True
             txtUUID.Visible = True
@@ -151,7 +149,9 @@ Public Class frmCFDPreview
                     Else
                         MessageBox.Show("El CFDI fue cancelado correctamente de forma local." & vbCrLf & _
                                         "Para cancelarlo correctamente debe ingresar a la pagina del SAT ", "Atención", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                        System.Diagnostics.Process.Start("https://portalcfdi.facturaelectronica.sat.gob.mx/")
+                        ' Where no browser can be started the portal is not opened, and the local cancellation
+                        ' goes on to its PDF.
+                        Try : System.Diagnostics.Process.Start("https://portalcfdi.facturaelectronica.sat.gob.mx/") : Catch exNav As Exception : End Try
                     End If
                     Dim ImprimeReporte As Boolean
                     Dim nombreArchivo As String = ""
@@ -444,11 +444,8 @@ Public Class frmCFDPreview
                 Catch excImp As Exception
                     Throw New Exception("Ocurrio el siguiente error al imprimir comprobante: " & ruta & " " & excImp.Message)
                 End Try
-
+                IO.Directory.CreateDirectory(rutaBuzonEntrada & "\CANCELADO\")
                 reporte.ExportToDisk(ExportFormatType.PortableDocFormat, rutaBuzonEntrada & "\\CANCELADO\\" & IO.Path.GetFileName(ruta) & "_CA.pdf")
-                Dim pdfReader As Process = System.Diagnostics.Process.Start(rutaBuzonEntrada & "\\CANCELADO\\" & IO.Path.GetFileName(ruta) & "_CA.pdf")
-                ' Close only releases this Process object; the PDF viewer keeps running.
-                pdfReader.Close()
                 reporte = Nothing
                 path = Nothing
             End If
