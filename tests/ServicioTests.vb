@@ -85,6 +85,7 @@ Friend Class CasoServicio
     Public Sub Dispose() Implements IDisposable.Dispose
         Dim timer = CType(GetType(clsConnBralador).GetField("DBTimer", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(servicio), Timers.Timer)
         If timer IsNot Nothing Then timer.Dispose()
+        If Directory.Exists(raiz) Then Directory.Delete(raiz, True)
     End Sub
 
     Private Function buzon(ByVal nombre As String) As String
