@@ -104,7 +104,7 @@ Namespace UtileriasBuzon
         Public Shared Function generaCfdi3_3(ByVal ruta As String, ByRef doc As XmlDocument, ByRef comp As Comprobante, ByRef msg As String,
                                              ByVal info As csComprobanteInformacionAdicional, ByVal rfc As rfcBE,
                                              ByVal infoServ As csInformacionServicio, ByRef addenda As XmlNode, ByVal regimen As regimenBE,
-                                             ByRef facturador As Object, ByVal serie As serieBE, ByVal redondeo As MidpointRounding) As Boolean
+                                             ByRef facturador As WSFacturadorService.FacturadorBE, ByVal serie As serieBE, ByVal redondeo As MidpointRounding) As Boolean
             Try
                 Dim registros As List(Of String()) = leeLayout(ruta)
                 Dim enc As String() = registro(registros, "01")

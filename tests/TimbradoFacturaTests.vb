@@ -4,42 +4,36 @@ Imports UtileriasBuzon
 
 Public Class TimbradoFacturaTests
 
-    ' A 3.3 layout of two concepts: built, folio assigned, sealed (valid against cfdv33.xsd), stored
-    ' (status P), stamped by the stamping service and its TFD 1.1 stored.
+    ' Two concepts and an addenda that names where to copy the response: sealed, stored, stamped and
+    ' filed under Entrada\RFC\serie\MMyyyy (XML with the TFD, PDF, the layout), the response TXT
+    ' written; status A and the UUID in the database.
     <Fact>
-    Public Sub FacturaDeDosConceptosSeSellaGuardaYTimbra()
+    Public Sub FacturaDeDosConceptosSeTimbraYArchiva()
+        EnServicio(AddressOf Caso)
+    End Sub
+
+    Private Shared Sub Caso()
         ArrancaServidor()
-        Dim e = RegistraEmisor()
+        Dim e = RegistraEmisor(), b = AbreBuzon()
         Try
-        Dim app = AppDomain.CurrentDomain.BaseDirectory
-        Dim infoServ As New csInformacionServicio("", Conexion, app, ConexionSAT, Path.Combine(app, "CFDI", "Xsd", "cfdv33.xsd"),
-                                                  Path.Combine(app, "CFDI", "XsltSat", "3_3", "cadenaoriginal_3_3.xslt"), "", "1.0")
-        Dim layout = EscribeLayout(e.Carpeta, e, 2)
-        Dim serie = "", fecha = "", tipo = "", folio As Long = 0, msg = "", esGlobal As Boolean = True
-        Dim rfc As rfcBE = Nothing, regimen As regimenBE = Nothing, serieBE As serieBE = Nothing
-        Assert.True(csUtilsLayout.obtenInformacionDeLayout3_3(layout, serie, fecha, tipo, folio, rfc, regimen, serieBE, msg, infoServ, esGlobal, 10), msg)
-        Assert.False(esGlobal)
+            Dim copias = b.Ruta("Copias")
+            Dim layout = EscribeLayout(b.Ruta("Pendientes"), e, 2, addenda:="<Entrega RutaTxt=""" & copias & """/>")
+            Dim args = PreparaCfdi(b, layout)
+            Timbra(b, args)
 
-        Dim doc As XmlDocument = Nothing, comp As SAT2017.Version3_3.Comprobante = Nothing, addenda As XmlNode = Nothing
-        Dim info As New csComprobanteInformacionAdicional
-        Assert.True(csUtilsLayout.generaCfdi3_3(layout, doc, comp, msg, info, rfc, infoServ, addenda, regimen, Nothing, serieBE, MidpointRounding.AwayFromZero), msg)
-        Assert.Equal(349.74D, comp.Total)
-        folio = serieBE.obtenFolioLocal(Conexion, "", msg)
-        Assert.True(SAT2017.UtilsXml.actualizaAtributoEnCFDI(doc, "cfdi", "Comprobante", "Folio", folio.ToString()))
-        Dim ret = SAT2017.UtilsXml.sellaComprobante33(doc, serieBE.rutaCert, serieBE.rutaKey, serieBE.pwd, False, infoServ.RutaXsdCfdi3_3, infoServ.RutaXsltCfdi3_3, "", comp)
-        Assert.True(ret.EstaSellado, ret.ErrorDetalle)
-        comp.Folio = folio.ToString()
-        info.CadenaOriginal = ret.CadenaOriginal
-        Dim id = New csUtilsCFDxml().almacenaCFDI33enBD(msg, Conexion, comp, info)
-        Assert.True(id > 0, msg)
-
-        Dim r = New WSBralador.conectaWS(Servidor & "SIFEISERVICE").GetTimbre(e.Rfc, "contrasena", msg, New MemoryStream(Text.Encoding.UTF8.GetBytes(ret.XML.OuterXml)),
-                                                                           id & ".xml", serie, "", "")
-        Assert.True(r.IsTimbrado, r.CodigoError & " " & r.ErrorDetalle)
-        Assert.True(New csUtilsCFDI2().IsTimbreValido_11(r.Timbre, infoServ.RutaXsdTimbre))
-        Assert.True(New csUtilsCFDI2().insertaTimbre11EnBD(r.Timbre, msg, id, r.Xml, Conexion), msg)
+            Dim id = CInt(args(3)), nombre = CStr(args(7))
+            Assert.Equal("A", Columna(id, "Status"))
+            Dim uuid = Convert.ToString(csConexionBD.escalar(Conexion, "SELECT UUID FROM timbre WHERE IdCFDFacturas = @id", "@id", id))
+            Dim carpeta = b.Ruta("Entrada", e.Rfc, e.Serie, Date.Now.ToString("MMyyyy"))
+            Dim xml As New XmlDocument
+            xml.Load(Path.Combine(carpeta, "XML", nombre & ".xml"))
+            Assert.Equal(uuid, CType(xml.GetElementsByTagName("tfd:TimbreFiscalDigital")(0), XmlElement).GetAttribute("UUID"))
+            Assert.True(File.Exists(Path.Combine(carpeta, "PDF", nombre & ".pdf")))
+            Assert.True(File.Exists(Path.Combine(carpeta, "TXT", Path.GetFileName(layout))))
+            Assert.Equal(uuid, File.ReadAllLines(Path.Combine(b.Ruta("Entrada", "TXTRESPUESTA"), e.Serie & "_" & args(4).ToString() & "_R.txt"))(0))
+            Assert.True(File.Exists(Path.Combine(copias, e.Serie & "_" & args(4).ToString() & "_R.txt")))
         Finally
-            BorraEmisor(e)
+            Limpia(e, b)
         End Try
     End Sub
 

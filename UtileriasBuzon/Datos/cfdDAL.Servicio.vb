@@ -32,14 +32,6 @@ Namespace UtileriasBuzon
             Throw New NotImplementedException("issue 8")
         End Function
 
-        Public Function getFolioByIdCFDFacturas(ByVal id As Integer, ByVal conexion As String) As resultadoBE
-            Throw New NotImplementedException("issue 7")
-        End Function
-
-        Public Function getResultadoByIdCFDFacturas(ByVal id As Integer, ByVal conexion As String) As resultadoBE
-            Throw New NotImplementedException("issue 7")
-        End Function
-
         Public Function ingresaGUID(ByVal id As Integer, ByVal conexion As String, ByVal guid As String) As Boolean
             Throw New NotImplementedException("issue 8")
         End Function
@@ -51,10 +43,6 @@ Namespace UtileriasBuzon
 
         Public Function verStatusFacturaCFDI(ByVal rfc As String, ByVal serie As String, ByVal fechaAprob As Date, ByVal noAprob As String, ByVal conexion As String) As String
             Throw New NotImplementedException("issue 8")
-        End Function
-
-        Public Function verStatusFacturaCFDI_33(ByVal id As Integer, ByVal conexion As String) As String
-            Throw New NotImplementedException("issue 7")
         End Function
 
         Public Function verStatusFacturaRet(ByVal rfc As String, ByVal fecha As Date, ByVal folio As String, ByVal conexion As String) As String

@@ -14,10 +14,6 @@ Namespace UtileriasBuzon
                 Throw New NotImplementedException("issue 8")
             End Sub
 
-            Public Shared Sub integraContrato(ByVal id As String, ByVal xml As XmlDocument, ByVal rutaContrato As String)
-                Throw New NotImplementedException("issue 7")
-            End Sub
-
             Public Shared Function sacaRFCEmi(ByVal xml As XmlDocument) As String
                 Throw New NotImplementedException("issue 8")
             End Function
