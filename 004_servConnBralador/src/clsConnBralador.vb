@@ -422,7 +422,7 @@ Partial Public Class clsConnBralador
                             writeLog("El archivo en la ruta " & pRutaArchivo & " es CFDI")
                             mueveLayoutABuzon(pRutaArchivo, strBzPendientes, "Pendientes", "", "", "", ControlaBralador, False, "El Layout es válido")
                         Case "3.3"
-                            If Now < constants.cfdi3_3VigenciaIni Or Now > constants.cfdi3_3VigenciaFin Then
+                            If Now < constants.cfdi3_3VigenciaIni Or Now.Date > constants.cfdi3_3VigenciaFin.Date Then
                                 mueveLayoutABuzon(pRutaArchivo, strBzErroneos, "Erroneos", "", "", "", ControlaBralador, False, _
                                                   String.Format("El layout no es correcto, la fecha para la versión 3.3 no es válida ({0:dd/MM/yyyy}-{1:dd/MM/yyyy})", constants.cfdi3_3VigenciaIni, constants.cfdi3_3VigenciaFin))
                                 Exit Select
@@ -546,11 +546,8 @@ Partial Public Class clsConnBralador
                                         writeLog("El archivo es Layout de CANCELACIÓN NUEVO ESQUEMA (Verificar Respuestas)")
                                         servicio.verificaRespuestaPeticionCancelacion(CancelaOtros, archivo)
                                     Case versionCFDI
-                                        ' The 3.2 check compares dates only, so the whole final
-                                        ' day is accepted. The 3.3 check compares full date and
-                                        ' time. With an end value at 00:00, a file handled at
-                                        ' 15:00 on that day passes under 3.2 but is rejected under
-                                        ' 3.3.
+                                        ' The check compares dates only, so the whole final day is
+                                        ' accepted.
                                         If Now < constants.cfdi3_2VigenciaIni Or Now.Date > constants.cfdi3_2VigenciaFin.Date Then
                                             mueveLayoutABuzon(archivo, strBzErroneos, "Erroneos", "", "", "", ControlaBralador, False, _
                                            "El layout no es correcto, la fecha para la versión 3.2 no es vigente")
@@ -560,9 +557,7 @@ Partial Public Class clsConnBralador
                                         procesaLayoutLocal_CFDI_3_2(archivo, versionDocumento)
 
                                     Case "3.3"
-                                        ' The end bound is compared to the minute, unlike the 3.2
-                                        ' check, which compares by day.
-                                        If Now < constants.cfdi3_3VigenciaIni Or Now > constants.cfdi3_3VigenciaFin Then
+                                        If Now < constants.cfdi3_3VigenciaIni Or Now.Date > constants.cfdi3_3VigenciaFin.Date Then
                                             mueveLayoutABuzon(archivo, strBzErroneos, "Erroneos", "", "", "", ControlaBralador, False, _
                                            String.Format("El layout no es correcto, la fecha para la versión 3.3 no es vigente ({0:dd/MM/yyyy}-{1:dd/MM/yyyy})", constants.cfdi3_3VigenciaIni, constants.cfdi3_3VigenciaFin))
                                             Exit Select
