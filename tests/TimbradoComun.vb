@@ -8,7 +8,6 @@ Imports UtileriasBuzon
 ''' </summary>
 Public Module TimbradoComun
 
-    Public ReadOnly ConexionSAT As String = connBralador.ConnString.getConnStringCatSAT()
     Private ReadOnly azar As New Random()
 
     Public Class Emisor
