@@ -20,10 +20,6 @@ Namespace UtileriasBuzon
             Throw New NotImplementedException("issue 8")
         End Function
 
-        Public Shared Function getInformacionEsttusCfdi(ByVal conexion As String, ByVal info As InfoVerificaTimbrado) As Boolean
-            Throw New NotImplementedException("issue 9")
-        End Function
-
         Public Function actualizaEnvioRet(ByVal envio As String, ByVal resguardo As String, ByVal id As Integer, ByVal conexion As String) As Boolean
             Throw New NotImplementedException("issue 8")
         End Function
