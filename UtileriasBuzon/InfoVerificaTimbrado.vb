@@ -1,7 +1,5 @@
 Namespace UtileriasBuzon
-    ''' <summary>
-    ''' One entry of a stamp-verification (VER_TIMB) layout and what the database says of it.
-    ''' </summary>
+    ''' <summary>Un comprobante del layout VER_TIMB y lo que la base dice de él.</summary>
     Public Class InfoVerificaTimbrado
         Public Enum tipoXml
             CFDI

@@ -28,9 +28,5 @@ Namespace UtileriasBuzon
                 Return ""
             End Try
         End Function
-
-        Public Shared Function obtenInformacionDeLayoutVerificatimbrado(ByVal ruta As String, ByVal info As csInformacionServicio) As List(Of InfoVerificaTimbrado)
-            Throw New NotImplementedException("issue 9")
-        End Function
     End Class
 End Namespace
