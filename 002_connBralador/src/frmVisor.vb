@@ -49,6 +49,7 @@ Public Class frmVisor
         Try
             Dim ds As New datasetCFD
             csUtilsPdf.cargaXmlEnDataSet(ds, cargaXml(ruta))
+            plantilla = plantillaDelEmisor(ds)
             Return ds
         Catch ex As Exception
             Return Nothing
@@ -64,6 +65,7 @@ Public Class frmVisor
             Dim xml As System.Xml.XmlDocument = cargaXml(ruta)
             Dim ds As New cfdiDataset
             csUtilsPdf.cargaXmlEnDataSet(ds, xml)
+            plantilla = plantillaDelEmisor(ds)
             Dim comp As DataRow = ds.Comprobante.Rows(0)
             Dim adic As DataTable = ds.Tables.Add("Adicional")
             adic.Columns.Add("ImporteConLetra")
@@ -84,6 +86,16 @@ Public Class frmVisor
         Catch ex As Exception
             Return Nothing
         End Try
+    End Function
+
+    ''' <summary>The emitter's own report (rfc.NombreReporte, under Reportes), or "" for the default one.</summary>
+    Private Shared Function plantillaDelEmisor(ByVal ds As DataSet) As String
+        Try
+            Dim emisor As rfcBE = New rfcDAL().getRFCByRFC(ds.Tables("Emisor").Rows(0)("rfc").ToString, ConnString.getConnString)
+            If emisor IsNot Nothing Then Return emisor.NombreReporte
+        Catch ex As Exception
+        End Try
+        Return ""
     End Function
 
     Private Shared Function cargaXml(ByVal ruta As String) As System.Xml.XmlDocument
