@@ -128,10 +128,10 @@ Public Class SeriesTests
         End Try
     End Sub
 
-    ' The older series editor: a series added with its certificate (files under ruta\Cert\<Id>); editing
-    ' a series of an RFC refuses a certificate of another RFC.
+    ' The older series editor: a series added with its certificate (files under ruta\Cert\<Id>);
+    ' editing a series of an RFC refuses a certificate of another RFC and keeps the series with its own.
     <Fact>
-    Public Sub EditorDeSeriesAltaYCertificadoAjenoRechazado()
+    Public Sub EditorDeSeriesAltaYCambioDeCertificado()
         Dim rfc = RfcPrueba(), ruta = CarpetaRuta()
         Dim propio = SeriesAyudas.Csd(rfc, "12345678a", ruta, "30001000000300023712")
         Dim ajeno = SeriesAyudas.Csd(RfcPrueba(), "12345678a", ruta, "30001000000300023713")
@@ -139,20 +139,30 @@ Public Class SeriesTests
         Dim id As Integer = 0
         Try
             Contribuyente(rfc, "A")
+            Dim a = SerieDe(rfc, "A")
+            a.rutaCert = ruta & "\Cert\" & a.Id & ".cer"
+            a.rutaKey = ruta & "\Cert\" & a.Id & ".key"
+            Call New serieDAL().actualizaSerie(a, Conexion)
             Dim f As New frmSeries
             f.Show()
             Escribe(f, "txtSerie", nueva, "txtNoAprob", "1", "txtCert", propio(0), "txtKey", propio(1), "txtPwd", "12345678a")
-            Assert.Empty(Mensajes(AddressOf Campo(Of Button)(f, "btnGuardar").PerformClick))
+            Dim guardar = Campo(Of Button)(f, "btnGuardar")
+            Assert.Empty(Mensajes(AddressOf guardar.PerformClick))
             Dim alta = New serieDAL().getSeries(Conexion, "").Last(Function(x) x.Serie = nueva)
             id = alta.Id
             Assert.Equal(ruta & "\Cert\" & id & ".cer", alta.rutaCert)
             Assert.Equal(File.ReadAllBytes(propio(1)), File.ReadAllBytes(alta.rutaKey))
 
             Dim grid = Campo(Of DataGridView)(f, "DataGridView1")
-            Dim fila = grid.Rows.Cast(Of DataGridViewRow).First(Function(r) CInt(r.Cells("colId").Value) = SerieDe(rfc, "A").Id)
+            Dim fila = grid.Rows.Cast(Of DataGridViewRow).First(Function(r) CInt(r.Cells("colId").Value) = a.Id)
             f.GetType().GetMethod("DataGridView1_CellClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {grid, New DataGridViewCellEventArgs(grid.Columns("Editar").Index, fila.Index)})
             Escribe(f, "txtCert", ajeno(0), "txtKey", ajeno(1), "txtPwd", "12345678a")
-            Assert.Contains("no pertenece al Contribuyente " & rfc, String.Join("|", Mensajes(AddressOf Campo(Of Button)(f, "btnGuardar").PerformClick)))
+            Assert.Contains("no pertenece al Contribuyente " & rfc, String.Join("|", Mensajes(AddressOf guardar.PerformClick)))
+            Escribe(f, "txtCert", propio(0), "txtKey", propio(1))
+            Assert.Empty(Mensajes(AddressOf guardar.PerformClick))
+            a = SerieDe(rfc, "A")
+            Assert.Equal({100, 100}, {a.FolioFinal, a.Cantidad})
+            Assert.Equal(File.ReadAllBytes(propio(0)), File.ReadAllBytes(a.rutaCert))
         Finally
             If id > 0 Then Call New serieDAL().EliminaSerieLib(id, "", Conexion)
             BorraContribuyente(rfc, ruta)

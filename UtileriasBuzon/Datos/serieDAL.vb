@@ -99,7 +99,7 @@ Namespace UtileriasBuzon
 
         ''' <summary>Cambio de la serie, su certificado y contraseña.</summary>
         Public Function actualizaSerie(ByVal serie As serieBE, ByVal conexion As String) As Boolean
-            Return csConexionBD.ejecuta(conexion, "UPDATE serie SET " & campos & " WHERE Id=@Id", parametrosSerie(serie)) > 0
+            Return csConexionBD.ejecuta(conexion, "UPDATE serie SET Serie=@Serie, noAprobacion=@noAprobacion, rutaCert=@rutaCert, rutaKey=@rutaKey, pwd=@pwdCifrado WHERE Id=@Id", parametrosSerie(serie)) > 0
         End Function
 
         ''' <summary>Nuevo certificado de la serie: rutas, contraseña, número de certificado y sucursal.</summary>
