@@ -40,7 +40,7 @@ Public Module TimbradoServicio
         Dim b As New Buzon With {.Raiz = If(raiz, Path.Combine(Path.GetTempPath(), "buzon33_" & Guid.NewGuid().ToString("N").Substring(0, 8)))}
         Dim dal As New configDAL
         Dim config As configBE = dal.getConfiguracion(Conexion)
-        If config Is Nothing Then config = New configBE
+        If config Is Nothing Then config = New configBE With {.tiempo = 5000}
         config.bznEntrada = b.Ruta("Entrada") : config.bznSalida = b.Ruta("Salida") : config.bznErroneos = b.Ruta("Erroneos")
         config.bznPendientes = b.Ruta("Pendientes") : config.bznProcesados = b.Ruta("Procesados")
         config.CrearCarpetaRfc = False : config.CrearCarpetaSerie = True : config.subFacturas = ""
