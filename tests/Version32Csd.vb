@@ -51,6 +51,34 @@ Public Module Version32Csd
         Return String.Join("|", h) & vbLf & "02|2|pieza|A-1|Tornillo|10.50" & vbLf & "02|1|servicio||Instalación|100" & vbLf & "03|IVA|16.00|19.36" & vbLf
     End Function
 
+    ''' <summary>A retention layout (format in the README): header, issuer, receiver, totals, one withholding.</summary>
+    Public Function LayoutRetencion(ByVal rfc As String, ByVal s As serieBE, Optional ByVal folio As String = "") As String
+        Return $"01|RE|R||{s.Serie}|{folio}|{s.noCertificado}|14|Dividendos|1|12|2026" & vbLf & $"02|EMISOR|{rfc}|Emisor de prueba|" & vbLf &
+               "03|RECEPTOR|Nacional|XAXX010101000|Socio|" & vbLf & "04|1000|1000|0" & vbLf & "05|1000|01|100|Pago definitivo" & vbLf
+    End Function
+
+    ''' <summary>
+    ''' URL of a stand-in service: the shared server (Sustitutos, port 8090), or, when SUSTITUTOS_PUERTO
+    ''' is set, this checkout's own server on that port (started here when it does not answer).
+    ''' </summary>
+    Public Function UrlSustituto(ByVal ruta As String) As String
+        Dim puerto As String = Environment.GetEnvironmentVariable("SUSTITUTOS_PUERTO")
+        If String.IsNullOrEmpty(puerto) Then
+            ArrancaServidor()
+            Return Servidor & ruta
+        End If
+        Dim url As String = "http://127.0.0.1:" & puerto & "/"
+        Try
+            Using c As New Net.Sockets.TcpClient("127.0.0.1", CInt(puerto))
+            End Using
+        Catch ex As Net.Sockets.SocketException
+            Dim exe = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "stubs", "Servidor", "bin", "Debug", "net48", "Servidor.exe"))
+            Process.Start(New ProcessStartInfo("mono", $"""{exe}"" {url} ""{Path.Combine(Path.GetTempPath, "sustitutos-" & puerto)}""") With {.UseShellExecute = False})
+            Threading.Thread.Sleep(3000)
+        End Try
+        Return url & ruta
+    End Function
+
     Public Sub BorraEmisor(ByVal rfc As String)
         Call New serieDAL().EliminaSerie(rfc, Conexion)
         Call New rfcDAL().eliminaRfc(rfc, Conexion)
