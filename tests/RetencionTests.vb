@@ -32,7 +32,7 @@ Public Class RetencionTests
             Assert.Equal("307", otra.CodigoError)
             Assert.Equal(tfd, ws.GetXML(rfc, "pass", msg, BitConverter.ToString(Security.Cryptography.SHA1.Create.ComputeHash(Encoding.UTF8.GetBytes(cadena))).Replace("-", "").ToLower).Timbre)
         Finally
-            BorraEmisor(rfc)
+            BorraContribuyente(rfc, dir)
         End Try
     End Sub
 End Class

@@ -2,11 +2,9 @@ Imports System.IO
 Imports UtileriasBuzon
 
 ''' <summary>
-''' For the CFDI 3.2 and retention tests: a test CSD made with openssl (RFC in the subject, SAT-style
-''' 20-digit certificate number), the issuer and serie rows that use it, and the layouts.
+''' For the CFDI 3.2 and retention tests: a test CSD (SeriesAyudas.Csd), the issuer and serie rows that use it, and the layouts.
 ''' </summary>
 Public Module Version32Csd
-    Public ReadOnly Conexion As String = connBralador.ConnString.getConnString()
     Public Const Pwd As String = "12345678a"
 
     ''' <summary>A valid random RFC (persona moral), unique to the test.</summary>
@@ -15,27 +13,16 @@ Public Module Version32Csd
         Return "T" & String.Concat(g.Where(AddressOf Char.IsLetter).Take(2)).PadRight(2, "X"c) & "800101" & g.Substring(0, 2) & "1"
     End Function
 
-    Private Sub Openssl(ByVal args As String)
-        Using p = Process.Start(New ProcessStartInfo("openssl", args) With {.UseShellExecute = False, .RedirectStandardError = True})
-            p.StandardError.ReadToEnd()
-            p.WaitForExit()
-            If p.ExitCode <> 0 Then Throw New Exception("openssl " & args)
-        End Using
-    End Sub
-
     ''' <summary>Writes carpeta/&lt;rfc&gt;.cer and .key (password Pwd) and registers rfc, régimen and a CFDI32 serie with 10 folios.</summary>
     Public Function RegistraEmisor(ByVal carpeta As String, ByVal rfc As String, ByVal serie As String, Optional ByVal series As Boolean = True) As serieBE
         Directory.CreateDirectory(carpeta)
         Dim noCert As String = "3000" & New Random().Next(10000000, 99999999).ToString & "00001234"
-        Dim hex As String = String.Concat(noCert.Select(Function(c) AscW(c).ToString("x2")))
-        Dim pem = Path.Combine(carpeta, rfc & ".pem"), cer = Path.Combine(carpeta, rfc & ".cer"), key = Path.Combine(carpeta, rfc & ".key")
-        Openssl($"req -x509 -newkey rsa:2048 -nodes -keyout ""{pem}"" -subj ""/CN=Emisor de prueba/x500UniqueIdentifier={rfc}"" -days 30 -set_serial 0x{hex} -outform DER -out ""{cer}""")
-        Openssl($"pkcs8 -topk8 -inform PEM -in ""{pem}"" -outform DER -v1 PBE-SHA1-3DES -passout pass:{Pwd} -out ""{key}""")
+        Dim csdSerie As String() = Csd(rfc, Pwd, carpeta, noCert)
         Call New regimenDAL().InsertaRegimen(Conexion, "Regimen General de Ley Personas Morales")
         Dim idRegimen As Integer = New regimenDAL().getRegimen(Conexion).Last.IdRegimen
         Call New rfcDAL().registraRfc(New rfcBE With {.Rfc = rfc, .Contrasena = RijndaelSimple.encriptaDefault("pass"), .Series = series, .Regimen = idRegimen, .ProcesaUTF8 = True}, Conexion)
         Dim s As New serieBE With {.rfcCont = rfc, .Serie = serie, .FolioInicial = 1, .FolioFinal = 10, .FolioSig = 1, .Cantidad = 10, .StatusAutoriza = "A",
-                                   .noCertificado = noCert, .rutaCert = cer, .rutaKey = key, .pwd = Pwd, .Esquema = "CFDI32"}
+                                   .noCertificado = noCert, .rutaCert = csdSerie(0), .rutaKey = csdSerie(1), .pwd = Pwd, .Esquema = "CFDI32"}
         Call New serieDAL().registraSerieCFDI(s, Conexion, "")
         Return New serieDAL().getSerieByName(Conexion, serie, rfc, "")
     End Function
@@ -79,8 +66,4 @@ Public Module Version32Csd
         Return url & ruta
     End Function
 
-    Public Sub BorraEmisor(ByVal rfc As String)
-        Call New serieDAL().EliminaSerie(rfc, Conexion)
-        Call New rfcDAL().eliminaRfc(rfc, Conexion)
-    End Sub
 End Module

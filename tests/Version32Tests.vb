@@ -26,7 +26,7 @@ Public Class Version32Tests
             Assert.True(id > 0, msg)
             Assert.Equal(rfc & "_A7_" & Date.Now.ToString("yyyyMMdd") & "_FA", csUtilsCFD.formaNombreCFDI(layout, xml))
         Finally
-            BorraEmisor(rfc)
+            BorraContribuyente(rfc, dir)
         End Try
     End Sub
 End Class
