@@ -113,7 +113,7 @@ Partial Public Class clsConnBralador
                                         ' The TXT layout is moved out of TXT_PARCIAL before the
                                         ' stamped XML is written. If the save below fails, the
                                         ' layout has already left the partial folder.
-                                        mueveLayoutABuzon(strBzEntrada & "\TXT_PARCIAL\" & nombreComprobanteEnviado, folder & "TXT\", "Procesado, timbrado",
+                                        mueveLayoutABuzon(strBzEntrada & "\TXT_PARCIAL\" & RowFact("NombreArchivo").ToString, folder & "TXT\", "Procesado, timbrado",
                                                   "", "", "", ControlaBralador, False, "Se ha generado correctamente el CFDI")
                                         ' This overwrites the unstamped partial XML with the
                                         ' stamped one under the same name. The next lines reload
@@ -181,7 +181,7 @@ Partial Public Class clsConnBralador
 
                                             If Not xmlFinal Is Nothing Then
 
-                                                mueveLayoutABuzon(strBzEntrada & "\TXT_PARCIAL\" & nombreComprobanteEnviado, folder & "TXT\", "Procesado, timbrado",
+                                                mueveLayoutABuzon(strBzEntrada & "\TXT_PARCIAL\" & RowFact("NombreArchivo").ToString, folder & "TXT\", "Procesado, timbrado",
                                                           "", "", "", ControlaBralador, False, "Se ha generado correctamente el CFDI")
                                                 xmlFinal.Save(strBzEntrada & "\XML_PARCIAL\" & RowFact("IdCFDFacturas").ToString & ".xml") 'Para Finales, alta nomenclatura + llave del XML parcial
 
@@ -272,6 +272,8 @@ Partial Public Class clsConnBralador
             oEquipo = equipoDAL.getEquipo(conexion)
             For Each RowFact As DataRow In tblFacturas.Rows
                 Dim version As String = RowFact("VersionCfdi").ToString
+                ' Only CFDI 3.2 rows: csServicio.enviaCfdisPendientes retries the 3.3 ones.
+                If version <> "3.2" Then Continue For
 
                 oRFC = rfcDAL.getRFCByRFC(RowFact("RfcCont").ToString, conexion)
 

@@ -486,7 +486,7 @@ Partial Public Class clsConnBralador
                                 ' with the withholding row.
                                 li_Nvo_ID_CFDI = utilsCFDxml.almacenaRetencionenBD(xmlDocResp, Error_Renamed, versionCFDI,
                                                                             pNombreArchivo, conexion, pCadenaOri,
-                                                                            ApplicationPath() & "\CFDI\XsltSat\Version3_2\renteciones.xslt", Serie, pFolioLayout)
+                                                                            ApplicationPath() & "\CFDI\XsltSat\Version3_2\retenciones.xslt", Serie, pFolioLayout)
 
                                 If li_Nvo_ID_CFDI > 0 Then
                                     Dim estatusEnvio As String = "N"

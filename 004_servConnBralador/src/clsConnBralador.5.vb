@@ -326,7 +326,7 @@ Partial Public Class clsConnBralador
                         End If
 
                         ' Removes the partial copy only after validation has passed.
-                        IO.File.Delete(strBzEntrada & "\XML_PARCIAL\" & nombreArchivo & ".xml")
+                        IO.File.Delete(strBzEntrada & "\XML_PARCIAL\" & CStr(idCfdi) & ".xml")
                         rutaXml = rutaSaveCFD & "XML\" & nombreArchivo & ".xml"
                         rutaPdf = rutaSaveCFD & "PDF\" & nombreArchivo & ".pdf"
                         xml.Save(rutaXml)
@@ -497,7 +497,7 @@ Partial Public Class clsConnBralador
                         mueveLayoutABuzon(strBzEntrada & "\TXT_PARCIAL\" & nombreLayout, rutaSaveCFD & "TXT\", "Procesado, timbrado", "", "", "", ControlaBralador, False, "Se ha generado correctamente el CFDI")
 
 
-                        IO.File.Delete(strBzEntrada & "\XML_PARCIAL\" & nombreArchivo & ".xml")
+                        IO.File.Delete(strBzEntrada & "\XML_PARCIAL\" & CStr(idRet) & ".xml")
                         rutaXml = rutaSaveCFD & "XML\" & nombreArchivo & ".xml"
                         rutaPdf = rutaSaveCFD & "PDF\" & nombreArchivo & ".pdf"
                         xml.Save(rutaXml)

@@ -300,11 +300,12 @@ Partial Public Class clsConnBralador
     End Sub
 
     ''' <summary>
-    ''' Reads only the first child of the first node. Missing or empty attributes keep the previous
-    ''' path values. An empty list throws, and the exception is logged with all three paths
-    ''' unchanged.
+    ''' Reads only the first child of the first node. Missing or empty attributes leave that path
+    ''' empty, so a document does not inherit the previous one's paths. An empty list throws, and
+    ''' the exception is logged with all three paths empty.
     ''' </summary>
     Private Sub ObtieneRutasDeposito(ByVal nodeList As System.Xml.XmlNodeList)
+        rutaXmlResultado = "" : rutaPdfResultado = "" : rutaTxtResultado = ""
         Try
             ' Validar si los atributos son nulos o vacíos
             If nodeList.Item(0).ChildNodes.Item(0).Attributes("RutaXml") IsNot Nothing Then

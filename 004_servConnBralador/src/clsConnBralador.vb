@@ -507,6 +507,7 @@ Partial Public Class clsConnBralador
                 enviaPendientes()
             Else
                 servicio.enviaCfdisPendientes()
+                enviaPendientesWsBRALADOR(servicio)
                 enviaPendientesWsRETENCIONES()
                 'Se verifican las facturas Globales que se enviaron y se emitió el depósito
                 servicio.procesaRespuestasFacturasGlobalesDepositadas()

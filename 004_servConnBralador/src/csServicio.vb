@@ -754,6 +754,8 @@ Public Class csServicio
             infoEquipo = equipoData.getEquipo(infoServ.ConexionBD)
 
             For Each drDeposito As DataRow In tablaDeCFDISPendientes.Rows
+                ' CFDI 3.2 rows are retried by clsConnBralador.enviaPendientesWsBRALADOR.
+                If drDeposito("VersionCfdi").ToString() = "3.2" Then Continue For
 
                 Dim infoCFDadicional As New csComprobanteInformacionAdicional
                 Dim rutaCfdi As String = "" 'Ruta donde se almacenará el archivo con Cfd procesado en el CRV

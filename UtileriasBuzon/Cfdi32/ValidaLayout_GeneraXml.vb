@@ -26,7 +26,7 @@ Namespace UtileriasBuzon
                 comp.certificado = Convert.ToBase64String(File.ReadAllBytes(csOpenssl.local(serie.rutaCert)))
                 Dim doc As XmlDocument = New csUtilsXML().formaXmlBaseCFDI_Version3_X(comp, Date.Now, esImpLocal, esIedu, esNomina, esDetallista, esTerceros,
                                                                                       esVentaVeh, esIne10, esCCE10, esIne11, esNomina12, False, esCCE11, msg)
-                If doc Is Nothing OrElse Not sella(doc, "sello", serie, xsltCadena, cadenaOriginal, msg) Then Return Nothing
+                If doc Is Nothing OrElse Not sellaXml(doc, "sello", serie, xsltCadena, cadenaOriginal, msg) Then Return Nothing
                 If Not New csValidaXML().IsCFDIXmlValidVersion3_2(doc, msg, xsdCfdi32, xsdImpLocal, xsdIedu, xsdNomina11, xsdDetallista, xsdTerceros,
                                                                   xsdVentaVeh, xsdIne10, xsdCCE10, xsdIne11, esIne11, xsdNomina12, xsdCCE11) Then
                     msg = "El XML generado no cumple con el esquema del SAT: " & msg
@@ -57,7 +57,7 @@ Namespace UtileriasBuzon
                 If String.IsNullOrEmpty(ret.FechaExp) Then ret.FechaExp = Date.Now.ToString("yyyy-MM-ddTHH:mm:sszzz")
                 Dim doc As XmlDocument = csUtilsXML.serializa(ret, "retenciones", Retenciones.Ns,
                                                               "http://www.sat.gob.mx/esquemas/retencionpago/1 http://www.sat.gob.mx/esquemas/retencionpago/1/retencionpagov1.xsd")
-                If Not sella(doc, "Sello", serie, xslt, cadenaOriginal, msg) Then Return Nothing
+                If Not sellaXml(doc, "Sello", serie, xslt, cadenaOriginal, msg) Then Return Nothing
                 If Not csValidaXML.esValido(doc, msg, xsdRetencion, xsdEnajenacion, xsdDividendos, xsdIntereses, xsdArrendamiento, xsdPagosExtranjeros,
                                             xsdPremios, xsdFideicomiso, xsdPlanesRetiro, xsdInteresesHipotecarios, xsdDerivados, xsdSectorFinanciero, xsdPlanesRetiro11) Then
                     msg = "El XML generado no cumple con el esquema del SAT: " & msg
@@ -71,7 +71,7 @@ Namespace UtileriasBuzon
         End Function
 
         ''' <summary>Cadena original por la XSLT y su sello con la llave de la serie, puesto en el atributo dado.</summary>
-        Private Shared Function sella(ByVal doc As XmlDocument, ByVal atributo As String, ByVal serie As serieBE, ByVal xslt As String,
+        Public Shared Function sellaXml(ByVal doc As XmlDocument, ByVal atributo As String, ByVal serie As serieBE, ByVal xslt As String,
                                       ByRef cadenaOriginal As String, ByRef msg As String) As Boolean
             cadenaOriginal = csUtilsXML.cadenaOriginal(doc, xslt)
             Dim sello As String = csOpenssl.sella(cadenaOriginal, serie.rutaKey, serie.pwd, "", msg)
