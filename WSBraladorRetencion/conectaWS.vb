@@ -66,14 +66,4 @@ Namespace WSBraladorRetencion
             End Using
         End Function
     End Class
-
-    Public Class ReturnTimbre
-        Public Property IsTimbrado As Boolean
-        ''' <summary>La retención timbrada (GetTimbre).</summary>
-        Public Property Xml As Xml.XmlDocument
-        ''' <summary>El TFD en texto (GetXML).</summary>
-        Public Property Timbre As String = ""
-        Public Property CodigoError As String = ""
-        Public Property ErrorDetalle As String = ""
-    End Class
 End Namespace

@@ -1,13 +1,6 @@
 Imports commBraladorWS
 
 Namespace WSFacturadorService
-    ''' <summary>Lo que el layout 3.2 pide al Facturador Web (registro 06) y el archivo que se le manda.</summary>
-    Public Class FacturadorBE
-        Public Property rutaArchivo As String = ""
-        ''' <summary>True: timbrar al momento y regresar el CFDI; False: solo levantar el ticket.</summary>
-        Public Property facturaInmediato As Boolean
-    End Class
-
     ''' <summary>Cliente del Facturador Web (ruta FACTURADORWEB o la RutaFacturador del RFC).</summary>
     Public Class Facturador
         Private ReadOnly url As String

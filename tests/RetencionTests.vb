@@ -9,7 +9,7 @@ Public Class RetencionTests
     Public Sub RetencionSeTimbraYGuardaSuTimbre()
         Dim rfc = RfcUnico(), dir = Path.Combine(Path.GetTempPath, rfc), app = AppDomain.CurrentDomain.BaseDirectory
         Try
-            Dim s = RegistraEmisor(dir, rfc, "R")
+            Dim s = RegistraEmisor32(dir, rfc, "R")
             Dim layout = Path.Combine(dir, "ret1.txt")
             File.WriteAllText(layout, LayoutRetencion(rfc, s))
             Dim ret As New Retenciones, msg = "", cadena = "", folio = ""

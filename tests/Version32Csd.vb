@@ -7,14 +7,8 @@ Imports UtileriasBuzon
 Public Module Version32Csd
     Public Const Pwd As String = "12345678a"
 
-    ''' <summary>A valid random RFC (persona moral), unique to the test.</summary>
-    Public Function RfcUnico() As String
-        Dim g As String = Guid.NewGuid.ToString("N").ToUpper
-        Return "T" & String.Concat(g.Where(AddressOf Char.IsLetter).Take(2)).PadRight(2, "X"c) & "800101" & g.Substring(0, 2) & "1"
-    End Function
-
     ''' <summary>Writes carpeta/&lt;rfc&gt;.cer and .key (password Pwd) and registers rfc, régimen and a CFDI32 serie with 10 folios.</summary>
-    Public Function RegistraEmisor(ByVal carpeta As String, ByVal rfc As String, ByVal serie As String, Optional ByVal series As Boolean = True) As serieBE
+    Public Function RegistraEmisor32(ByVal carpeta As String, ByVal rfc As String, ByVal serie As String, Optional ByVal series As Boolean = True) As serieBE
         Directory.CreateDirectory(carpeta)
         Dim noCert As String = "3000" & New Random().Next(10000000, 99999999).ToString & "00001234"
         Dim csdSerie As String() = Csd(rfc, Pwd, carpeta, noCert)

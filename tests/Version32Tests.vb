@@ -9,7 +9,7 @@ Public Class Version32Tests
     Public Sub LayoutSeSellaValidaYGuarda()
         Dim rfc = RfcUnico(), dir = Path.Combine(Path.GetTempPath, rfc)
         Try
-            Dim s = RegistraEmisor(dir, rfc, "A")
+            Dim s = RegistraEmisor32(dir, rfc, "A")
             Dim layout = Path.Combine(dir, "fac1.txt")
             File.WriteAllText(layout, Layout32(rfc, s))
             Dim comp As New version3_2.Comprobante, msg = "", cont = True, addenda As XmlNode = Nothing, cadena = "", fb As WSFacturadorService.FacturadorBE = Nothing

@@ -9,17 +9,6 @@ Namespace UtileriasBuzon
     Partial Public Class csUtilsCFD
 
         ''' <summary>
-        ''' Regla del SAT para los atributos: sin espacios al inicio ni al final y sin espacios
-        ''' seguidos. Deja el valor así en valor y lo regresa; si es requerido y queda vacío, lanza
-        ''' una excepción que nombra el atributo.
-        ''' </summary>
-        Public Shared Function escribeAtributoConReglasA20CFDI(ByVal nombre As String, ByRef valor As String, ByVal requerido As Boolean) As String
-            valor = Regex.Replace(If(valor, ""), "\s+", " ").Trim
-            If requerido AndAlso valor = "" Then Throw New Exception("El atributo '" & nombre & "' es requerido y viene vacío.")
-            Return valor
-        End Function
-
-        ''' <summary>
         ''' &lt;RFC&gt;_&lt;Serie&gt;&lt;Folio&gt;_&lt;yyyyMMdd&gt;_&lt;TipoDocto&gt;: el tipo de documento (y, en una
         ''' retención, la serie) del registro 01 del layout; lo demás del XML.
         ''' </summary>
@@ -56,24 +45,6 @@ Namespace UtileriasBuzon
             End If
             d.fecha = If(d.fecha.Length >= 10, d.fecha.Substring(0, 10).Replace("-", ""), "")
             Return d
-        End Function
-    End Class
-
-    ''' <summary>Codificación de un layout que no se lee como UTF-8.</summary>
-    Partial Public Class Codificar
-        ''' <summary>Por la marca BOM si la trae; si no, UTF-8 cuando los bytes lo son, y si no Windows-1252.</summary>
-        Public Shared Function DetectEncoding(ByVal ruta As String) As Encoding
-            Dim bytes As Byte() = File.ReadAllBytes(ruta)
-            If bytes.Length >= 3 AndAlso bytes(0) = &HEF AndAlso bytes(1) = &HBB AndAlso bytes(2) = &HBF Then Return Encoding.UTF8
-            If bytes.Length >= 2 AndAlso bytes(0) = &HFF AndAlso bytes(1) = &HFE Then Return Encoding.Unicode
-            If bytes.Length >= 2 AndAlso bytes(0) = &HFE AndAlso bytes(1) = &HFF Then Return Encoding.BigEndianUnicode
-            Try
-                Dim estricto As New UTF8Encoding(False, True)
-                estricto.GetString(bytes)
-                Return Encoding.UTF8
-            Catch ex As DecoderFallbackException
-                Return Encoding.GetEncoding(1252)
-            End Try
         End Function
     End Class
 

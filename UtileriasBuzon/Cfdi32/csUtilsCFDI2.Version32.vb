@@ -75,6 +75,12 @@ Namespace UtileriasBuzon
             Return integra(timbre, rutaEntrada, id, msg, addenda, "cfdi", version3_2.Comprobante.Ns)
         End Function
 
+        ''' <summary>Lo mismo con un TFD 1.1 (CFDI 3.3, recuperado por hash); la addenda ya está en el XML parcial.</summary>
+        Public Function integraTimbre11(ByVal timbre As String, ByVal rutaEntrada As String, ByVal id As String, ByRef msg As String, ByVal conexion As String,
+                                        ByVal guardaTimbre As Boolean) As XmlDocument
+            Return integra(timbre, rutaEntrada, id, msg, "", "cfdi", version3_2.Comprobante.Ns)
+        End Function
+
         ''' <summary>Lo mismo para una retención (retenciones:Complemento).</summary>
         Public Function integraTimbreRet(ByVal timbre As String, ByVal rutaEntrada As String, ByVal id As String, ByRef msg As String, ByVal addenda As String,
                                          ByVal conexion As String, ByVal guardaTimbre As Boolean) As XmlDocument

@@ -61,14 +61,6 @@ Namespace UtileriasBuzon
             End Try
         End Function
 
-        Public Function cambiaCodigoErrorRetencion(ByVal id As Integer, ByVal codigo As String, ByVal conexion As String, ByVal mensaje As String) As Boolean
-            Return csConexionBD.ejecuta(conexion, "UPDATE retenciones SET CodError=@c, Mensaje=@m WHERE IdRetenciones=@id", "@c", codigo, "@m", mensaje, "@id", id) > 0
-        End Function
-
-        Public Function cambiaEstadoFacturaRetencion(ByVal id As Integer, ByVal conexion As String, ByVal mensaje As String, ByVal status As String) As Boolean
-            Return csConexionBD.ejecuta(conexion, "UPDATE retenciones SET Status=@s, Mensaje=@m WHERE IdRetenciones=@id", "@s", status, "@m", mensaje, "@id", id) > 0
-        End Function
-
         Friend Shared Function hijo(ByVal e As XmlElement, ByVal nombre As String) As XmlElement
             If e Is Nothing Then Return Nothing
             Return e.ChildNodes.OfType(Of XmlElement).FirstOrDefault(Function(x) x.LocalName = nombre)

@@ -93,15 +93,3 @@ Namespace UtileriasBuzon.version3_2
         <XmlAttribute> Public Property importe As Decimal
     End Class
 End Namespace
-
-Namespace UtileriasBuzon.Nomina
-    ''' <summary>Complemento de nómina 1.1: el layout 3.2 no lo trae (esNomina queda en False).</summary>
-    Public Class Nomina
-    End Class
-End Namespace
-
-Namespace UtileriasBuzon.Detallista
-    ''' <summary>Complemento detallista: el layout 3.2 no lo trae (esDetallista queda en False).</summary>
-    Public Class detallista
-    End Class
-End Namespace
