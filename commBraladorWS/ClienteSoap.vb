@@ -5,7 +5,7 @@ Namespace commBraladorWS
     ''' <summary>
     ''' Cliente SOAP 1.1 documento/literal mínimo de los servicios de timbrado (espacio
     ''' http://MApeados/, como los proxies de cancelación de connBralador). Una falla SOAP llega como
-    ''' FallaServicio con el código y el detalle de su faultstring ("código - detalle").
+    ''' FallaServicio con el código y el detalle de su faultstring ("código|detalle").
     ''' </summary>
     Public NotInheritable Class ClienteSoap
         Public Shared ReadOnly Ns As XNamespace = "http://MApeados/"
@@ -40,7 +40,7 @@ Namespace commBraladorWS
         End Function
     End Class
 
-    ''' <summary>Rechazo del servicio: CodigoError y ErrorDetalle de "código - detalle".</summary>
+    ''' <summary>Rechazo del servicio: CodigoError y ErrorDetalle de "código|detalle".</summary>
     Public Class FallaServicio
         Inherits Exception
         Public ReadOnly Property CodigoError As String
@@ -48,9 +48,9 @@ Namespace commBraladorWS
 
         Public Sub New(ByVal faultstring As String)
             MyBase.New(faultstring)
-            Dim i As Integer = faultstring.IndexOf(" - ")
+            Dim i As Integer = faultstring.IndexOf("|"c)
             CodigoError = If(i > 0, faultstring.Substring(0, i), faultstring)
-            ErrorDetalle = If(i > 0, faultstring.Substring(i + 3), faultstring)
+            ErrorDetalle = If(i > 0, faultstring.Substring(i + 1), faultstring)
         End Sub
     End Class
 End Namespace

@@ -8,17 +8,19 @@ Public Module Version32Csd
     Public Const Pwd As String = "12345678a"
 
     ''' <summary>Writes carpeta/&lt;rfc&gt;.cer and .key (password Pwd) and registers rfc, régimen and a CFDI32 serie with 10 folios.</summary>
-    Public Function RegistraEmisor32(ByVal carpeta As String, ByVal rfc As String, ByVal serie As String, Optional ByVal series As Boolean = True) As serieBE
+    Public Function RegistraEmisor32(ByVal carpeta As String, ByVal rfc As String, ByVal serie As String, Optional ByVal series As Boolean = True,
+                                     Optional ByVal conexion As String = Nothing) As serieBE
+        If conexion Is Nothing Then conexion = SeriesAyudas.Conexion
         Directory.CreateDirectory(carpeta)
         Dim noCert As String = "3000" & New Random().Next(10000000, 99999999).ToString & "00001234"
         Dim csdSerie As String() = Csd(rfc, Pwd, carpeta, noCert)
-        Call New regimenDAL().InsertaRegimen(Conexion, "Regimen General de Ley Personas Morales")
-        Dim idRegimen As Integer = New regimenDAL().getRegimen(Conexion).Last.IdRegimen
-        Call New rfcDAL().registraRfc(New rfcBE With {.Rfc = rfc, .Contrasena = RijndaelSimple.encriptaDefault("pass"), .Series = series, .Regimen = idRegimen, .ProcesaUTF8 = True}, Conexion)
+        Call New regimenDAL().InsertaRegimen(conexion, "Regimen General de Ley Personas Morales")
+        Dim idRegimen As Integer = New regimenDAL().getRegimen(conexion).Last.IdRegimen
+        Call New rfcDAL().registraRfc(New rfcBE With {.Rfc = rfc, .Contrasena = RijndaelSimple.encriptaDefault("pass"), .Series = series, .Regimen = idRegimen, .ProcesaUTF8 = True, .CreaTxtResp = True}, conexion)
         Dim s As New serieBE With {.rfcCont = rfc, .Serie = serie, .FolioInicial = 1, .FolioFinal = 10, .FolioSig = 1, .Cantidad = 10, .StatusAutoriza = "A",
                                    .noCertificado = noCert, .rutaCert = csdSerie(0), .rutaKey = csdSerie(1), .pwd = Pwd, .Esquema = "CFDI32"}
-        Call New serieDAL().registraSerieCFDI(s, Conexion, "")
-        Return New serieDAL().getSerieByName(Conexion, serie, rfc, "")
+        Call New serieDAL().registraSerieCFDI(s, conexion, "")
+        Return New serieDAL().getSerieByName(conexion, serie, rfc, "")
     End Function
 
     ''' <summary>A 3.2 layout (format in the README): header, two concepts, IVA.</summary>
@@ -60,4 +62,23 @@ Public Module Version32Csd
         Return url & ruta
     End Function
 
+End Module
+
+''' <summary>
+''' Runs a CFDI 3.2 / retention job (a method of CasoCfdi32 named as the test) in an application
+''' domain that executed servConnBralador.exe, whose folder holds CFDI\, Reportes\ and Logs\, on the
+''' database connBralador_servicio (its equipo table stays empty: the jobs call the routines the
+''' licence check guards, with an equipoBE of their own).
+''' </summary>
+Public Module EnServicio32
+    Private dominio As AppDomain
+
+    Public Sub Corre(<Runtime.CompilerServices.CallerMemberName> Optional ByVal prueba As String = "")
+        If dominio Is Nothing Then
+            dominio = AppDomain.CreateDomain("servConnBralador32", Nothing, New AppDomainSetup With {.ApplicationBase = AppDomain.CurrentDomain.BaseDirectory})
+            dominio.ExecuteAssembly(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "servConnBralador.exe"))
+        End If
+        dominio.SetData("prueba", prueba)
+        dominio.DoCallBack(AddressOf CasoCfdi32.Corre)
+    End Sub
 End Module

@@ -19,9 +19,9 @@ Public Class FacturadorWeb
         Try
             doc.LoadXml(Encoding.UTF8.GetString(Convert.FromBase64String(m.Texto("xml"))))
         Catch ex As Exception
-            Throw New FallaSoap("301 - XML mal formado: " & ex.Message)
+            Throw New FallaSoap("301|XML mal formado: " & ex.Message)
         End Try
-        If doc.DocumentElement.LocalName <> "Comprobante" Then Throw New FallaSoap("301 - XML mal formado: no es un CFDI")
+        If doc.DocumentElement.LocalName <> "Comprobante" Then Throw New FallaSoap("301|XML mal formado: no es un CFDI")
         Dim ticket As String
         SyncLock Me
             ticket = (Directory.GetFiles(Datos, "ticket-*.xml").Length + 1).ToString()

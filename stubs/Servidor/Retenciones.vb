@@ -2,9 +2,9 @@
 ' WSBraladorRetencion.conectaWS; SOAP 1.1 document/literal, namespace http://MApeados/ as the
 ' CancelacionRetencion proxy of connBralador):
 '   getRetencion(Usuario, Password, archivoXMLZip, Serie, IdEquipo) -> return: ZIP (Base64) with the
-'     retention stamped (TFD 1.0, see Timbre10.vb); Faults "300/301/302/307 - detalle"
+'     retention stamped (TFD 1.0, see Timbre10.vb); Faults "300/301/302/307|detalle"
 '   getXML(rfc, pass, hash) -> return: the TFD of the retention stamped with that hash (SHA-1 of its
-'     original chain); Fault "1006 - ..." when none
+'     original chain); Fault "1006|..." when none
 Imports System.IO
 Imports System.IO.Compression
 Imports System.Xml
@@ -29,9 +29,9 @@ Public Class Retenciones
                         End Using
                     End Using
                 Catch ex As Exception
-                    Throw New FallaSoap("301 - XML mal formado: " & ex.Message)
+                    Throw New FallaSoap("301|XML mal formado: " & ex.Message)
                 End Try
-                If doc.DocumentElement.LocalName <> "Retenciones" Then Throw New FallaSoap("301 - XML mal formado: no es una retención")
+                If doc.DocumentElement.LocalName <> "Retenciones" Then Throw New FallaSoap("301|XML mal formado: no es una retención")
                 Timbre10.Timbra(doc, "retenciones.xslt", Datos)
                 Using ms As New MemoryStream
                     Using z As New ZipArchive(ms, ZipArchiveMode.Create, True)

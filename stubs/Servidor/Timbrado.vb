@@ -9,7 +9,7 @@
 ' the date (305), not stamped before (307), at most MaxConceptos concepts for a normal invoice
 ' (1011, "...:MaxConceptos"). It stamps with a TimbreFiscalDigital 1.1 (new UUID, the date, SelloCFD,
 ' its own seal and certificate number) and keeps each stamped CFDI as datos/SIFEISERVICE/<hash>.xml
-' (hash = SHA-256 of the original chain), so getXML answers from it. A deposited global invoice is
+' (hash = SHA-256 of the original chain; SHA-1 for a CFDI 3.2), so getXML answers from it. A deposited global invoice is
 ' kept as FG_<idPeticion>.xml: its first query answers 1013 (not ready), later ones stamp it; an
 ' unknown one answers 1006. Rejections are Faults whose faultstring is "code|detail".
 Imports System.IO
@@ -36,7 +36,14 @@ Public Class Timbrado
             Select Case m.Nombre
                 Case "getCFDI"
                     Dim doc As XmlDocument = Nothing, hash As String = ""
-                    Revisa(Descomprime(m.Texto("archivoXMLZip")), doc, hash, True)
+                    Dim texto As String = Descomprime(m.Texto("archivoXMLZip"))
+                    If texto.Contains("version=""3.2""") Then
+                        ' A CFDI 3.2 is stamped with a TFD 1.0 (Timbre10.vb), kept by the SHA-1 of its chain.
+                        doc = Carga(texto)
+                        Timbre10.Timbra(doc, "cadenaoriginal_3_2.xslt", Datos)
+                        Return m.RespuestaLiteral(New XElement("return", Convert.ToBase64String(Comprime(doc.OuterXml, "cfdi.xml"))))
+                    End If
+                    Revisa(texto, doc, hash, True)
                     Timbra(doc, hash)
                     Return m.RespuestaLiteral(New XElement("return", Convert.ToBase64String(Comprime(doc.OuterXml, "cfdi.xml"))))
                 Case "getXML"

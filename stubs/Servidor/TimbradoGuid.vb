@@ -3,7 +3,7 @@
 '   login(rfc, password, idEquipo, serie) -> return: a new session GUID (kept in datos/EDICOM/<guid>.sesion)
 '   enviaCFD(guid, xml) -> return "ok": the CFDI 3.2 (Base64) is kept for that GUID
 '   pideTimbre(guid) -> return: the TFD 1.0 of that CFDI (stamped on the first request, see Timbre10.vb)
-' Unknown GUIDs answer Fault "1006 - ...".
+' Unknown GUIDs answer Fault "1006|...".
 Imports System.IO
 Imports System.Text
 Imports System.Xml
@@ -16,7 +16,7 @@ Public Class TimbradoGuid
 
     Private Function Archivo(ByVal guid As String, ByVal ext As String) As String
         Dim g As String = Path.GetFileName(guid.Trim())
-        If g = "" OrElse Not File.Exists(Path.Combine(Datos, g & ".sesion")) Then Throw New FallaSoap("1006 - Sesión (GUID) desconocida: " & guid)
+        If g = "" OrElse Not File.Exists(Path.Combine(Datos, g & ".sesion")) Then Throw New FallaSoap("1006|Sesión (GUID) desconocida: " & guid)
         Return Path.Combine(Datos, g & ext)
     End Function
 
@@ -32,13 +32,13 @@ Public Class TimbradoGuid
                 Try
                     doc.LoadXml(Encoding.UTF8.GetString(Convert.FromBase64String(m.Texto("xml"))))
                 Catch ex As Exception
-                    Throw New FallaSoap("301 - XML mal formado: " & ex.Message)
+                    Throw New FallaSoap("301|XML mal formado: " & ex.Message)
                 End Try
                 doc.Save(Archivo(m.Texto("guid"), ".xml"))
                 Return m.RespuestaLiteral(New XElement("return", "ok"))
             Case "pideTimbre"
                 Dim xml As String = Archivo(m.Texto("guid"), ".xml"), timbrado As String = Archivo(m.Texto("guid"), ".timbrado.xml")
-                If Not File.Exists(xml) Then Throw New FallaSoap("1006 - No se ha recibido un CFDI para este GUID")
+                If Not File.Exists(xml) Then Throw New FallaSoap("1006|No se ha recibido un CFDI para este GUID")
                 Dim doc As New XmlDocument
                 If File.Exists(timbrado) Then
                     doc.Load(timbrado)

@@ -49,17 +49,17 @@ Public NotInheritable Class Timbre10
             Try
                 Dim cer As New X509Certificate2(Convert.FromBase64String(raiz.GetAttribute(If(retencion, "Cert", "certificado"))))
                 If Not CType(cer.PublicKey.Key, RSACryptoServiceProvider).VerifyData(Encoding.UTF8.GetBytes(co), "SHA1", Convert.FromBase64String(sello)) Then
-                    Throw New FallaSoap("302 - Sello mal formado o inválido")
+                    Throw New FallaSoap("302|Sello mal formado o inválido")
                 End If
             Catch ex As FormatException
-                Throw New FallaSoap("301 - XML mal formado: certificado o sello no son Base64")
+                Throw New FallaSoap("301|XML mal formado: certificado o sello no son Base64")
             Catch ex As CryptographicException
-                Throw New FallaSoap("302 - Sello mal formado o inválido: " & ex.Message)
+                Throw New FallaSoap("302|Sello mal formado o inválido: " & ex.Message)
             End Try
         End If
         Dim archivo As String = Path.Combine(carpeta, Hash(co) & ".xml")
         SyncLock GetType(Timbre10)
-            If File.Exists(archivo) Then Throw New FallaSoap("307 - El comprobante contiene un timbre previo")
+            If File.Exists(archivo) Then Throw New FallaSoap("307|El comprobante contiene un timbre previo")
             Dim fecha As String = Date.Now.ToString("yyyy-MM-ddTHH:mm:ss")
             Dim uuid As String = Guid.NewGuid().ToString().ToUpper()
             Dim tfd As XmlElement = doc.CreateElement("tfd", "TimbreFiscalDigital", NsTfd)
@@ -86,7 +86,7 @@ Public NotInheritable Class Timbre10
     ''' <summary>The stamp of the document kept under that hash; FallaSoap 1006 when there is none.</summary>
     Public Shared Function Recupera(ByVal hash As String, ByVal carpeta As String) As String
         Dim archivo As String = Path.Combine(carpeta, Path.GetFileName(hash.Trim().ToLower()) & ".xml")
-        If hash.Trim() = "" OrElse Not File.Exists(archivo) Then Throw New FallaSoap("1006 - No se encontró un comprobante timbrado con ese hash")
+        If hash.Trim() = "" OrElse Not File.Exists(archivo) Then Throw New FallaSoap("1006|No se encontró un comprobante timbrado con ese hash")
         Dim doc As New XmlDocument
         doc.Load(archivo)
         Return doc.GetElementsByTagName("TimbreFiscalDigital", NsTfd)(0).OuterXml
@@ -94,6 +94,6 @@ Public NotInheritable Class Timbre10
 
     ''' <summary>Rejects empty credentials (code 300), as the real services do.</summary>
     Public Shared Sub Autentica(ByVal usuario As String, ByVal password As String)
-        If usuario.Trim() = "" OrElse password.Trim() = "" Then Throw New FallaSoap("300 - Usuario o contraseña inválidos")
+        If usuario.Trim() = "" OrElse password.Trim() = "" Then Throw New FallaSoap("300|Usuario o contraseña inválidos")
     End Sub
 End Class

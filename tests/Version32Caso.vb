@@ -1,0 +1,131 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Xml
+Imports servConnBralador
+Imports UtileriasBuzon
+
+''' <summary>
+''' One started service with its own mailboxes and an issuer with a test CSD (inside the service's
+''' domain, see EnServicio32). Each job prepares its document as procesaLayoutLocal_CFDI_3_2 /
+''' procesaLayoutLocal_Retencion do after the licence check, then calls the service's routine.
+''' </summary>
+Friend Class CasoCfdi32
+    Implements IDisposable
+
+    Public ReadOnly raiz As String = Path.Combine(Path.GetTempPath(), "v32" & Guid.NewGuid.ToString("N").Substring(0, 8))
+    Public ReadOnly rfc As String = RfcUnico()
+    Public ReadOnly conexion As String
+    Public ReadOnly servicio As clsConnBralador
+    Public ReadOnly serie As serieBE
+    Public ReadOnly equipo As New equipoBE With {.Clave = "EQUIPO-PRUEBA"}
+    Public ReadOnly app As String = csUtilsServicio.ApplicationPath()
+
+    Public Shared Sub Corre()
+        Using c As New CasoCfdi32
+            Try
+                GetType(CasoCfdi32).GetMethod(CStr(AppDomain.CurrentDomain.GetData("prueba"))).Invoke(c, Nothing)
+            Catch ex As TargetInvocationException
+                Throw New Exception(ex.InnerException.ToString())
+            End Try
+        End Using
+    End Sub
+
+    Public Sub New()
+        PonSetting(GetType(clsConnBralador), "Servidor", "127.0.0.1|connBralador_servicio")
+        conexion = ConnString.getConnString()
+        Dim dal As New configDAL
+        Dim cfg As configBE = If(dal.getConfiguracion(conexion), New configBE)
+        cfg.bznEntrada = buzon("Entrada") : cfg.bznSalida = buzon("Salida") : cfg.bznErroneos = buzon("Erroneos")
+        cfg.bznPendientes = buzon("Pendientes") : cfg.bznProcesados = buzon("Procesados") : cfg.subRetencion = "Retenciones"
+        cfg.tiempo = 3600000 : cfg.Continuar = True : cfg.UsaBitacora = True : cfg.CrearCarpetaRfc = True : cfg.CrearCarpetaSerie = False
+        If cfg.FolderId = 0 Then dal.registraConfiguracion(cfg, conexion) Else dal.modificaConfiguracion(cfg, conexion)
+        serie = RegistraEmisor32(raiz, rfc, "A", True, conexion)
+        servicio = New clsConnBralador
+        llama("OnStart", New Object() {New String() {}})
+        pon("rutaWSBralador", UrlSustituto("SIFEISERVICE"))
+        pon("rutaWSRetencion", UrlSustituto("SIFEIRETENCIONES"))
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Dim timer = CType(campo("DBTimer"), Timers.Timer)
+        If timer IsNot Nothing Then timer.Dispose()
+        For Each sentencia As String In {"DELETE FROM timbre WHERE IdCFDFacturas IN (SELECT IdCFDFacturas FROM cfdfacturas WHERE RfcCont=@r)",
+                         "DELETE FROM conceptos WHERE IdCFDFacturas IN (SELECT IdCFDFacturas FROM cfdfacturas WHERE RfcCont=@r)", "DELETE FROM cfdfacturas WHERE RfcCont=@r",
+                         "DELETE FROM timbreret WHERE IdRetenciones IN (SELECT IdRetenciones FROM retenciones WHERE RFCEmisor=@r)", "DELETE FROM retenciones WHERE RFCEmisor=@r",
+                         "DELETE FROM serie WHERE rfcCont=@r", "DELETE FROM rfc WHERE Rfc=@r"}
+            csConexionBD.ejecuta(conexion, sentencia, "@r", rfc)
+        Next
+    End Sub
+
+    Public Function buzon(ByVal nombre As String) As String
+        Return Path.Combine(raiz, "Buzones", nombre)
+    End Function
+
+    Public Function llama(ByVal metodo As String, ByVal ParamArray args() As Object) As Object
+        Return GetType(clsConnBralador).GetMethod(metodo, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(servicio, args)
+    End Function
+
+    Public Sub pon(ByVal nombre As String, ByVal valor As Object)
+        GetType(clsConnBralador).GetField(nombre, BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(servicio, valor)
+    End Sub
+
+    Public Function campo(ByVal nombre As String) As Object
+        Return GetType(clsConnBralador).GetField(nombre, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(servicio)
+    End Function
+
+    ''' <summary>The one file under Entrada with that name (any RFC/month/type subfolder), or Nothing.</summary>
+    Public Function enEntrada(ByVal nombre As String) As String
+        Return Directory.GetFiles(buzon("Entrada"), nombre, SearchOption.AllDirectories).FirstOrDefault
+    End Function
+
+    ''' <summary>
+    ''' A 3.2 layout written in Pendientes and taken as far as procesaLayoutLocal_CFDI_3_2 takes it
+    ''' before sending: read, folio, sealed XML, output folder, stored (status P), XML_PARCIAL\id.xml
+    ''' and the layout in TXT_PARCIAL. Returns the id; nombre, ruta, xml and addenda come back too.
+    ''' </summary>
+    Public Function prepara32(ByVal texto As String, ByRef nombre As String, ByRef ruta As String, ByRef xml As XmlDocument, ByRef addenda As XmlNode,
+                              Optional ByVal folioCero As Boolean = False) As Integer
+        Dim layout = Path.Combine(buzon("Pendientes"), "fac" & Guid.NewGuid.ToString("N").Substring(0, 6) & ".txt")
+        Directory.CreateDirectory(buzon("Pendientes"))
+        File.WriteAllText(layout, texto)
+        Dim comp As New version3_2.Comprobante, msg = "", cont = True, cadena = "", fb As WSFacturadorService.FacturadorBE = Nothing, f(11) As Boolean
+        Dim conceptos As New List(Of conceptosBE)
+        Assert.True(csUtilsNOTACFDI.esNotaValidaVersion3_X(comp, layout, msg, cont, addenda, conexion, New regimenBE With {.Regimen = "Regimen General"}, cadena, fb, conceptos, True,
+            New Nomina.Nomina, New Detallista.detallista, "", f(0), f(1), f(2), f(3), f(4), f(5), f(6), f(7), f(8), f(9), f(10), f(11), "1.0"), msg)
+        Dim folio As Long = If(folioCero, 0, serie.obtenFolioLocal(conexion, "", msg))
+        xml = ValidaLayout_GeneraXml.GeneraXML_Version3_X(msg, cadena, serie, comp, folio, app & "\CFDI\XsltSat\Version3_2\cadenaoriginal_3_2.xslt", app & "\CFDI\Xsd\cfdv3_2.xsd",
+            "", False, "", False, "", False, "", False, "", False, "", False, "", False, "", False, "", False, "", False, False, "", False)
+        Assert.True(xml IsNot Nothing, msg)
+        nombre = csUtilsCFD.formaNombreEnvio(xml)
+        Dim args As Object() = {"", rfc, "FA", serie.Serie, "3.2"}
+        llama("GeneraBuzon", args)
+        ruta = CStr(args(0))
+        If folioCero Then Return 0
+        Dim id = New csUtilsCFDxml().almacenaCFDIenBD(xml, msg, csUtilsCFDxml.tipoCFD.Factura_3_x, "FA", Path.GetFileName(layout), conexion, "",
+                                                      app & "\CFDI\XsltSat\Version3_2\cadenaoriginal_3_2.xslt", conceptos, "")
+        Assert.True(id > 0, msg)
+        Call New csUtilsCFDxml().almacenaAddendaenBD(addenda.OuterXml, id, conexion)
+        xml.Save(Path.Combine(buzon("Entrada"), "XML_PARCIAL", id & ".xml"))
+        File.Move(layout, Path.Combine(buzon("Entrada"), "TXT_PARCIAL", Path.GetFileName(layout)))
+        Return id
+    End Function
+
+    Public Function status(ByVal id As Integer) As String
+        Return CStr(csConexionBD.escalar(conexion, "SELECT Status FROM cfdfacturas WHERE IdCFDFacturas=@id", "@id", id))
+    End Function
+
+    ' ---- CFDI 3.2 jobs ----
+
+    Public Sub FacturaTimbradaConBralador()
+        Dim nombre = "", ruta = "", xml As XmlDocument = Nothing, addenda As XmlNode = Nothing
+        Dim id = prepara32(Layout32(rfc, serie), nombre, ruta, xml, addenda)
+        llama("enviaAWSBralador", New rfcDAL().getRFCByRFC(rfc, conexion), ruta, nombre, "x.txt", id, addenda, serie.Serie, 1L, "FA", equipo)
+        Assert.Equal("A", status(id))
+        Dim timbrado As New XmlDocument
+        timbrado.Load(enEntrada(nombre & ".xml"))
+        Dim uuid = timbrado.GetElementsByTagName("tfd:TimbreFiscalDigital")(0).Attributes("UUID").Value
+        Assert.Equal(id, CInt(csConexionBD.escalar(conexion, "SELECT IdCFDFacturas FROM timbre WHERE UUID=@u", "@u", uuid)))
+        Assert.NotNull(enEntrada(nombre & ".pdf"))
+        Assert.False(File.Exists(Path.Combine(buzon("Entrada"), "XML_PARCIAL", id & ".xml")))
+    End Sub
+End Class
