@@ -128,4 +128,43 @@ Friend Class CasoCfdi32
         Assert.NotNull(enEntrada(nombre & ".pdf"))
         Assert.False(File.Exists(Path.Combine(buzon("Entrada"), "XML_PARCIAL", id & ".xml")))
     End Sub
+    Public Sub FacturaTimbradaPorGuid()
+        Dim nombre = "", ruta = "", xml As XmlDocument = Nothing, addenda As XmlNode = Nothing
+        Dim id = prepara32(Layout32(rfc, serie), nombre, ruta, xml, addenda)
+        pon("procesaWSBralador", False)
+        pon("rutaWSBralador", UrlSustituto("EDICOM"))
+        llama("enviaAWSEdicom", New rfcDAL().getRFCByRFC(rfc, conexion), ruta, nombre, "x.txt", id, addenda, serie.Serie, 1L, "", xml, "FA")
+        Assert.Equal("A", status(id))
+        Assert.NotEqual("", CStr(csConexionBD.escalar(conexion, "SELECT idGUID FROM cfdfacturas WHERE IdCFDFacturas=@id", "@id", id)))
+        Assert.Equal(1, CInt(csConexionBD.escalar(conexion, "SELECT COUNT(*) FROM timbre WHERE IdCFDFacturas=@id", "@id", id)))
+        Assert.Contains("tfd:TimbreFiscalDigital", File.ReadAllText(enEntrada(nombre & ".xml")))
+        Assert.NotNull(enEntrada(nombre & ".pdf"))
+    End Sub
+
+    Public Sub FacturaDelFacturadorWeb()
+        Dim nombre = "", ruta = "", xml As XmlDocument = Nothing, addenda As XmlNode = Nothing
+        prepara32(Layout32(rfc, serie), nombre, ruta, xml, addenda, folioCero:=True)
+        Global.UtileriasBuzon.XML.csUtilsXML.actualizaAtributoEnCFDI(xml, "folio", "0")
+        Dim layout = Path.Combine(buzon("Pendientes"), "web.txt")
+        File.WriteAllText(layout, Layout32(rfc, serie) & "06|S" & vbLf)
+        pon("procesaWSBralador", False)
+        pon("procesaFacturadorWeb", True)
+        llama("enviaFacturadorWeb", New WSFacturadorService.FacturadorBE With {.facturaInmediato = True}, layout, xml, addenda, "", "FA",
+              app & "\CFDI\XsltSat\Version3_2\cadenaoriginal_3_2.xslt", New List(Of conceptosBE), UrlSustituto("FACTURADORWEB"))
+        Dim guardado = enEntrada("facturador-" & rfc & "_A0_" & Date.Now.ToString("yyyyMMdd") & "_FA.xml")
+        Assert.NotNull(guardado)
+        Assert.Contains("tfd:TimbreFiscalDigital", File.ReadAllText(guardado))
+        Assert.NotNull(enEntrada("web.txt"))
+        Assert.Equal(1, CInt(csConexionBD.escalar(conexion, "SELECT COUNT(*) FROM timbre t JOIN cfdfacturas c ON c.IdCFDFacturas=t.IdCFDFacturas WHERE c.RfcCont=@r", "@r", rfc)))
+    End Sub
+
+    Public Sub LayoutConSerieDesconocidaVaAErroneos()
+        Dim layout = Path.Combine(buzon("Pendientes"), "malo.txt")
+        Directory.CreateDirectory(buzon("Pendientes"))
+        File.WriteAllText(layout, Layout32(rfc, serie).Replace("01|FA|3.2|A|", "01|FA|3.2|ZZ|"))
+        llama("procesaLayoutLocal_CFDI_3_2", layout, "3.2")
+        Assert.True(File.Exists(Path.Combine(buzon("Erroneos"), "malo.txt")))
+        Assert.Equal({"ERROR", "La Serie ZZ no se encontro registrada, favor de verificar.", "ZZ", "", ""},
+                     File.ReadAllLines(Path.Combine(buzon("Entrada"), "TXTRESPUESTA", "ZZ__R.txt")))
+    End Sub
 End Class

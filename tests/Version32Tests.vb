@@ -6,4 +6,21 @@ Public Class Version32Tests
     Public Sub FacturaTimbradaConBralador()
         EnServicio32.Corre()
     End Sub
+    ''' <summary>The same through the GUID back end (EDICOM): session GUID stored, stamp requested by GUID, stored and filed.</summary>
+    <Fact>
+    Public Sub FacturaTimbradaPorGuid()
+        EnServicio32.Corre()
+    End Sub
+
+    ''' <summary>Facturador Web stamping at once: the layout goes to TXT, the CFDI is saved as facturador-...xml, stored with its stamp.</summary>
+    <Fact>
+    Public Sub FacturaDelFacturadorWeb()
+        EnServicio32.Corre()
+    End Sub
+
+    ''' <summary>A layout naming a serie the issuer does not have goes to Erroneos with its message in the response file.</summary>
+    <Fact>
+    Public Sub LayoutConSerieDesconocidaVaAErroneos()
+        EnServicio32.Corre()
+    End Sub
 End Class

@@ -93,8 +93,9 @@ Partial Public Class clsConnBralador
         Dim com As New commBraladorWS.csComunicacion(rutaWSBralador)
         Dim dal As New cfdDAL, utils As New csUtilsCFDI2
         Try
+            ' The equipment key of the licence record (the callers already checked it with validEquipo).
             Dim equipo As equipoBE = New equipoDAL().getEquipo(conexion)
-            If com.getLoginWS(rfc.Rfc, RijndaelSimple.desencriptaDefault(rfc.Contrasena), equipo.Clave, serie, msg, guid) AndAlso
+            If com.getLoginWS(rfc.Rfc, RijndaelSimple.desencriptaDefault(rfc.Contrasena), If(equipo Is Nothing, "", equipo.Clave), serie, msg, guid) AndAlso
                (esRetencion OrElse dal.ingresaGUID(id, conexion, guid)) AndAlso com.enviaCFDParaTimbrar(guid, xml, msg) Then
                 If esRetencion Then dal.cambiaStatusRet(id, conexion, "A") Else dal.cambiaStatus(id, conexion, "A")
                 timbre = utils.pedirTimbrado(guid, msg, rutaWSBralador)

@@ -30,7 +30,7 @@ Public Class TimbradoGuid
             Case "enviaCFD"
                 Dim doc As New XmlDocument
                 Try
-                    doc.LoadXml(Encoding.UTF8.GetString(Convert.FromBase64String(m.Texto("xml"))))
+                    doc.Load(New MemoryStream(Convert.FromBase64String(m.Texto("xml"))))
                 Catch ex As Exception
                     Throw New FallaSoap("301|XML mal formado: " & ex.Message)
                 End Try
