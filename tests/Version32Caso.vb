@@ -167,4 +167,111 @@ Friend Class CasoCfdi32
         Assert.Equal({"ERROR", "La Serie ZZ no se encontro registrada, favor de verificar.", "ZZ", "", ""},
                      File.ReadAllLines(Path.Combine(buzon("Entrada"), "TXTRESPUESTA", "ZZ__R.txt")))
     End Sub
+    Public Sub FacturaPendienteSeRecuperaPorHash()
+        Dim nombre = "", ruta = "", xml As XmlDocument = Nothing, addenda As XmlNode = Nothing, msg = ""
+        Dim id = prepara32(Layout32(rfc, serie), nombre, ruta, xml, addenda)
+        ' stamped, but its answer lost: the stamping service answers 307 to a second send
+        Assert.True(New WSBralador.conectaWS(CStr(campo("rutaWSBralador"))).GetTimbre(rfc, "pass", msg, New MemoryStream(Text.Encoding.UTF8.GetBytes(xml.OuterXml)),
+                                                                                     id & ".xml", "A", "", "").IsTimbrado, msg)
+        Call New csUtilsCFDxml().cambiaCodigoError(id, "307", conexion, "307|El comprobante contiene un timbre previo")
+        llama("enviaPendientesWsBRALADOR", New Object() {Nothing})
+        Assert.Equal("A", status(id))
+        Assert.Contains("tfd:TimbreFiscalDigital", File.ReadAllText(enEntrada(nombre & ".xml")))
+        Assert.Equal(1, CInt(csConexionBD.escalar(conexion, "SELECT COUNT(*) FROM timbre WHERE IdCFDFacturas=@id", "@id", id)))
+    End Sub
+
+    Public Sub FacturaPendienteConGuidSeTimbra()
+        Dim nombre = "", ruta = "", xml As XmlDocument = Nothing, addenda As XmlNode = Nothing, msg = "", guid = ""
+        Dim id = prepara32(Layout32(rfc, serie), nombre, ruta, xml, addenda)
+        pon("procesaWSBralador", False)
+        pon("rutaWSBralador", UrlSustituto("EDICOM"))
+        ' the session was opened and kept before the send failed
+        Assert.True(New commBraladorWS.csComunicacion(CStr(campo("rutaWSBralador"))).getLoginWS(rfc, "pass", "", "A", msg, guid), msg)
+        Call New cfdDAL().ingresaGUID(id, conexion, guid)
+        llama("enviaPendientes")
+        Assert.Equal("A", status(id))
+        Assert.Contains("tfd:TimbreFiscalDigital", File.ReadAllText(enEntrada("*-" & rfc & "_A1_*_FA.xml")))
+        Assert.NotNull(enEntrada("*-" & rfc & "_A1_*_FA.pdf"))
+    End Sub
+
+    Public Sub NominaXmlSeTimbraYArchiva()
+        Dim comp As New version3_2.Comprobante, msg = "", cont = True, addenda As XmlNode = Nothing, cadena = "", fb As WSFacturadorService.FacturadorBE = Nothing, f(11) As Boolean
+        Dim layout = Path.Combine(raiz, "n.txt")
+        File.WriteAllText(layout, Layout32(rfc, serie))
+        csUtilsNOTACFDI.esNotaValidaVersion3_X(comp, layout, msg, cont, addenda, conexion, New regimenBE With {.Regimen = "Regimen General"}, cadena, fb, New List(Of conceptosBE), True,
+            New Nomina.Nomina, New Detallista.detallista, "", f(0), f(1), f(2), f(3), f(4), f(5), f(6), f(7), f(8), f(9), f(10), f(11), "1.0")
+        comp.folio = "5"
+        Dim xml = New Global.UtileriasBuzon.XML.csUtilsXML().formaXmlBaseCFDI_Version3_X(comp, Date.Now, False, False, False, False, False, False, False, False, False, True, False, False, msg)
+        Dim complemento = CType(xml.DocumentElement.AppendChild(xml.CreateElement("cfdi", "Complemento", version3_2.Comprobante.Ns)), XmlElement)
+        Dim nomina = CType(complemento.AppendChild(xml.CreateElement("nomina12", "Nomina", "http://www.sat.gob.mx/nomina12")), XmlElement)
+        nomina.SetAttribute("FechaPago", "2026-12-15")
+        Dim receptor = CType(nomina.AppendChild(xml.CreateElement("nomina12", "Receptor", "http://www.sat.gob.mx/nomina12")), XmlElement)
+        receptor.SetAttribute("Departamento", "Ventas")
+        CType(receptor.AppendChild(xml.CreateElement("nomina12", "SubContratacion", "http://www.sat.gob.mx/nomina12")), XmlElement).SetAttribute("RfcLabora", "XAXX010101000")
+        Directory.CreateDirectory(buzon("Pendientes"))
+        xml.Save(Path.Combine(buzon("Pendientes"), "nomina.xml"))
+        llama("timbraXmlNomina", Path.Combine(buzon("Pendientes"), "nomina.xml"), "XML", equipo)
+        Dim id = CInt(csConexionBD.escalar(conexion, "SELECT IdCFDFacturas FROM cfdfacturas WHERE RfcCont=@r AND TipoDocto='RN' AND Status='A'", "@r", rfc))
+        Dim nombre = rfc & "_CFDi_A_5_" & comp.fecha.Substring(0, 10).Replace("-", "")
+        Assert.Contains(Path.Combine("Ventas", "XAXX010101000", "XML"), enEntrada(nombre & ".xml").Replace("\", Path.DirectorySeparatorChar))
+        Assert.NotNull(enEntrada("nomina_" & id & ".xml"))
+        Assert.False(File.Exists(Path.Combine(buzon("Pendientes"), "nomina.xml")))
+    End Sub
+
+    ' ---- retention jobs ----
+
+    ''' <summary>A retention layout taken as far as procesaLayoutLocal_Retencion takes it before sending (as prepara32).</summary>
+    Public Function preparaRetencion(ByRef nombre As String, ByRef ruta As String, ByRef xml As XmlDocument) As Integer
+        Dim layout = Path.Combine(buzon("Pendientes"), "ret" & Guid.NewGuid.ToString("N").Substring(0, 6) & ".txt")
+        Directory.CreateDirectory(buzon("Pendientes"))
+        File.WriteAllText(layout, LayoutRetencion(rfc, serie))
+        Dim ret As New Retenciones, msg = "", cadena = "", folioTexto = ""
+        Assert.True(csUtilsNOTACFDI.esNotaValidaRetencion(ret, layout, msg, cadena, True, folioTexto), msg)
+        Dim folio = serie.obtenFolioLocal(conexion, "", msg)
+        xml = ValidaLayout_GeneraXml.GeneraXML_Retencion(msg, cadena, folio, app & "\CFDI\XsltSat\Version3_2\retenciones.xslt", app & "\CFDI\Xsd\retencionpagov1.xsd",
+            "", "", "", "", "", "", "", "", "", "", "", serie, ret, folioTexto, "")
+        Assert.True(xml IsNot Nothing, msg)
+        nombre = csUtilsCFD.formaNombreEnvio(xml)
+        Dim args As Object() = {"", rfc, "RE", serie.Serie, "R"}
+        llama("GeneraBuzon", args)
+        ruta = CStr(args(0))
+        Dim id = New csUtilsCFDxml().almacenaRetencionenBD(xml, msg, "RE", Path.GetFileName(layout), conexion, cadena, app & "\CFDI\XsltSat\Version3_2\retenciones.xslt", serie.Serie, folio)
+        Assert.True(id > 0, msg)
+        xml.Save(Path.Combine(buzon("Entrada"), "XML_PARCIAL", id & ".xml"))
+        File.Move(layout, Path.Combine(buzon("Entrada"), "TXT_PARCIAL", Path.GetFileName(layout)))
+        Return id
+    End Function
+
+    Private Function statusRet(ByVal id As Integer) As String
+        Return CStr(csConexionBD.escalar(conexion, "SELECT Status FROM retenciones WHERE IdRetenciones=@id", "@id", id))
+    End Function
+
+    Public Sub RetencionTimbradaYArchivada()
+        Dim nombre = "", ruta = "", xml As XmlDocument = Nothing
+        Dim id = preparaRetencion(nombre, ruta, xml)
+        llama("enviaAWSBraladorRetencion", New rfcDAL().getRFCByRFC(rfc, conexion), ruta, nombre, "x.txt", id, Nothing, serie.Serie, 1L, "RE", equipo)
+        Assert.Equal("A", statusRet(id))
+        Assert.Equal(1, CInt(csConexionBD.escalar(conexion, "SELECT COUNT(*) FROM timbreret WHERE IdRetenciones=@id", "@id", id)))
+        Assert.Contains(Path.Combine("Retenciones", "XML"), enEntrada(nombre & ".xml").Replace("\", Path.DirectorySeparatorChar))
+        Assert.NotNull(enEntrada(nombre & ".pdf"))
+    End Sub
+
+    Public Sub RetencionPendienteSeRecuperaPorHash()
+        Dim nombre = "", ruta = "", xml As XmlDocument = Nothing, msg = ""
+        Dim id = preparaRetencion(nombre, ruta, xml)
+        Assert.True(New WSBraladorRetencion.conectaWS(CStr(campo("rutaWSRetencion"))).GetTimbre(rfc, "pass", msg, New MemoryStream(Text.Encoding.UTF8.GetBytes(xml.OuterXml)),
+                                                                                             id & ".xml", "A", "").IsTimbrado, msg)
+        Call New csUtilsCFDxml().cambiaCodigoErrorRetencion(id, "307", conexion, "307|El comprobante contiene un timbre previo")
+        llama("enviaPendientesWsRETENCIONES")
+        Assert.Equal("A", statusRet(id))
+        Assert.Contains("tfd:TimbreFiscalDigital", File.ReadAllText(enEntrada(nombre & ".xml")))
+    End Sub
+    Public Sub RetencionConSerieDesconocidaVaAErroneos()
+        Dim layout = Path.Combine(buzon("Pendientes"), "retmala.txt")
+        Directory.CreateDirectory(buzon("Pendientes"))
+        File.WriteAllText(layout, LayoutRetencion(rfc, serie).Replace("01|RE|R||A|", "01|RE|R||ZZ|"))
+        llama("procesaLayoutLocal_Retencion", layout, "1.0")
+        Assert.True(File.Exists(Path.Combine(buzon("Erroneos"), "retmala.txt")))
+        Assert.Contains("La Serie ZZ no se encontro registrada", File.ReadAllText(Directory.GetFiles(Path.Combine(buzon("Entrada"), "TXTRESPUESTA")).Single))
+    End Sub
 End Class

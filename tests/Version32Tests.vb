@@ -23,4 +23,21 @@ Public Class Version32Tests
     Public Sub LayoutConSerieDesconocidaVaAErroneos()
         EnServicio32.Corre()
     End Sub
+    ''' <summary>Pending pass (Bralador): a 3.2 invoice whose stamp answer was lost (code 307) gets its stamp by hash and is filed.</summary>
+    <Fact>
+    Public Sub FacturaPendienteSeRecuperaPorHash()
+        EnServicio32.Corre()
+    End Sub
+
+    ''' <summary>Pending pass (GUID back end): an invoice whose session GUID is stored is sent again, stamped and filed.</summary>
+    <Fact>
+    Public Sub FacturaPendienteConGuidSeTimbra()
+        EnServicio32.Corre()
+    End Sub
+
+    ''' <summary>A payroll CFDI XML in Pendientes: sealed, stored as RN, stamped and filed under month\week\department\RfcLabora.</summary>
+    <Fact>
+    Public Sub NominaXmlSeTimbraYArchiva()
+        EnServicio32.Corre()
+    End Sub
 End Class
