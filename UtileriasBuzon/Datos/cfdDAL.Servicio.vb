@@ -16,25 +16,8 @@ Namespace UtileriasBuzon
                                         "@r", rfc, "@s", serie, "@f", folio) IsNot Nothing
         End Function
 
-        Public Shared Function getInformacionEsttusCfdi(ByVal conexion As String, ByVal info As InfoVerificaTimbrado) As Boolean
-            Throw New NotImplementedException("issue 9")
-        End Function
-
         Public Function eliminaCFDI(ByVal id As Integer, ByVal conexion As String) As Boolean
             Throw New NotImplementedException("issue 8")
         End Function
-
-        Public Function getFolioByIdCFDFacturas(ByVal id As Integer, ByVal conexion As String) As resultadoBE
-            Throw New NotImplementedException("issue 7")
-        End Function
-
-        Public Function getResultadoByIdCFDFacturas(ByVal id As Integer, ByVal conexion As String) As resultadoBE
-            Throw New NotImplementedException("issue 7")
-        End Function
-
-        Public Function verStatusFacturaCFDI_33(ByVal id As Integer, ByVal conexion As String) As String
-            Throw New NotImplementedException("issue 7")
-        End Function
-
     End Class
 End Namespace
