@@ -118,7 +118,7 @@ Friend Class CasoCfdi32
 
     Public Sub FacturaTimbradaConBralador()
         Dim nombre = "", ruta = "", xml As XmlDocument = Nothing, addenda As XmlNode = Nothing
-        Dim id = prepara32(Layout32(rfc, serie), nombre, ruta, xml, addenda)
+        Dim id = prepara32(Layout32(rfc, serie) & "05|<Entrega RutaTxt=""" & raiz & "/copia/""/>" & vbLf, nombre, ruta, xml, addenda)
         llama("enviaAWSBralador", New rfcDAL().getRFCByRFC(rfc, conexion), ruta, nombre, "x.txt", id, addenda, serie.Serie, 1L, "FA", equipo)
         Assert.Equal("A", status(id))
         Dim timbrado As New XmlDocument
@@ -127,6 +127,9 @@ Friend Class CasoCfdi32
         Assert.Equal(id, CInt(csConexionBD.escalar(conexion, "SELECT IdCFDFacturas FROM timbre WHERE UUID=@u", "@u", uuid)))
         Assert.NotNull(enEntrada(nombre & ".pdf"))
         Assert.False(File.Exists(Path.Combine(buzon("Entrada"), "XML_PARCIAL", id & ".xml")))
+        ' the response file, and its copy where the addenda asks
+        Assert.Equal(uuid, File.ReadAllLines(Path.Combine(buzon("Entrada"), "TXTRESPUESTA", "A_1_R.txt"))(0))
+        Assert.True(File.Exists(Path.Combine(raiz, "copia", "A_1_R.txt")))
     End Sub
     Public Sub FacturaTimbradaPorGuid()
         Dim nombre = "", ruta = "", xml As XmlDocument = Nothing, addenda As XmlNode = Nothing
