@@ -15,12 +15,5 @@ Namespace UtileriasBuzon
             Return valor
         End Function
 
-        Public Shared Function formaNombreCFDI(ByVal rutaLayout As String, ByVal xml As XmlDocument) As String
-            Throw New NotImplementedException("issue 8")
-        End Function
-
-        Public Shared Function formaNombreEnvio(ByVal xml As XmlDocument) As String
-            Throw New NotImplementedException("issue 8")
-        End Function
     End Class
 End Namespace

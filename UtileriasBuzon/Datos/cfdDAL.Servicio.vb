@@ -16,32 +16,7 @@ Namespace UtileriasBuzon
                                         "@r", rfc, "@s", serie, "@f", folio) IsNot Nothing
         End Function
 
-        Public Function cambiaStatusRet(ByVal id As Integer, ByVal conexion As String, ByVal status As String) As Boolean
-            Throw New NotImplementedException("issue 8")
-        End Function
-
-        Public Function actualizaEnvioRet(ByVal envio As String, ByVal resguardo As String, ByVal id As Integer, ByVal conexion As String) As Boolean
-            Throw New NotImplementedException("issue 8")
-        End Function
-
         Public Function eliminaCFDI(ByVal id As Integer, ByVal conexion As String) As Boolean
-            Throw New NotImplementedException("issue 8")
-        End Function
-
-        Public Function ingresaGUID(ByVal id As Integer, ByVal conexion As String, ByVal guid As String) As Boolean
-            Throw New NotImplementedException("issue 8")
-        End Function
-
-        Public Function verStatusFactura(ByVal rfc As String, ByVal serie As String, ByVal fechaAprob As Date, ByVal folio As String, ByVal noAprob As String,
-                                         ByVal conexion As String) As String
-            Throw New NotImplementedException("issue 8")
-        End Function
-
-        Public Function verStatusFacturaCFDI(ByVal rfc As String, ByVal serie As String, ByVal fechaAprob As Date, ByVal noAprob As String, ByVal conexion As String) As String
-            Throw New NotImplementedException("issue 8")
-        End Function
-
-        Public Function verStatusFacturaRet(ByVal rfc As String, ByVal fecha As Date, ByVal folio As String, ByVal conexion As String) As String
             Throw New NotImplementedException("issue 8")
         End Function
     End Class

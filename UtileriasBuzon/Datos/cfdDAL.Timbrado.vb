@@ -5,7 +5,7 @@ Namespace UtileriasBuzon
 
         ''' <summary>Comprobantes con el status dado (P pendientes de timbrar, D facturas globales depositadas).</summary>
         Public Function getCFDIsForTimbre(ByVal status As String, ByVal conexion As String) As DataTable
-            Return csConexionBD.consulta(conexion, "SELECT * FROM cfdfacturas WHERE Status = @status ORDER BY IdCFDFacturas", "@status", status)
+            Return csConexionBD.consulta(conexion, "SELECT *, Version AS VersionCfdi FROM cfdfacturas WHERE Status = @status ORDER BY IdCFDFacturas", "@status", status)
         End Function
 
         Public Function cambiaStatus(ByVal idCFDI As Integer, ByVal conexion As String, ByVal status As String) As Boolean
