@@ -79,6 +79,7 @@ Public Module CancelacionComun
         Dim id = csConexionBD.inserta(Conexion, "INSERT INTO retenciones (RFCEmisor, Serie, Folio, Fecha, TipoDocto, Version, Status) VALUES (@r, @s, @f, @d, 'RE', '1.0', 'A')",
                                       "@r", e.Rfc, "@s", serie, "@f", folio.ToString(), "@d", fecha)
         csConexionBD.ejecuta(Conexion, "INSERT INTO timbreret (IdRetenciones, UUID, Version, FechaTimbrado) VALUES (@i, @u, '1.0', NOW())", "@i", id, "@u", uuid)
+        Directory.CreateDirectory(Path.Combine(e.Buzon("Entrada"), "XML"))
         File.WriteAllText(Path.Combine(e.Buzon("Entrada"), "XML", String.Format("{0}_CFDi_{1}_{2}_{3:yyyyMMdd}.xml", e.Rfc, serie, folio, fecha)), xml)
         Return uuid
     End Function
