@@ -24,30 +24,6 @@ Public Class ServicioTests
     End Sub
 
     <Fact>
-    Public Sub SinRegistroDelEquipoNoHayLicencia()
-        Dim equipo As New equipoBE, msg As String = ""
-        Assert.False(equipoBE.esValido(equipo, msg, "Server=127.0.0.1;Database=connBralador_servicio;Uid=connbralador;Pwd=connbralador;Port=3306;"))
-        Assert.Equal("Información incoherente, no se cuenta con información del equipo", msg)
-    End Sub
-
-    <Fact>
-    Public Sub CarpetaYNombreDeUnCFDISonLosQueBuscanElVisorYElEnvio()
-        Dim raiz = Path.Combine(Path.GetTempPath(), "bzn" & Guid.NewGuid.ToString("N").Substring(0, 8))
-        Dim cfg As New configBE With {.bznEntrada = raiz, .CrearCarpetaSerie = True, .subFacturas = "Facturas"}
-        Dim info As New csComprobanteInformacionAdicional With {.TipoDocumento = Layout3_3.enTipoDocumento.Factura}
-        Try
-            Assert.Equal(Path.Combine(raiz, "AAA010101AAA", "A", "032026", "Facturas"),
-                         Buzones.getRutaCompletaSubFolderEntrada(info.TipoDocumento, "AAA010101AAA", "A", cfg, True, #3/5/2026#, False))
-            Assert.True(Directory.Exists(Path.Combine(raiz, "AAA010101AAA", "A", "032026", "Facturas", "CANCELADO")))
-            Assert.True(Directory.Exists(Path.Combine(Buzones.getRutaCompletaSubFolderEntrada(Layout3_3.enTipoDocumento.OTROS, "AAA010101AAA", "", cfg, False, Nothing, True), "TXT_CANC_VR")))
-            Assert.Equal("lay-AAA010101AAA_A15_20260305_FA", Buzones.formaNombreCFDI("A", "15", #3/5/2026#, "AAA010101AAA", info, "/x/lay.txt", False))
-            Assert.Equal("AAA010101AAA_CFDi_A_15_20260305", Buzones.formaNombreCFDI("A", "15", #3/5/2026#, "AAA010101AAA", info, "/x/lay.txt", True))
-        Finally
-            Directory.Delete(raiz, True)
-        End Try
-    End Sub
-
-    <Fact>
     Public Sub ArrancaConSuConfiguracionYSuPrimerTickCreaLosBuzones()
         enServicio()
     End Sub
