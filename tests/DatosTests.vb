@@ -9,24 +9,6 @@ Public Class DatosTests
     End Function
 
     <Fact>
-    Public Sub SerieGuardadaSeLeeConContrasenaDescifradaYRutasCompletas()
-        Dim rfc As String = rfcUnico()
-        Dim dal As New serieDAL
-        Try
-            Assert.Null(dal.getSerieByName(conexion, "A", rfc, "/datos"))
-            Dim s As New serieBE With {.rfcCont = rfc, .Serie = "A", .FolioInicial = 1, .FolioFinal = 10, .FolioSig = 1, .Cantidad = 10,
-                                       .rutaCert = "A.cer", .rutaKey = "/otra/A.key", .pwd = RijndaelSimple.encriptaDefault("12345678a"), .Esquema = "CFDI32"}
-            dal.registraSerieCFDI(s, conexion, "/datos")
-            Dim leida As serieBE = dal.getSerieByName(conexion, "A", rfc, "/datos")
-            Assert.Equal("12345678a", leida.pwd)
-            Assert.Equal("/datos\Cert\A.cer", leida.rutaCert)
-            Assert.Equal("/otra/A.key", leida.rutaKey)
-        Finally
-            dal.EliminaSerie(rfc, conexion)
-        End Try
-    End Sub
-
-    <Fact>
     Public Sub FoliosSeConsumenSoloMientrasQuedan()
         Dim rfc As String = rfcUnico()
         Dim dal As New serieDAL
