@@ -9,22 +9,18 @@ Imports UtileriasBuzon
 Public Class frmVisor
     Private conexion As String
 
-    ''' <summary>Deposit paths read from the addenda by ObtieneRutasDeposito.</summary>
-    Public Shared Property RutaXmlDeposito As String = ""
+    ''' <summary>Deposit path of the PDF read from the addenda by ObtieneRutasDeposito.</summary>
     Public Shared Property RutaPdfDeposito As String = ""
-    Public Shared Property RutaTxtDeposito As String = ""
 
 #Region "Ayudas compartidas"
     ''' <summary>
-    ''' Reads RutaXml, RutaPdf and RutaTxt of the first child of the first addenda node. Missing or
-    ''' empty attributes keep the old values; errors are ignored.
+    ''' Reads RutaPdf of the first child of the first addenda node. A missing or empty attribute
+    ''' keeps the old value; errors are ignored.
     ''' </summary>
     Public Shared Sub ObtieneRutasDeposito(ByVal nodeList As System.Xml.XmlNodeList)
         Try
             Dim nodo As System.Xml.XmlNode = nodeList.Item(0).ChildNodes.Item(0)
-            If nodo.Attributes("RutaXml") IsNot Nothing AndAlso nodo.Attributes("RutaXml").Value <> "" Then RutaXmlDeposito = nodo.Attributes("RutaXml").Value
             If nodo.Attributes("RutaPdf") IsNot Nothing AndAlso nodo.Attributes("RutaPdf").Value <> "" Then RutaPdfDeposito = nodo.Attributes("RutaPdf").Value
-            If nodo.Attributes("RutaTxt") IsNot Nothing AndAlso nodo.Attributes("RutaTxt").Value <> "" Then RutaTxtDeposito = nodo.Attributes("RutaTxt").Value
         Catch ex As Exception
         End Try
     End Sub
