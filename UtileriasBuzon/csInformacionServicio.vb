@@ -8,7 +8,6 @@ Namespace UtileriasBuzon
         Public ReadOnly Property RutaXsdCfdi3_3 As String
         Public ReadOnly Property RutaXsltCfdi3_3 As String
         Public ReadOnly Property RutaOpenssl As String
-        Public ReadOnly Property VersionServicio As String
 
         Public Sub New(ByVal ruta As String, ByVal conexion As String, ByVal rutaAplicacion As String, ByVal conexionCatalogosSAT As String,
                        ByVal rutaXsdCfdi3_3 As String, ByVal rutaXsltCfdi3_3 As String, ByVal rutaOpenssl As String, ByVal versionServicio As String)
@@ -19,7 +18,6 @@ Namespace UtileriasBuzon
             Me.RutaXsdCfdi3_3 = If(rutaXsdCfdi3_3, "")
             Me.RutaXsltCfdi3_3 = If(rutaXsltCfdi3_3, "")
             Me.RutaOpenssl = If(rutaOpenssl, "")
-            Me.VersionServicio = If(versionServicio, "")
         End Sub
 
         ''' <summary>Esquema del Timbre Fiscal Digital 1.1, junto al del CFDI 3.3.</summary>
