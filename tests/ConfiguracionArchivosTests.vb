@@ -48,21 +48,11 @@ Public Class ConfiguracionArchivosTests
                        End Sub)
     End Sub
 
-    ''' <summary>Runs openssl (the test's certificates are made, never committed).</summary>
-    Private Shared Sub openssl(argumentos As String)
-        Using p As Process = Process.Start(New ProcessStartInfo("openssl", argumentos) With {.UseShellExecute = False, .RedirectStandardError = True})
-            Dim errores As String = p.StandardError.ReadToEnd()
-            p.WaitForExit()
-            Assert.True(p.ExitCode = 0, errores)
-        End Using
-    End Sub
-
     <Fact>
     Public Sub ElPfxSeGeneraConElCsdDelRfcYSeRegistra()
         conRfcYCarpeta(Sub(rfc, carpeta)
-                           Dim cer As String = IO.Path.Combine(carpeta, "csd.cer"), key As String = IO.Path.Combine(carpeta, "csd.key"), pem As String = IO.Path.Combine(carpeta, "csd.pem")
-                           openssl("req -x509 -newkey rsa:2048 -nodes -keyout """ & pem & """ -days 30 -outform DER -out """ & cer & """ -set_serial 0x3330303031303030303030353030303030303034 -subj ""/CN=EMPRESA DE PRUEBA/x500UniqueIdentifier=" & rfc & """")
-                           openssl("pkcs8 -topk8 -v2 des3 -in """ & pem & """ -outform DER -out """ & key & """ -passout pass:12345678a")
+                           Dim csdRfc As String() = Csd(rfc, "12345678a", carpeta, "30001000000500000004")
+                           Dim cer As String = csdRfc(0), key As String = csdRfc(1)
                            Call New serieDAL().registraSerieCFDI(New serieBE With {.rfcCont = rfc, .Serie = "A", .FolioInicial = 1, .FolioFinal = 10}, conexion, carpeta)
                            ' The key check runs openssl.exe from the program folder, which under the test host is the host's own.
                            Dim programa As String = Application.StartupPath

@@ -166,10 +166,8 @@ Friend Class CasoServicio
 
     Public Sub UnaRetencionPendienteSeRechazaPorLicenciaConBitacoraYRespuesta()
         Dim serie As String = "R" & Guid.NewGuid.ToString("N").Substring(0, 6).ToUpper
-        Dim cer = Path.Combine(raiz, "csd.cer"), key = Path.Combine(raiz, "csd.key"), pem = Path.Combine(raiz, "csd.pem")
         Directory.CreateDirectory(raiz)
-        openssl(String.Format("req -x509 -newkey rsa:2048 -nodes -keyout {0} -days 30 -subj /CN=PRUEBA/x500UniqueIdentifier={1} -set_serial 0x3330303031303030303030333030303233373038 -outform DER -out {2}", pem, rfc, cer))
-        openssl(String.Format("pkcs8 -topk8 -in {0} -outform DER -v2 des3 -passout pass:12345678a -out {1}", pem, key))
+        Dim csdRfc = Csd(rfc, "12345678a", raiz, "30001000000300023708"), cer = csdRfc(0), key = csdRfc(1)
         Try
             Call New rfcDAL().registraRfc(New rfcBE With {.Rfc = rfc, .CreaTxtResp = True, .ProcesaUTF8 = True}, conexion)
             Call New serieDAL().registraSerie(New serieBE With {.rfcCont = rfc, .Serie = serie, .Cantidad = 10, .FolioSig = 1, .noCertificado = "30001000000300023708",
@@ -199,13 +197,5 @@ Friend Class CasoServicio
             Assert.Contains(" - El archivo es Layout de " & rutina & Environment.NewLine, log())
         Next
         Assert.Empty(Directory.GetFiles(buzon("Pendientes")))
-    End Sub
-
-    Private Shared Sub openssl(ByVal argumentos As String)
-        Using p = Process.Start(New ProcessStartInfo("openssl", argumentos) With {.UseShellExecute = False, .RedirectStandardError = True})
-            p.StandardError.ReadToEnd()
-            p.WaitForExit()
-            Assert.Equal(0, p.ExitCode)
-        End Using
     End Sub
 End Class
