@@ -3,8 +3,8 @@ Imports System.Windows.Forms
 Imports UtileriasBuzon
 
 ''' <summary>
-''' Helpers of the viewer's tests: documents of a test's own RFC in the database, the controls of
-''' a form, and the answers a user gives to the windows that open (Mono's message boxes and dialogs).
+''' Helpers of the viewer's tests: documents of a test's own RFC in the database, and the answers a
+''' user gives to the windows that open (Mono's message boxes and dialogs).
 ''' </summary>
 Public Module VisorAyudas
 
@@ -43,11 +43,6 @@ Public Module VisorAyudas
         SqlVisor("DELETE FROM rfc WHERE Rfc=@r", "@r", rfc)
         If serie <> "" Then SqlVisor("DELETE FROM bitacora WHERE Serie=@s", "@s", serie)
     End Sub
-
-    ''' <summary>A control or menu item of the form, by its designer name.</summary>
-    Public Function Ctl(Of T)(ByVal f As Form, ByVal nombre As String) As T
-        Return CType(f.GetType.GetProperty(nombre, BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), T)
-    End Function
 
     ''' <summary>
     ''' Runs accion while a timer answers the windows it opens: each message box with Yes (or OK),

@@ -17,30 +17,30 @@ Public Class VisorTests
             InsertaCfdi(rfc, "VY", 1, #12/5/2026 12:00:00 PM#, "A")
             Responde(Sub()
                          f.Show()
-                         Dim grid As DataGridView = Ctl(Of DataGridView)(f, "dgvCfd")
-                         Dim buscar As Button = Ctl(Of Button)(f, "btnBuscar")
-                         Ctl(Of ComboBox)(f, "cmbRfc").SelectedValue = rfc
+                         Dim grid As DataGridView = Dialogos.Campo(Of DataGridView)(f, "dgvCfd")
+                         Dim buscar As Button = Dialogos.Campo(Of Button)(f, "btnBuscar")
+                         Dialogos.Campo(Of ComboBox)(f, "cmbRfc").SelectedValue = rfc
                          buscar.PerformClick()
                          Assert.Equal(3, grid.Rows.Count)
-                         Ctl(Of ComboBox)(f, "cmbStatus").SelectedValue = "C"
+                         Dialogos.Campo(Of ComboBox)(f, "cmbStatus").SelectedValue = "C"
                          buscar.PerformClick()
                          Assert.Equal(2L, CLng(grid.Rows(0).Cells("Folio").Value))
                          Assert.Equal(1, grid.Rows.Count)
-                         Ctl(Of ComboBox)(f, "cmbStatus").SelectedValue = ""
-                         Ctl(Of ComboBox)(f, "cmbSerie").SelectedValue = "VY"
+                         Dialogos.Campo(Of ComboBox)(f, "cmbStatus").SelectedValue = ""
+                         Dialogos.Campo(Of ComboBox)(f, "cmbSerie").SelectedValue = "VY"
                          buscar.PerformClick()
                          Assert.Equal(1, grid.Rows.Count)
-                         Ctl(Of ComboBox)(f, "cmbSerie").SelectedValue = ""
-                         Dim desde As DateTimePicker = Ctl(Of DateTimePicker)(f, "dtpDesde"), hasta As DateTimePicker = Ctl(Of DateTimePicker)(f, "dtpHasta")
+                         Dialogos.Campo(Of ComboBox)(f, "cmbSerie").SelectedValue = ""
+                         Dim desde As DateTimePicker = Dialogos.Campo(Of DateTimePicker)(f, "dtpDesde"), hasta As DateTimePicker = Dialogos.Campo(Of DateTimePicker)(f, "dtpHasta")
                          desde.Value = #12/2/2026 3:00:00 PM# : desde.Checked = True
                          hasta.Value = #12/3/2026 8:00:00 AM# : hasta.Checked = True
                          buscar.PerformClick()
                          Assert.Equal("VX", grid.Rows(0).Cells("Serie").Value)
                          Assert.Equal(1, grid.Rows.Count)
-                         Ctl(Of ComboBox)(f, "cmbTipo").SelectedValue = "CR"
+                         Dialogos.Campo(Of ComboBox)(f, "cmbTipo").SelectedValue = "CR"
                          buscar.PerformClick()
                          Assert.Equal(0, grid.Rows.Count)
-                         Assert.Contains("No se encontraron", Ctl(Of ToolStripStatusLabel)(f, "lblEstado").Text)
+                         Assert.Contains("No se encontraron", Dialogos.Campo(Of ToolStripStatusLabel)(f, "lblEstado").Text)
                      End Sub)
         Finally
             f.Close()
@@ -65,8 +65,8 @@ Public Class VisorTests
             Dim mensajes As List(Of String) = Responde(Sub() f.ShowDialog(),
                                                        Function(v)
                                                            If Not TypeOf v Is frmCFDPreview Then Return False
-                                                           uuidMostrado = Ctl(Of TextBox)(v, "txtUUID").Text
-                                                           v.BeginInvoke(New Action(Sub() Ctl(Of Button)(v, "btnCancCFD").PerformClick()))
+                                                           uuidMostrado = Dialogos.Campo(Of TextBox)(v, "txtUUID").Text
+                                                           v.BeginInvoke(New Action(Sub() Dialogos.Campo(Of Button)(v, "btnCancCFD").PerformClick()))
                                                            Return True
                                                        End Function)
             Assert.Equal(uuid, uuidMostrado)
@@ -79,7 +79,7 @@ Public Class VisorTests
             mensajes = Responde(Sub() Call New frmCFDPreview(id, buzon).ShowDialog(),
                                 Function(v)
                                     If Not TypeOf v Is frmCFDPreview Then Return False
-                                    habilitado = Ctl(Of Button)(v, "btnCancCFD").Enabled
+                                    habilitado = Dialogos.Campo(Of Button)(v, "btnCancCFD").Enabled
                                     v.BeginInvoke(New Action(AddressOf v.Close))
                                     Return True
                                 End Function)
@@ -103,7 +103,7 @@ Public Class VisorTests
             Responde(Sub() Call New frmHistorialCancelacion(ConexionVisor, id).ShowDialog(),
                      Function(v)
                          If Not TypeOf v Is frmHistorialCancelacion Then Return False
-                         Dim grid As DataGridView = Ctl(Of DataGridView)(v, "dgvHist")
+                         Dim grid As DataGridView = Dialogos.Campo(Of DataGridView)(v, "dgvHist")
                          If grid.Rows.Count = 1 Then estatus = grid.Rows(0).Cells("EstatusCancelacion").Value
                          v.BeginInvoke(New Action(AddressOf v.Close))
                          Return True
@@ -132,8 +132,8 @@ Public Class VisorTests
                          Function(v)
                              If v Is f Then
                                  v.BeginInvoke(New Action(Sub()
-                                                              Ctl(Of ComboBox)(v, "cmbRfcCont").SelectedValue = rfc
-                                                              Ctl(Of Button)(v, "btnAceptar").PerformClick()
+                                                              Dialogos.Campo(Of ComboBox)(v, "cmbRfcCont").SelectedValue = rfc
+                                                              Dialogos.Campo(Of Button)(v, "btnAceptar").PerformClick()
                                                           End Sub))
                                  Return True
                              End If
@@ -158,15 +158,15 @@ Public Class VisorTests
             SqlVisor("INSERT INTO serie (rfcCont, Serie) VALUES (@r,@s)", "@r", rfc, "@s", serie)
             SqlVisor("INSERT INTO bitacora (Serie,Folio,Fecha,Estado,Mensaje) VALUES (@s,'1',@h1,'Timbrado',''),(@s,'2',@h2,'Timbrado',''),(@s,'5',@h3,'No recibido','Folio 5 no recibido')",
                 "@s", serie, "@h1", Today.AddHours(8), "@h2", Today.AddHours(9), "@h3", Today.AddDays(-3))
-            Dim mios As Func(Of Integer) = Function() Ctl(Of DataGridView)(f, "dgvBitacora").Rows.Cast(Of DataGridViewRow).Count(Function(r) CStr(r.Cells("Serie").Value) = serie)
+            Dim mios As Func(Of Integer) = Function() Dialogos.Campo(Of DataGridView)(f, "dgvBitacora").Rows.Cast(Of DataGridViewRow).Count(Function(r) CStr(r.Cells("Serie").Value) = serie)
             Dim intentos As Integer = 0
             Dim mensajes As List(Of String) = Responde(
                 Sub()
                     f.Show()
                     ' By dates: the pickers keep the time of day (14:00), the rows are at 8:00 and 9:00.
-                    Ctl(Of ToolStripMenuItem)(f, "mnuBitacora").PerformClick()
+                    Dialogos.Campo(Of ToolStripMenuItem)(f, "mnuBitacora").PerformClick()
                     Assert.Equal(2, mios())
-                    Ctl(Of ToolStripMenuItem)(f, "mnuBitacora").PerformClick()
+                    Dialogos.Campo(Of ToolStripMenuItem)(f, "mnuBitacora").PerformClick()
                     Assert.Equal(3, mios())
                 End Sub,
                 Function(v)
@@ -175,15 +175,15 @@ Public Class VisorTests
                     v.BeginInvoke(New Action(
                         Sub()
                             If intentos = 1 Then
-                                Ctl(Of DateTimePicker)(v, "dtpFechaDesde").Value = Today.AddHours(14)
-                                Ctl(Of DateTimePicker)(v, "dtpFechaHasta").Value = Today.AddHours(14)
+                                Dialogos.Campo(Of DateTimePicker)(v, "dtpFechaDesde").Value = Today.AddHours(14)
+                                Dialogos.Campo(Of DateTimePicker)(v, "dtpFechaHasta").Value = Today.AddHours(14)
                             Else
-                                Ctl(Of CheckBox)(v, "ChbFolios").Checked = True
-                                Ctl(Of ComboBox)(v, "CmbSeries").SelectedValue = serie
-                                Ctl(Of TextBox)(v, "TxtFolioDesde").Text = "1"
-                                Ctl(Of TextBox)(v, "TxtFolioHasta").Text = If(intentos = 2, "", "5")
+                                Dialogos.Campo(Of CheckBox)(v, "ChbFolios").Checked = True
+                                Dialogos.Campo(Of ComboBox)(v, "CmbSeries").SelectedValue = serie
+                                Dialogos.Campo(Of TextBox)(v, "TxtFolioDesde").Text = "1"
+                                Dialogos.Campo(Of TextBox)(v, "TxtFolioHasta").Text = If(intentos = 2, "", "5")
                             End If
-                            Ctl(Of Button)(v, "btnAceptar").PerformClick()
+                            Dialogos.Campo(Of Button)(v, "btnAceptar").PerformClick()
                         End Sub))
                     Return intentos <> 2
                 End Function)
@@ -205,19 +205,19 @@ Public Class VisorTests
             Responde(Sub()
                          ' Load creates the file; saving then rewrites it in the same process.
                          f.Show()
-                         Ctl(Of ToolStripMenuItem)(f, "mnuNotificaciones").PerformClick()
-                         Ctl(Of NumericUpDown)(f, "nudFrecuencia").Value = 15
-                         Ctl(Of NumericUpDown)(f, "nudDuracion").Value = 30
-                         Ctl(Of CheckBox)(f, "chkMostrarMes").Checked = True
-                         Ctl(Of Button)(f, "btnGuardarNotif").PerformClick()
+                         Dialogos.Campo(Of ToolStripMenuItem)(f, "mnuNotificaciones").PerformClick()
+                         Dialogos.Campo(Of NumericUpDown)(f, "nudFrecuencia").Value = 15
+                         Dialogos.Campo(Of NumericUpDown)(f, "nudDuracion").Value = 30
+                         Dialogos.Campo(Of CheckBox)(f, "chkMostrarMes").Checked = True
+                         Dialogos.Campo(Of Button)(f, "btnGuardarNotif").PerformClick()
                      End Sub)
             Dim leidas As New csUtilsNotificaciones
             Assert.True(leidas.NotificacionesActivadas)
             Assert.Equal(15, leidas.FrecuenciaMin)
             Assert.Equal(30, leidas.DuracionSeg)
             Assert.Equal("S", leidas.MostrarMes)
-            Ctl(Of CheckBox)(f, "chkNotificar").Checked = False
-            Ctl(Of Button)(f, "btnGuardarNotif").PerformClick()
+            Dialogos.Campo(Of CheckBox)(f, "chkNotificar").Checked = False
+            Dialogos.Campo(Of Button)(f, "btnGuardarNotif").PerformClick()
             leidas = New csUtilsNotificaciones
             Assert.False(leidas.NotificacionesActivadas)
             Assert.Equal("S", leidas.MostrarMes)
