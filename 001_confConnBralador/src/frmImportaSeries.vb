@@ -331,8 +331,8 @@ Public Class frmImportaSeries
                             ' copy happened above.
                             vSerie.rutaCert = ruta & "\Cert\" & vSerie.Id.ToString & ".cer"
                             vSerie.rutaKey = ruta & "\Cert\" & vSerie.Id.ToString & ".key"
-                            ' The password is saved exactly as typed, only after validaCertificado
-                            ' has accepted it against the key.
+                            ' The password typed is saved (serieDAL stores it encrypted), only after
+                            ' validaCertificado has accepted it against the key.
                             vSerie.pwd = txtPwd.Text
                             If serDAL.actualizaSerie(vSerie, conexion) Then
                                 MessageBox.Show("Los Certificados se registraron correctamente.", _
