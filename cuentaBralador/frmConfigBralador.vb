@@ -9,7 +9,7 @@ Imports System.IO
 Public Class frmConfigBralador
     Inherits Form
 
-    Private _claveEquipo, _descripcionEquipo, _rutaAplicacion, _urlSeries As String
+    Private _claveEquipo, _urlSeries As String
     Private _finalizado As Boolean = False
     Private _cuenta As Series.Cuenta
     Private _series As Series.Serie() = {}
@@ -20,8 +20,6 @@ Public Class frmConfigBralador
 
     Public Sub New(ByVal claveEquipo As String, ByVal descripcionEquipo As String, ByVal rutaAplicacion As String, ByVal urlSeries As String)
         _claveEquipo = claveEquipo
-        _descripcionEquipo = descripcionEquipo
-        _rutaAplicacion = rutaAplicacion
         _urlSeries = urlSeries
         Text = "Bralador :: Configuración de la cuenta (" & descripcionEquipo & ")"
         ClientSize = New Size(520, 300)
