@@ -54,21 +54,16 @@ Public Class ConfiguracionArchivosTests
                            Dim csdRfc As String() = Csd(rfc, "12345678a", carpeta, "30001000000500000004")
                            Dim cer As String = csdRfc(0), key As String = csdRfc(1)
                            Call New serieDAL().registraSerieCFDI(New serieBE With {.rfcCont = rfc, .Serie = "A", .FolioInicial = 1, .FolioFinal = 10}, conexion, carpeta)
-                           ' The key check runs openssl.exe from the program folder, which under the test host is the host's own.
-                           Dim programa As String = Application.StartupPath
-                           Dim sinOpenssl As Boolean = Not IO.File.Exists(IO.Path.Combine(programa, "openssl.exe")), sinCert As Boolean = Not IO.Directory.Exists(IO.Path.Combine(programa, "Cert"))
-                           If sinOpenssl Then IO.File.Copy("openssl.exe", IO.Path.Combine(programa, "openssl.exe"))
-                           Using d As New Dialogos, f As New confConnBralador.frmPFX
+                           ' The key check runs openssl.exe from the program folder: SeriesAyudas.Mensajes puts it there meanwhile.
+                           Using f As New confConnBralador.frmPFX
                                f.Show()
                                Dialogos.Campo(Of ComboBox)(f, "cmbRfc").SelectedValue = rfc
                                Dialogos.Campo(Of TextBox)(f, "txtCert").Text = cer
                                Dialogos.Campo(Of TextBox)(f, "txtKey").Text = key
                                Dialogos.Campo(Of TextBox)(f, "txtPwd").Text = "12345678a"
-                               Dialogos.Campo(Of Button)(f, "btnGuardar").PerformClick()
-                               Assert.True(d.Todo().StartsWith("Archivo generado de forma exitosa"), d.Todo())
+                               Dim textos As String = String.Join(" | ", Mensajes(AddressOf Dialogos.Campo(Of Button)(f, "btnGuardar").PerformClick))
+                               Assert.True(textos.StartsWith("Archivo generado de forma exitosa"), textos)
                            End Using
-                           If sinOpenssl Then IO.File.Delete(IO.Path.Combine(programa, "openssl.exe"))
-                           If sinCert Then IO.Directory.Delete(IO.Path.Combine(programa, "Cert"), True)
                            Dim registrado As pfxBE = New pfxDAL().getPFX(rfc, carpeta, conexion)
                            Assert.Equal("12345678a", RijndaelSimple.desencriptaDefault(registrado.Password))
                            Assert.True(New X509Certificate2(registrado.Ruta.Replace("\", "/"), "12345678a").HasPrivateKey)
