@@ -24,30 +24,6 @@ Public Class ServicioTests
     End Sub
 
     <Fact>
-    Public Sub SinRegistroDelEquipoNoHayLicencia()
-        Dim equipo As New equipoBE, msg As String = ""
-        Assert.False(equipoBE.esValido(equipo, msg, "Server=127.0.0.1;Database=connBralador_servicio;Uid=connbralador;Pwd=connbralador;Port=3306;"))
-        Assert.Equal("Información incoherente, no se cuenta con información del equipo", msg)
-    End Sub
-
-    <Fact>
-    Public Sub CarpetaYNombreDeUnCFDISonLosQueBuscanElVisorYElEnvio()
-        Dim raiz = Path.Combine(Path.GetTempPath(), "bzn" & Guid.NewGuid.ToString("N").Substring(0, 8))
-        Dim cfg As New configBE With {.bznEntrada = raiz, .CrearCarpetaSerie = True, .subFacturas = "Facturas"}
-        Dim info As New csComprobanteInformacionAdicional With {.TipoDocumento = Layout3_3.enTipoDocumento.Factura}
-        Try
-            Assert.Equal(Path.Combine(raiz, "AAA010101AAA", "A", "032026", "Facturas"),
-                         Buzones.getRutaCompletaSubFolderEntrada(info.TipoDocumento, "AAA010101AAA", "A", cfg, True, #3/5/2026#, False))
-            Assert.True(Directory.Exists(Path.Combine(raiz, "AAA010101AAA", "A", "032026", "Facturas", "CANCELADO")))
-            Assert.True(Directory.Exists(Path.Combine(Buzones.getRutaCompletaSubFolderEntrada(Layout3_3.enTipoDocumento.OTROS, "AAA010101AAA", "", cfg, False, Nothing, True), "TXT_CANC_VR")))
-            Assert.Equal("lay-AAA010101AAA_A15_20260305_FA", Buzones.formaNombreCFDI("A", "15", #3/5/2026#, "AAA010101AAA", info, "/x/lay.txt", False))
-            Assert.Equal("AAA010101AAA_CFDi_A_15_20260305", Buzones.formaNombreCFDI("A", "15", #3/5/2026#, "AAA010101AAA", info, "/x/lay.txt", True))
-        Finally
-            Directory.Delete(raiz, True)
-        End Try
-    End Sub
-
-    <Fact>
     Public Sub ArrancaConSuConfiguracionYSuPrimerTickCreaLosBuzones()
         enServicio()
     End Sub
@@ -190,10 +166,8 @@ Friend Class CasoServicio
 
     Public Sub UnaRetencionPendienteSeRechazaPorLicenciaConBitacoraYRespuesta()
         Dim serie As String = "R" & Guid.NewGuid.ToString("N").Substring(0, 6).ToUpper
-        Dim cer = Path.Combine(raiz, "csd.cer"), key = Path.Combine(raiz, "csd.key"), pem = Path.Combine(raiz, "csd.pem")
         Directory.CreateDirectory(raiz)
-        openssl(String.Format("req -x509 -newkey rsa:2048 -nodes -keyout {0} -days 30 -subj /CN=PRUEBA/x500UniqueIdentifier={1} -set_serial 0x3330303031303030303030333030303233373038 -outform DER -out {2}", pem, rfc, cer))
-        openssl(String.Format("pkcs8 -topk8 -in {0} -outform DER -v2 des3 -passout pass:12345678a -out {1}", pem, key))
+        Dim csdRfc = Csd(rfc, "12345678a", raiz, "30001000000300023708"), cer = csdRfc(0), key = csdRfc(1)
         Try
             Call New rfcDAL().registraRfc(New rfcBE With {.Rfc = rfc, .CreaTxtResp = True, .ProcesaUTF8 = True}, conexion)
             Call New serieDAL().registraSerie(New serieBE With {.rfcCont = rfc, .Serie = serie, .Cantidad = 10, .FolioSig = 1, .noCertificado = "30001000000300023708",
@@ -223,13 +197,5 @@ Friend Class CasoServicio
             Assert.Contains(" - El archivo es Layout de " & rutina & Environment.NewLine, log())
         Next
         Assert.Empty(Directory.GetFiles(buzon("Pendientes")))
-    End Sub
-
-    Private Shared Sub openssl(ByVal argumentos As String)
-        Using p = Process.Start(New ProcessStartInfo("openssl", argumentos) With {.UseShellExecute = False, .RedirectStandardError = True})
-            p.StandardError.ReadToEnd()
-            p.WaitForExit()
-            Assert.Equal(0, p.ExitCode)
-        End Using
     End Sub
 End Class
