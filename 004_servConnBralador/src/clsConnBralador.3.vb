@@ -196,6 +196,7 @@ Partial Public Class clsConnBralador
         localizado = False
         Try
             Dim cancelacion As CancelacionBE = csUtilsNotaCancelacion.EsLayoutCancelacionValido(pNombreLayout, codError)
+            If cancelacion Is Nothing Then Throw New Exception(String.Format("Archivo de cancelación incorrecto: {0}", codError))
             rfc = rfcDB.getRFCByRFC(cancelacion.Rfc, Me.conexion)
             If rfc Is Nothing Then
                 Throw New Exception("No se obtuvo RFC para la cancelación")
@@ -384,6 +385,7 @@ Partial Public Class clsConnBralador
         localizado = False
         Try
             Dim cancelacion As CancelacionBE = csUtilsNotaCancelacion.EsLayoutCancelacionValido(pNombreLayout, codError)
+            If cancelacion Is Nothing Then Throw New Exception(String.Format("Archivo de cancelación incorrecto: {0}", codError))
             rfc = rfcDB.getRFCByRFC(cancelacion.Rfc, Me.conexion)
             If rfc Is Nothing Then
                 Throw New Exception("No se obtuvo RFC para la cancelación")
