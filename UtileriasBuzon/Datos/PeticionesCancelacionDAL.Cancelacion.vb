@@ -42,10 +42,13 @@ Namespace UtileriasBuzon
             End Try
         End Function
 
-        ''' <summary>La respuesta del SAT a un UUID de la petición; un CFDI cancelado queda con status C.</summary>
+        ''' <summary>La respuesta del SAT a un UUID de la petición; un CFDI cancelado queda con status C, y una respuesta final se vuelve a notificar al emisor.</summary>
         Friend Function actualizaDetalle(ByVal idPeticion As String, ByVal d As PeticionesCancDetalleBE, ByVal conexion As String) As Boolean
             If d.Estatus = PeticionesCancDetalleBE.TipoEstatus.Cancelado AndAlso d.IdCfdi > 0 Then
                 csConexionBD.ejecuta(conexion, "UPDATE cfdfacturas SET Status='C' WHERE IdCFDFacturas=@id", "@id", d.IdCfdi)
+            End If
+            If d.Estatus = PeticionesCancDetalleBE.TipoEstatus.Cancelado OrElse d.Estatus = PeticionesCancDetalleBE.TipoEstatus.NoCancelable Then
+                csConexionBD.ejecuta(conexion, "UPDATE peticionescanc SET Notificacion='P' WHERE IdPeticion=@id", "@id", idPeticion)
             End If
             Return csConexionBD.ejecuta(conexion, "UPDATE peticionescancdetalle SET Estatus=@e, FechaRespuesta=@fr, FechaUltimaConsulta=NOW(), DescripcionEstatus=@de, CodigoEstatus=@ce, " &
                                         "EsCancelable=@ec, Estado=@es, EstatusCancelacion=@ecn, Observaciones=@o WHERE IdPeticion=@id AND Uuid=@u",
