@@ -215,10 +215,10 @@ Partial Public Class clsConnBralador
                         If currentRowArray(16).ToUpper = "EMISOR" Then
                             If Trim(currentRowArray(4)).Length > 0 And asignaFolioBralador = False Then
                                 'El RFC del archivo no está configurado para que Bralador Asigne el Folio
-                                folio = Convert.ToInt64(currentRowArray(4))
-                                If Not IsNumeric(folio) Then
+                                If Not IsNumeric(currentRowArray(4)) Then
                                     Throw New Exception("El contenido del documento TXT no es correcto, el atributo folio debe de ser un valor numerico")
                                 End If
+                                folio = Convert.ToInt64(currentRowArray(4))
 
                                 ' History databases live in the BD subfolder of the configured
                                 ' ruta setting.
@@ -445,10 +445,10 @@ Partial Public Class clsConnBralador
                         'VERIFICACION DEL FOLIO DE BRALADOR O ERP
                         If Trim(currentRowArray(5)).Length > 0 And asignaFolioBralador = False Then
                             'El RFC del archivo no está configurado para que Bralador Asigne el Folio
-                            folio = Convert.ToInt64(currentRowArray(5))
-                            If Not IsNumeric(folio) Then
+                            If Not IsNumeric(currentRowArray(5)) Then
                                 Throw New Exception("El contenido del documento TXT no es correcto, el atributo folio debe de ser un valor numerico")
                             End If
+                            folio = Convert.ToInt64(currentRowArray(5))
 
                             rutaREspaldos = My.Settings.ruta & "\BD"
                             rutaRespaldoHistorial = rutaREspaldos + "\connBralador_Respaldo_Historial.mdb"
