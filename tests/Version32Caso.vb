@@ -277,4 +277,14 @@ Friend Class CasoCfdi32
         Assert.True(File.Exists(Path.Combine(buzon("Erroneos"), "retmala.txt")))
         Assert.Contains("La Serie ZZ no se encontro registrada", File.ReadAllText(Directory.GetFiles(Path.Combine(buzon("Entrada"), "TXTRESPUESTA")).Single))
     End Sub
+    Public Sub RutasDeEntregaNoPasanAlSiguienteComprobante()
+        Dim rfcBE = New rfcDAL().getRFCByRFC(rfc, conexion)
+        For Each addendaLayout In {"05|<Entrega RutaTxt=""" & raiz & "/copia/""/>" & vbLf, ""}
+            Dim nombre = "", ruta = "", xml As XmlDocument = Nothing, addenda As XmlNode = Nothing
+            Dim id = prepara32(Layout32(rfc, serie) & addendaLayout, nombre, ruta, xml, addenda)
+            llama("enviaAWSBralador", rfcBE, ruta, nombre, "x.txt", id, addenda, serie.Serie, 1L, "FA", equipo)
+        Next
+        Assert.True(File.Exists(Path.Combine(raiz, "copia", "A_1_R.txt")))
+        Assert.False(File.Exists(Path.Combine(raiz, "copia", "A_2_R.txt")))
+    End Sub
 End Class

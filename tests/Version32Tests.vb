@@ -40,4 +40,9 @@ Public Class Version32Tests
     Public Sub NominaXmlSeTimbraYArchiva()
         EnServicio32.Corre()
     End Sub
+    ''' <summary>The delivery folders an addenda names serve only its own CFDI: the next one's response stays in TXTRESPUESTA.</summary>
+    <Fact>
+    Public Sub RutasDeEntregaNoPasanAlSiguienteComprobante()
+        EnServicio32.Corre()
+    End Sub
 End Class
