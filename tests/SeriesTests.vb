@@ -12,6 +12,11 @@ Public Class SeriesTests
 
     Private Shared ReadOnly Equipo As New equipoBE With {.Clave = "EQUIPO-PRUEBA", .Descripcion = "Equipo de prueba"}
 
+    ''' <summary>Each test talks to the stand-in server (Series, activation pages): started here when it is not running.</summary>
+    Public Sub New()
+        ArrancaServidor()
+    End Sub
+
     ''' <summary>Closes the forms the test left open.</summary>
     Public Sub Dispose() Implements IDisposable.Dispose
         For Each f In Application.OpenForms.Cast(Of Form)().ToList()
