@@ -27,13 +27,5 @@ Namespace UtileriasBuzon
             End Try
         End Function
 
-        Public Sub sacaDatosPDF(ByVal xml As XmlDocument, ByRef version As String, ByRef rfc As String, ByRef serie As String,
-                                ByRef noAprobacion As String, ByRef anoAprobacion As String, ByRef folio As String)
-            Throw New NotImplementedException("issue 8")
-        End Sub
-
-        Public Sub sacaDatosPDFRet(ByVal xml As XmlDocument, ByRef fecha As String, ByRef folio As String, ByRef rfc As String)
-            Throw New NotImplementedException("issue 8")
-        End Sub
     End Class
 End Namespace
