@@ -17,7 +17,7 @@ Namespace UtileriasBuzon
         End Function
 
         Public Function eliminaCFDI(ByVal id As Integer, ByVal conexion As String) As Boolean
-            Throw New NotImplementedException("issue 8")
+            Return csConexionBD.ejecuta(conexion, "DELETE FROM cfdfacturas WHERE IdCFDFacturas = @id", "@id", id) > 0
         End Function
     End Class
 End Namespace
