@@ -16,12 +16,12 @@ Namespace UtileriasBuzon
             Dim pfxTmp As String = Path.GetTempFileName
             archivo = ruta.TrimEnd("\"c, "/"c) & "\Cert\" & rfc & ".pfx"
             Try
-                Directory.CreateDirectory(Path.GetDirectoryName(rutaLocal(archivo)))
+                Directory.CreateDirectory(Path.GetDirectoryName(csOpenssl.local(archivo)))
                 If openssl(pwd, "pkcs8", "-inform", "DER", "-in", rutaKey, "-passin", "env:KEY_PASSIN", "-out", keyPem) AndAlso
                        openssl(pwd, "x509", "-inform", "DER", "-in", rutaCer, "-out", cerPem) AndAlso
                        openssl(pwd, "pkcs12", "-export", "-inkey", keyPem, "-in", cerPem, "-name", rfc, "-keypbe", "PBE-SHA1-3DES",
                                "-certpbe", "PBE-SHA1-3DES", "-macalg", "sha1", "-passout", "env:KEY_PASSIN", "-out", pfxTmp) Then
-                    File.Copy(pfxTmp, rutaLocal(archivo), True)
+                    File.Copy(pfxTmp, csOpenssl.local(archivo), True)
                     Return True
                 End If
                 Return False
@@ -34,24 +34,9 @@ Namespace UtileriasBuzon
             End Try
         End Function
 
-        ''' <summary>La ruta con el separador del sistema, para pasarla a openssl.</summary>
-        Private Shared Function rutaLocal(ByVal ruta As String) As String
-            Return ruta.Replace("\"c, Path.DirectorySeparatorChar).Replace("/"c, Path.DirectorySeparatorChar)
-        End Function
-
         ''' <summary>Corre openssl con la contraseña en KEY_PASSIN; True si termina sin error.</summary>
         Private Shared Function openssl(ByVal pwd As String, ByVal ParamArray argumentos() As String) As Boolean
-            Dim exe As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "openssl.exe")
-            Dim info As New ProcessStartInfo(If(File.Exists(exe), exe, "openssl")) With {
-                .UseShellExecute = False, .CreateNoWindow = True, .RedirectStandardError = True, .RedirectStandardOutput = True,
-                .Arguments = String.Join(" ", argumentos.Select(Function(a) If(a.StartsWith("-"), a, """" & rutaLocal(a) & """")))}
-            info.EnvironmentVariables("KEY_PASSIN") = pwd
-            Using p As Process = Process.Start(info)
-                p.StandardOutput.ReadToEnd()
-                p.StandardError.ReadToEnd()
-                p.WaitForExit()
-                Return p.ExitCode = 0
-            End Using
+            Return csOpenssl.corre(Nothing, pwd, "", argumentos) IsNot Nothing
         End Function
     End Class
 End Namespace

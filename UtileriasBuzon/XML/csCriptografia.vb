@@ -30,8 +30,8 @@ Namespace UtileriasBuzon
                         Throw New Exception("El certificado no pertenece al RFC " & rfc & ".")
                     End If
                     Dim modulo As String = BitConverter.ToString(CType(cert.PublicKey.Key, RSA).ExportParameters(False).Modulus).Replace("-", "")
-                    Dim salida As String = ""
-                    If Not ejecutaOpenssl(rutaOpenssl, String.Format("rsa -inform DER -in ""{0}"" -passin stdin -modulus -noout", rutaKey), pwd, salida) Then
+                    Dim salida As String = csOpenssl.corre(rutaOpenssl, pwd, "", "rsa", "-inform", "DER", "-in", rutaKey, "-passin", "env:KEY_PASSIN", "-modulus", "-noout")
+                    If salida Is Nothing Then
                         Throw New Exception("No fue posible abrir la llave privada con la contraseña registrada.")
                     End If
                     If Not salida.Trim().Equals("Modulus=" & modulo, StringComparison.OrdinalIgnoreCase) Then
@@ -43,22 +43,6 @@ Namespace UtileriasBuzon
                     msg = ex.Message
                     Return False
                 End Try
-            End Function
-
-            Private Shared Function ejecutaOpenssl(ByVal rutaOpenssl As String, ByVal argumentos As String, ByVal entrada As String, ByRef salida As String) As Boolean
-                Dim info As New ProcessStartInfo(If(File.Exists(rutaOpenssl), rutaOpenssl, "openssl"), argumentos)
-                info.UseShellExecute = False
-                info.RedirectStandardInput = True
-                info.RedirectStandardOutput = True
-                info.RedirectStandardError = True
-                Using p As Process = Process.Start(info)
-                    p.StandardInput.WriteLine(entrada)
-                    p.StandardInput.Close()
-                    salida = p.StandardOutput.ReadToEnd()
-                    p.StandardError.ReadToEnd()
-                    p.WaitForExit()
-                    Return p.ExitCode = 0
-                End Using
             End Function
         End Class
     End Namespace
