@@ -349,23 +349,9 @@ CREATE TABLE IF NOT EXISTS acusedetalle (
 ) CHARACTER SET utf8mb4;
 
 -- Acuses de cancelación de retenciones y su detalle.
-CREATE TABLE IF NOT EXISTS acuseret (
-  IdAcusePadre INT NOT NULL AUTO_INCREMENT PRIMARY KEY,
-  Rfc VARCHAR(13) NOT NULL DEFAULT '',
-  Fecha DATETIME NULL,
-  Acuse LONGTEXT,
-  Sello TEXT,
-  Status VARCHAR(10) NOT NULL DEFAULT ''
-) CHARACTER SET utf8mb4;
+CREATE TABLE IF NOT EXISTS acuseret LIKE acuse;
 
-CREATE TABLE IF NOT EXISTS acusedetalleret (
-  IdAcuseDetalle INT NOT NULL AUTO_INCREMENT PRIMARY KEY,
-  IdAcusePadre INT NOT NULL,
-  UUID VARCHAR(36) NOT NULL DEFAULT '',
-  Status VARCHAR(10) NOT NULL DEFAULT '',
-  IdCFDI INT NOT NULL DEFAULT 0,
-  KEY ix_acdr_padre (IdAcusePadre)
-) CHARACTER SET utf8mb4;
+CREATE TABLE IF NOT EXISTS acusedetalleret LIKE acusedetalle;
 
 -- Peticiones de cancelación 2018 (cabecera). Notificacion: P por notificar, S enviada, E error.
 CREATE TABLE IF NOT EXISTS peticionescanc (
