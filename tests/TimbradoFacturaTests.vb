@@ -37,4 +37,26 @@ Public Class TimbradoFacturaTests
         End Try
     End Sub
 
+    ' A concept with a withholding (06 RETENCION): the comprobante-level Retencion carries Impuesto and
+    ' Importe only; the CFDI is sealed and stamped, with its withheld total.
+    <Fact>
+    Public Sub FacturaConRetencionSeSellaYTimbra()
+        EnServicio(AddressOf CasoRetencion)
+    End Sub
+
+    Private Shared Sub CasoRetencion()
+        ArrancaServidor()
+        Dim e = RegistraEmisor(), b = AbreBuzon()
+        Try
+            Dim layout = EscribeLayout(b.Ruta("Pendientes"), e, 1)
+            File.AppendAllText(layout, "06|RETENCION|001|Tasa|0.100000" & vbLf)
+            Dim args = PreparaCfdi(b, layout)
+            Timbra(b, args)
+            Assert.Equal("A", Columna(CInt(args(3)), "Status"))
+            Assert.Equal(10.05D, CDec(Columna(CInt(args(3)), "TotalImpuestosRetenidos")))
+        Finally
+            Limpia(e, b)
+        End Try
+    End Sub
+
 End Class
