@@ -152,6 +152,7 @@ Friend Class CasoCfdi32
         File.WriteAllText(layout, Layout32(rfc, serie) & "06|S" & vbLf)
         pon("procesaWSBralador", False)
         pon("procesaFacturadorWeb", True)
+        llama("existRutas", buzon("Entrada") & "\" & rfc & "\", "3.2") ' as procesaLayoutLocal_CFDI_3_2 does before sending
         llama("enviaFacturadorWeb", New WSFacturadorService.FacturadorBE With {.facturaInmediato = True}, layout, xml, addenda, "", "FA",
               app & "\CFDI\XsltSat\Version3_2\cadenaoriginal_3_2.xslt", New List(Of conceptosBE), UrlSustituto("FACTURADORWEB"))
         Dim guardado = enEntrada("facturador-" & rfc & "_A0_" & Date.Now.ToString("yyyyMMdd") & "_FA.xml")
@@ -159,6 +160,7 @@ Friend Class CasoCfdi32
         Assert.Contains("tfd:TimbreFiscalDigital", File.ReadAllText(guardado))
         Assert.NotNull(enEntrada("web.txt"))
         Assert.Equal(1, CInt(csConexionBD.escalar(conexion, "SELECT COUNT(*) FROM timbre t JOIN cfdfacturas c ON c.IdCFDFacturas=t.IdCFDFacturas WHERE c.RfcCont=@r", "@r", rfc)))
+        Assert.Equal("A", CStr(csConexionBD.escalar(conexion, "SELECT Status FROM cfdfacturas WHERE RfcCont=@r", "@r", rfc)))
     End Sub
 
     Public Sub LayoutConSerieDesconocidaVaAErroneos()
@@ -195,6 +197,7 @@ Friend Class CasoCfdi32
         Assert.Equal("A", status(id))
         Assert.Contains("tfd:TimbreFiscalDigital", File.ReadAllText(enEntrada("*-" & rfc & "_A1_*_FA.xml")))
         Assert.NotNull(enEntrada("*-" & rfc & "_A1_*_FA.pdf"))
+        Assert.Equal(1, CInt(csConexionBD.escalar(conexion, "SELECT COUNT(*) FROM timbre WHERE IdCFDFacturas=@id", "@id", id)))
     End Sub
 
     Public Sub NominaXmlSeTimbraYArchiva()

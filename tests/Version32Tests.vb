@@ -12,7 +12,7 @@ Public Class Version32Tests
         EnServicio32.Corre()
     End Sub
 
-    ''' <summary>Facturador Web stamping at once: the layout goes to TXT, the CFDI is saved as facturador-...xml, stored with its stamp.</summary>
+    ''' <summary>Facturador Web stamping at once: the layout goes to TXT, the CFDI is saved as facturador-...xml, stored with its stamp, status A.</summary>
     <Fact>
     Public Sub FacturaDelFacturadorWeb()
         EnServicio32.Corre()
@@ -29,7 +29,7 @@ Public Class Version32Tests
         EnServicio32.Corre()
     End Sub
 
-    ''' <summary>Pending pass (GUID back end): an invoice whose session GUID is stored is sent again, stamped and filed.</summary>
+    ''' <summary>Pending pass (GUID back end): an invoice whose session GUID is stored is sent again, stamped (its stamp stored once) and filed.</summary>
     <Fact>
     Public Sub FacturaPendienteConGuidSeTimbra()
         EnServicio32.Corre()

@@ -101,8 +101,8 @@ Partial Public Class clsConnBralador
                 timbre = utils.pedirTimbrado(guid, msg, rutaWSBralador)
                 If msg = "" AndAlso utils.IsTimbreValido(timbre, ApplicationPath() & "\CFDI\Xsd\TimbreFiscalDigital.xsd") Then
                     Dim textoAddenda As String = If(addenda Is Nothing, "", addenda.OuterXml)
-                    Dim xmlFinal As XmlDocument = If(esRetencion, utils.integraTimbreRet(timbre, strBzEntrada, id.ToString, msg, textoAddenda, conexion, True),
-                                                                  utils.integraTimbre(timbre, strBzEntrada, id.ToString, msg, textoAddenda, conexion, True))
+                    Dim xmlFinal As XmlDocument = If(esRetencion, utils.integraTimbreRet(timbre, strBzEntrada, id.ToString, msg, textoAddenda, conexion, False),
+                                                                  utils.integraTimbre(timbre, strBzEntrada, id.ToString, msg, textoAddenda, conexion, False))
                     If xmlFinal IsNot Nothing Then
                         If esRetencion Then
                             recogeTimbradosWSRETENCION(xmlFinal, rutaSalida, nombreCFDI, Path.GetFileName(rutaLayout), id, "", "", tipoDocto, rfc, serie, folio.ToString)

@@ -29,8 +29,9 @@ Namespace UtileriasBuzon
             Return sello <> "" AndAlso sello = tfd.GetAttribute("selloCFD")
         End Function
 
+        ''' <summary>Guarda el timbre del comprobante y lo deja timbrado (status A).</summary>
         Public Function insertaTimbreEnBD(ByVal timbre As String, ByRef msg As String, ByVal id As Integer, ByVal xml As XmlDocument, ByVal conexion As String) As Boolean
-            Return guardaTimbre("timbre", "IdCFDFacturas", timbre, msg, id, conexion)
+            Return guardaTimbre("timbre", "IdCFDFacturas", timbre, msg, id, conexion) AndAlso New cfdDAL().cambiaStatus(id, conexion, "A")
         End Function
 
         Public Function insertaTimbreEnBDRet(ByVal timbre As String, ByRef msg As String, ByVal id As Integer, ByVal xml As XmlDocument, ByVal conexion As String) As Boolean
@@ -68,11 +69,14 @@ Namespace UtileriasBuzon
 
         ''' <summary>
         ''' Carga &lt;rutaEntrada&gt;\XML_PARCIAL\&lt;id&gt;.xml, le pone el timbre en cfdi:Complemento y
-        ''' la addenda; Nothing si falla (motivo en msg).
+        ''' la addenda, y con guardaTimbre guarda el timbre (insertaTimbreEnBD; si no se guarda, el motivo en msg); Nothing si
+        ''' no se integra (motivo en msg).
         ''' </summary>
         Public Function integraTimbre(ByVal timbre As String, ByVal rutaEntrada As String, ByVal id As String, ByRef msg As String, ByVal addenda As String,
                                       ByVal conexion As String, ByVal guardaTimbre As Boolean) As XmlDocument
-            Return integra(timbre, rutaEntrada, id, msg, addenda, "cfdi", version3_2.Comprobante.Ns)
+            Dim xml As XmlDocument = integra(timbre, rutaEntrada, id, msg, addenda, "cfdi", version3_2.Comprobante.Ns)
+            If xml IsNot Nothing AndAlso guardaTimbre Then insertaTimbreEnBD(timbre, msg, CInt(id), xml, conexion)
+            Return xml
         End Function
 
         ''' <summary>Lo mismo con un TFD 1.1 (CFDI 3.3, recuperado por hash); la addenda ya está en el XML parcial.</summary>
