@@ -140,14 +140,17 @@ Namespace UtileriasBuzon
             Return resp
         End Function
 
-        ''' <summary>El acuse de la solicitud en carpeta\PDF_AC_SOL\&lt;IdPeticion&gt;.pdf (reporte rptAcuseSolicitudCancelacion).</summary>
+        ''' <summary>
+        ''' El acuse de la solicitud en carpeta\PDF_AC_SOL\&lt;IdPeticion&gt;.pdf (reporte rptAcuseSolicitudCancelacion),
+        ''' con todos los UUIDs de la petición y su estado guardado (el detalle de una consulta trae solo los pendientes).
+        ''' </summary>
         Public Sub generaPDFAcuseSolicitudCancelacion(ByVal carpeta As String, ByRef msg As String)
             Try
                 Dim dt As New DataTable("Detalle")
                 For Each c As String In {"UUID", "Serie", "Folio", "RfcReceptor", "Total", "Estado", "EstatusCancelacion", "EsCancelable", "CodigoEstatus", "FechaRespuesta"}
                     dt.Columns.Add(c)
                 Next
-                For Each d As PeticionesCancDetalleBE In info.LsDetalle
+                For Each d As PeticionesCancDetalleBE In New PeticionesCancelacionDAL().getDetallePeticion(info.IdPeticion, conexion)
                     dt.Rows.Add(d.Uuid, d.Serie, d.Folio, d.RfcReceptor, d.Total, d.Estado, d.EstatusCancelacion, d.EsCancelable, d.CodigoEstatus,
                                 If(d.FechaRespuesta = Date.MinValue, "", d.FechaRespuesta.ToString("s")))
                 Next
@@ -169,13 +172,13 @@ Namespace UtileriasBuzon
 
         ''' <summary>
         ''' La respuesta en carpeta\&lt;IdPeticion&gt;.txt (UTF-8 sin BOM): la primera línea es el
-        ''' IdPeticion; luego una por UUID: UUID|Serie|Folio|Estado|EstatusCancelacion|Observaciones.
+        ''' IdPeticion; luego una por cada UUID de la petición: UUID|Serie|Folio|Estado|EstatusCancelacion|Observaciones.
         ''' </summary>
         Public Sub generaArchivoRespuestaSolicitudCancelacion(ByVal carpeta As String, ByRef msg As String)
             Try
                 IO.Directory.CreateDirectory(carpeta)
                 Dim lineas As New List(Of String) From {info.IdPeticion}
-                lineas.AddRange(info.LsDetalle.Select(Function(d) String.Join("|", d.Uuid, d.Serie, d.Folio, d.Estado, d.EstatusCancelacion, d.Observaciones)))
+                lineas.AddRange(New PeticionesCancelacionDAL().getDetallePeticion(info.IdPeticion, conexion).Select(Function(d) String.Join("|", d.Uuid, d.Serie, d.Folio, d.Estado, d.EstatusCancelacion, d.Observaciones)))
                 IO.File.WriteAllLines(IO.Path.Combine(carpeta, info.IdPeticion & ".txt"), lineas, New UTF8Encoding(False))
             Catch ex As Exception
                 msg &= ex.Message

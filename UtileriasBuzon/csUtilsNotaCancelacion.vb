@@ -24,8 +24,8 @@ Namespace UtileriasBuzon
             Return registros
         End Function
 
-        ''' <summary>El layout leído, o Nothing con la razón en codError.</summary>
-        Public Shared Function EsLayoutCancelacionValido(ByVal ruta As String, ByRef codError As String) As CancelacionBE
+        ''' <summary>El layout leído, o Nothing con la razón en codError; rfc trae el RFC del encabezado aunque el layout no sea válido.</summary>
+        Public Shared Function EsLayoutCancelacionValido(ByVal ruta As String, ByRef codError As String, ByRef rfc As String) As CancelacionBE
             Dim cancelacion As New CancelacionBE
             Try
                 Dim registros As List(Of String()) = leeRegistros(ruta)
@@ -34,6 +34,7 @@ Namespace UtileriasBuzon
                     Return Nothing
                 End If
                 cancelacion.Rfc = registros(0)(1).ToUpper
+                rfc = cancelacion.Rfc
                 cancelacion.Busqueda = registros(0)(3).ToUpper
                 If cancelacion.Rfc = "" Then
                     codError = "No se indicó el RFC emisor"

@@ -32,23 +32,30 @@ Public Class CancelacionServicioTests
         End Try
     End Sub
 
-    ' "1.0" by serie and folio: the UUID is looked up among the stamped documents; one not found
-    ' (folio 9) sends the whole layout to Erroneos.
+    ' "1.0" by serie and folio: the UUID is looked up among the stamped documents and named in the
+    ' response file; one not found (folio 9) sends the whole layout to Erroneos. A later layout of an
+    ' unknown RFC is refused with no response file (the earlier one stays).
     <Fact>
     Public Sub Layout10PorSerieYFolio()
         EnServicio(AddressOf CasoLayout10PorSerieYFolio)
     End Sub
 
     Private Shared Sub CasoLayout10PorSerieYFolio()
-        Dim e = EmisorConPfx()
+        Dim e = EmisorConPfx(creaTxtResp:=True)
         Try
-            CfdiTimbrado(e, "B", 5, 116D)
+            Dim u = CfdiTimbrado(e, "B", 5, 116D)
             EscribeCanc(e, "sf", "01|" & e.Rfc & "|1.0|S", "02|B|5|")
             EscribeCanc(e, "sf9", "01|" & e.Rfc & "|1.0|S", "02|B|9|")
-            Servicio(e)
+            Dim s = Servicio(e)
             Assert.Equal("C", Valor("SELECT Status FROM cfdfacturas WHERE RfcCont=@r AND Folio=5", "@r", e.Rfc))
             Assert.Contains("TXT/sf.txt", Archivos(e.Buzon("Entrada")))
             Assert.Equal({"sf9.txt"}, Archivos(e.Buzon("Erroneos")))
+            Dim resp = Path.Combine(e.Buzon("Entrada"), "TXTRESPUESTA", "C_B_5_R.txt")
+            Assert.Equal({u, "B", "5"}, File.ReadAllLines(resp))
+            EscribeCanc(e, "xe", "01|XEXX010101000|1.0|S", "02|B|5|")
+            Tick(s)
+            Assert.Contains("xe.txt", Archivos(e.Buzon("Erroneos")))
+            Assert.Equal({u, "B", "5"}, File.ReadAllLines(resp))
         Finally
             BorraEmisorCanc(e)
         End Try
@@ -75,28 +82,32 @@ Public Class CancelacionServicioTests
         End Try
     End Sub
 
-    ' "RC": a retention cancelled by the PAC (1201), status C, its CANCELADO PDF.
+    ' "RC": a retention cancelled by the PAC (1201), status C, its CANCELADO PDF; another issuer's
+    ' UUID before it is refused (1203), and the acuse PDF takes the cancelled UUID's name.
     <Fact>
     Public Sub LayoutRCCancelaRetencion()
         EnServicio(AddressOf CasoLayoutRCCancelaRetencion)
     End Sub
 
     Private Shared Sub CasoLayoutRCCancelaRetencion()
-        Dim e = EmisorConPfx()
+        Dim e = EmisorConPfx(), e2 = EmisorConPfx(conPfx:=False)
         Try
-            Dim u = RetencionTimbrada(e, "R", 3)
-            EscribeCanc(e, "ret", "01|" & e.Rfc & "|RC|U", "02|R|3|" & u)
+            Dim u = RetencionTimbrada(e, "R", 3), u2 = RetencionTimbrada(e2, "R", 4)
+            EscribeCanc(e, "ret", "01|" & e.Rfc & "|RC|U", "02|R|4|" & u2, "02|R|3|" & u)
             Servicio(e)
             Assert.Equal("C", Valor("SELECT Status FROM retenciones WHERE RFCEmisor=@r", "@r", e.Rfc))
-            Assert.Equal("1201", Valor("SELECT d.Status FROM acuseret a JOIN acusedetalleret d ON d.IdAcusePadre=a.IdAcusePadre WHERE a.Rfc=@r", "@r", e.Rfc))
+            Assert.Equal("1201,1203", Valor("SELECT GROUP_CONCAT(d.Status ORDER BY d.Status) FROM acuseret a JOIN acusedetalleret d ON d.IdAcusePadre=a.IdAcusePadre WHERE a.Rfc=@r", "@r", e.Rfc))
             Assert.Single(Archivos(e.Buzon("Entrada")), Function(x) x.StartsWith("CANCELADO/") AndAlso x.EndsWith("_CA.pdf"))
+            Assert.Single(Archivos(e.Buzon("Entrada")), Function(x) x.StartsWith("ACUSES/Acuse_" & e.Rfc & "-" & u & "-"))
         Finally
             BorraEmisorCanc(e)
+            BorraEmisorCanc(e2)
         End Try
     End Sub
 
     ' CANC_FE: the petition is registered and sent; the small invoice is cancelled at once, the big
     ' one waits for the receiver; the acuse PDF and the response TXT are written and the layout goes to TXT_CANC.
+    ' When a later tick brings the receiver's answer, both files still list both UUIDs, each with its state.
     <Fact>
     Public Sub LayoutCancFeRegistraPeticion()
         EnServicio(AddressOf CasoLayoutCancFeRegistraPeticion)
@@ -107,7 +118,7 @@ Public Class CancelacionServicioTests
         Try
             Dim u1 = CfdiTimbrado(e, "D", 1, 116D), u2 = CfdiTimbrado(e, "D", 2, 9280D)
             EscribeCanc(e, "PET_" & e.Rfc, "01|" & e.Rfc & "|CANC_FE", "02|D|1|" & u1 & "|||", "02|D|2|" & u2 & "|||")
-            Servicio(e)
+            Dim s = Servicio(e)
             Assert.Equal("C,A", Valor("SELECT GROUP_CONCAT(Status ORDER BY Folio) FROM cfdfacturas WHERE RfcCont=@r", "@r", e.Rfc))
             Assert.Equal("2,1", Valor("SELECT GROUP_CONCAT(Estatus ORDER BY Folio) FROM peticionescancdetalle WHERE IdPeticion=@p", "@p", "PET_" & e.Rfc))
             Dim canc = Path.Combine(e.Buzon("Entrada"), "CANCELACIONES")
@@ -116,6 +127,11 @@ Public Class CancelacionServicioTests
             Assert.Contains("TXT_CANC/PET_" & e.Rfc & ".txt", f)
             Dim resp = File.ReadAllLines(Path.Combine(canc, "TXT_RESP_IDPETCANC", "PET_" & e.Rfc & ".txt"))
             Assert.Equal({"PET_" & e.Rfc, u1 & "|D|1|Cancelado|Cancelado sin aceptación", u2 & "|D|2|Vigente|En proceso"}, resp.Select(Function(l) String.Join("|", l.Split("|"c).Take(5))))
+            RespuestaReceptor(u2, True)
+            Tick(s)
+            resp = File.ReadAllLines(Path.Combine(canc, "TXT_RESP_IDPETCANC", "PET_" & e.Rfc & ".txt"))
+            Assert.Equal({"PET_" & e.Rfc, u1 & "|D|1|Cancelado|Cancelado sin aceptación", u2 & "|D|2|Cancelado|Cancelado con aceptación"}, resp.Select(Function(l) String.Join("|", l.Split("|"c).Take(5))))
+            Assert.Contains("UUID=" & u1, File.ReadAllText(Path.Combine(canc, "PDF_AC_SOL", "PET_" & e.Rfc & ".pdf")))
         Finally
             BorraEmisorCanc(e)
         End Try

@@ -173,12 +173,10 @@ Public Class csCancelacion
                                 cdd.cancelaRetencion(detalle.IdCFDI, conexion)
                                 generaPDF(detalle, msg, rutaBuzon, conexion, rfc.ImprimeReporte, True, conexionBdSAT)
                                 escanceladoAl = True
-                            End If
-                            ' Unlike cancela, this keeps the first UUID of the receipt whatever
-                            ' its status, so the receipt file can be named after a UUID that was
-                            ' not cancelled.
-                            If uuid = "" Then
-                                uuid = detalle.UUID
+                                ' The first cancelled UUID names the receipt PDF file.
+                                If uuid = "" Then
+                                    uuid = detalle.UUID
+                                End If
                             End If
                         Next
                         If escanceladoAl Then

@@ -195,9 +195,13 @@ Partial Public Class clsConnBralador
         codError = ""
         localizado = False
         Try
-            Dim cancelacion As CancelacionBE = csUtilsNotaCancelacion.EsLayoutCancelacionValido(pNombreLayout, codError)
+            Dim rfcLayout As String = ""
+            Dim cancelacion As CancelacionBE = csUtilsNotaCancelacion.EsLayoutCancelacionValido(pNombreLayout, codError, rfcLayout)
+            rfc = rfcDB.getRFCByRFC(rfcLayout, Me.conexion)
+            ' The layout's own RFC decides the response files, also when the layout is refused
+            ' (none when the RFC is unknown).
+            Me.creaTxtResp = rfc IsNot Nothing AndAlso rfc.CreaTxtResp
             If cancelacion Is Nothing Then Throw New Exception(String.Format("Archivo de cancelación incorrecto: {0}", codError))
-            rfc = rfcDB.getRFCByRFC(cancelacion.Rfc, Me.conexion)
             If rfc Is Nothing Then
                 Throw New Exception("No se obtuvo RFC para la cancelación")
             End If
@@ -257,9 +261,6 @@ Partial Public Class clsConnBralador
                     Exit Sub
                 End If
             Else
-                ' Stored in a field, so the setting stays in effect after this call returns.
-                Me.creaTxtResp = rfc.CreaTxtResp
-
                 If cancelacion IsNot Nothing Then
                     If cancelacion.Busqueda = "U" Then
                         For Each det As csCancelacionDetalle In cancelacion.CancelacionDetalle
@@ -318,14 +319,8 @@ Partial Public Class clsConnBralador
                                             Dim resultado As New resultadoBE
                                             resultado.Serie = detCancel.Serie
                                             resultado.Folio = detCancel.Folio
-                                            ' UUID layouts take the UUID from the detail line.
-                                            ' Serie and folio layouts look it up again, so one
-                                            ' response file is written for each detail line.
-                                            If detCancel.UUID = "" Then
-                                                resultado.UUID = uuidDAL.GetUUIDsFromSerieAndFolio(detCancel.Serie, detCancel.Folio, "A", Me.conexion)
-                                            Else
-                                                resultado.UUID = detCancel.UUID
-                                            End If
+                                            ' The UUID cancelled for this detail line (listaUUIDs follows the lines).
+                                            resultado.UUID = listaUUIDs(cancelacion.CancelacionDetalle.IndexOf(detCancel))
                                             CreaArchivoRespuesta(resultado, "", Me.strBzEntrada & "\TXTRESPUESTA\", True)
                                         Next
                                     End If
@@ -384,13 +379,14 @@ Partial Public Class clsConnBralador
         codError = ""
         localizado = False
         Try
-            Dim cancelacion As CancelacionBE = csUtilsNotaCancelacion.EsLayoutCancelacionValido(pNombreLayout, codError)
+            Dim rfcLayout As String = ""
+            Dim cancelacion As CancelacionBE = csUtilsNotaCancelacion.EsLayoutCancelacionValido(pNombreLayout, codError, rfcLayout)
+            rfc = rfcDB.getRFCByRFC(rfcLayout, Me.conexion)
+            Me.creaTxtResp = rfc IsNot Nothing AndAlso rfc.CreaTxtResp
             If cancelacion Is Nothing Then Throw New Exception(String.Format("Archivo de cancelación incorrecto: {0}", codError))
-            rfc = rfcDB.getRFCByRFC(cancelacion.Rfc, Me.conexion)
             If rfc Is Nothing Then
                 Throw New Exception("No se obtuvo RFC para la cancelación")
             End If
-            Me.creaTxtResp = rfc.CreaTxtResp
 
             If cancelacion IsNot Nothing Then
                 If cancelacion.Busqueda = "U" Then
@@ -445,11 +441,7 @@ Partial Public Class clsConnBralador
                                         Dim resultado As New resultadoBE
                                         resultado.Serie = detCancel.Serie
                                         resultado.Folio = detCancel.Folio
-                                        If detCancel.UUID = "" Then
-                                            resultado.UUID = uuidDAL.GetUUIDsFromSerieAndFolioRE(detCancel.Serie, detCancel.Folio, Me.conexion)
-                                        Else
-                                            resultado.UUID = detCancel.UUID
-                                        End If
+                                        resultado.UUID = listaUUIDs(cancelacion.CancelacionDetalle.IndexOf(detCancel))
                                         CreaArchivoRespuesta(resultado, "", Me.strBzEntrada & "\TXTRESPUESTA\", True)
                                     Next
                                 End If

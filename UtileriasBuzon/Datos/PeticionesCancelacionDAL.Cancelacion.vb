@@ -24,6 +24,11 @@ Namespace UtileriasBuzon
             Return resultado
         End Function
 
+        ''' <summary>Todos los UUIDs de la petición, con su estado actual.</summary>
+        Public Function getDetallePeticion(ByVal idPeticion As String, ByVal conexion As String) As List(Of PeticionesCancDetalleBE)
+            Return csConexionBD.lista(Of PeticionesCancDetalleBE)(conexion, "SELECT * FROM peticionescancdetalle WHERE IdPeticion = @id ORDER BY IdDetalle", "@id", idPeticion)
+        End Function
+
         ''' <summary>Registra la petición y sus UUIDs sin procesar.</summary>
         Public Function registraPeticionCancelacion(ByVal peticion As PeticionesCancBE, ByVal conexion As String) As Boolean
             Try

@@ -5,7 +5,7 @@ Namespace UtileriasBuzon
         Public Function getPeticionesPorNotificar(ByVal conexion As String) As List(Of PeticionesCancBE)
             Dim lista As List(Of PeticionesCancBE) = csConexionBD.lista(Of PeticionesCancBE)(conexion, "SELECT IdPeticion, RfcEmisor, FechaProcesamInic FROM peticionescanc WHERE Notificacion = 'P' ORDER BY RfcEmisor, IdPeticion")
             For Each peticion As PeticionesCancBE In lista
-                peticion.LsDetalle = csConexionBD.lista(Of PeticionesCancDetalleBE)(conexion, "SELECT * FROM peticionescancdetalle WHERE IdPeticion = @id ORDER BY IdDetalle", "@id", peticion.IdPeticion)
+                peticion.LsDetalle = getDetallePeticion(peticion.IdPeticion, conexion)
             Next
             Return lista
         End Function
