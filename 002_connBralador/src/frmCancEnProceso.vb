@@ -245,9 +245,9 @@ Public Class frmCancEnProceso
                             Me.dtCompletas.Rows.Add(newRow)
 
                             ' Removing a row invalidates the enumeration of dgvDetalle.Rows, so
-                            ' the loop must exit right after the removal. Removing it from the
-                            ' bound grid also removes it from dtPendientes' default view.
-                            Me.dgvDetalle.Rows.Remove(iRow)
+                            ' the loop must exit right after the removal. The row is removed from
+                            ' dtPendientes, which the grid shows and the petition list is rebuilt from.
+                            Me.dtPendientes.Rows.Remove(CType(iRow.DataBoundItem, DataRowView).Row)
 
                             Exit For
                         End If
@@ -336,10 +336,14 @@ Public Class frmCancEnProceso
         If File.Exists(rutaTXTResp) Then
             ' Process.Start opens the file with its associated program and may return Nothing.
             ' Close only releases the handle and leaves the viewer open.
-            Dim p As Process = Process.Start(rutaTXTResp)
-            If p IsNot Nothing Then
-                p.Close()
-            End If
+            Try
+                Dim p As Process = Process.Start(rutaTXTResp)
+                If p IsNot Nothing Then
+                    p.Close()
+                End If
+            Catch ex As Exception
+                MessageBox.Show(String.Format("No fue posible abrir el TXT de Respuesta ({0}), el archivo se encuentra en: {1}", ex.Message, rutaTXTResp), "Atención!", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            End Try
         Else
             MessageBox.Show(String.Format("PENDIENTE GENERAR EL TXT DE RESPUESTA!!! El archivo de Resultados correspondiente a la Solicitud de cancelación <{0}> no se encuentra en la ruta predeterminada!!!", idPeticion), "Atención!", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End If
@@ -353,10 +357,14 @@ Public Class frmCancEnProceso
         rutaAcuse = Path.Combine(rutaAcuse, "PDF_AC_SOL\" & idPeticion & ".pdf")
 
         If File.Exists(rutaAcuse) Then
-            Dim p As Process = Process.Start(rutaAcuse)
-            If p IsNot Nothing Then
-                p.Close()
-            End If
+            Try
+                Dim p As Process = Process.Start(rutaAcuse)
+                If p IsNot Nothing Then
+                    p.Close()
+                End If
+            Catch ex As Exception
+                MessageBox.Show(String.Format("No fue posible abrir el Acuse ({0}), el archivo se encuentra en: {1}", ex.Message, rutaAcuse), "Atención!", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            End Try
         Else
             MessageBox.Show(String.Format("PENDIENTE GENERAR EL ACUSE!!! El archivo del Acuse correspondiente a la Solicitud de cancelación <{0}> no se encuentra en la ruta predeterminada!!!", idPeticion), "Atención!", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End If
