@@ -168,13 +168,19 @@ Public Class VisorTests
                     Assert.Equal(2, mios())
                     Dialogos.Campo(Of ToolStripMenuItem)(f, "mnuBitacora").PerformClick()
                     Assert.Equal(3, mios())
+                    ' Closed with the window's close box: cancelled, the tab keeps what it showed.
+                    Dialogos.Campo(Of ToolStripMenuItem)(f, "mnuBitacora").PerformClick()
+                    Assert.Equal(3, mios())
                 End Sub,
                 Function(v)
                     If Not TypeOf v Is FrmBitacora Then Return False
                     intentos += 1
                     v.BeginInvoke(New Action(
                         Sub()
-                            If intentos = 1 Then
+                            If intentos = 4 Then
+                                v.Close()
+                                Return
+                            ElseIf intentos = 1 Then
                                 Dialogos.Campo(Of DateTimePicker)(v, "dtpFechaDesde").Value = Today.AddHours(14)
                                 Dialogos.Campo(Of DateTimePicker)(v, "dtpFechaHasta").Value = Today.AddHours(14)
                             Else
@@ -187,7 +193,7 @@ Public Class VisorTests
                         End Sub))
                     Return intentos <> 2
                 End Function)
-            Assert.Equal(3, intentos)
+            Assert.Equal(4, intentos)
             Assert.Contains(mensajes, Function(m) m.Contains("Debe indicar el campo Folio Desde y Folio Hasta"))
         Finally
             f.Close()
@@ -197,15 +203,17 @@ Public Class VisorTests
 
     <Fact>
     Public Sub NotificacionesSeGuardanYSeLeen()
-        Dim ini As String = Path.Combine(Application.StartupPath, "BraladorNotifier.ini")
+        Dim ini As String = Path.Combine(Path.GetDirectoryName(GetType(csUtilsNotificaciones).Assembly.Location), "BraladorNotifier.ini")
         Dim previo As String = If(File.Exists(ini), File.ReadAllText(ini), Nothing)
         Dim f As New frmVisor
         Try
-            File.Delete(ini)
+            ' A line that does not read (the blank one at the end) gives the defaults and leaves the file free.
+            File.WriteAllText(ini, "Notificar=0" & vbNewLine & "Frecuencia=7" & vbNewLine & vbNewLine)
             Responde(Sub()
-                         ' Load creates the file; saving then rewrites it in the same process.
                          f.Show()
                          Dialogos.Campo(Of ToolStripMenuItem)(f, "mnuNotificaciones").PerformClick()
+                         Assert.True(Dialogos.Campo(Of CheckBox)(f, "chkNotificar").Checked)
+                         Assert.Equal(1D, Dialogos.Campo(Of NumericUpDown)(f, "nudFrecuencia").Value)
                          Dialogos.Campo(Of NumericUpDown)(f, "nudFrecuencia").Value = 15
                          Dialogos.Campo(Of NumericUpDown)(f, "nudDuracion").Value = 30
                          Dialogos.Campo(Of CheckBox)(f, "chkMostrarMes").Checked = True
@@ -225,6 +233,11 @@ Public Class VisorTests
             f.Close()
             If previo Is Nothing Then File.Delete(ini) Else File.WriteAllText(ini, previo)
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub ImporteEnLetraDeDolaresConLaClaveDelSat()
+        Assert.Equal("MIL CIENTO SESENTA DOLARES 50/100 USD", Utils.totalALetrasCFDI(1160.5, "USD"))
     End Sub
 
     <Fact>

@@ -8,7 +8,7 @@ Public Class FrmBitacora
     Private _serie As String
     Private _folioDesde As String
     Private _folioHasta As String
-    Private _cancelar As Boolean
+    Private _cancelar As Boolean = True
     Private conexion As String = ConnString.getConnString()
     Private ruta As String = My.Settings.ruta
 #Region "Constructures"
@@ -154,7 +154,6 @@ Public Class FrmBitacora
     End Sub
 
     Private Sub btnCancelar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancelar.Click
-        ' Closing through the window's close box leaves Cancelar False, the same as Aceptar.
         Me.Cancelar = True
         Me.Close()
     End Sub
@@ -168,6 +167,7 @@ Public Class FrmBitacora
             Me.FolioDesde = ""
             Me.FolioHasta = ""
             Me.Serie = ""
+            Me.Cancelar = False
             Me.Close()
         Else
             ' The Leave handlers are called directly because they set the label colours. A field
@@ -187,6 +187,7 @@ Public Class FrmBitacora
                 ' Folios are handed back trimmed and as text.
                 FolioDesde = TxtFolioDesde.Text.Trim
                 FolioHasta = TxtFolioHasta.Text.Trim
+                Me.Cancelar = False
                 Me.Close()
             End If
         End If

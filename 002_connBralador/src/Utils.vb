@@ -23,7 +23,7 @@ Public Class Utils
                     tipoMonedaLetra = "PESOS"
                 Case "EUR"
                     tipoMonedaLetra = "EUROS"
-                Case "DLS"
+                Case "DLS", "USD"
                     tipoMonedaLetra = "DOLARES"
                 Case Else
                     tipoMonedaLetra = "PESOS"

@@ -1,9 +1,12 @@
 Imports System.IO
 ''' <summary>
-''' Holds the notification settings kept in BraladorNotifier.ini in the application folder. Each
+''' Holds the notification settings kept in BraladorNotifier.ini beside the program's exe. Each
 ''' line of that file has the form Clave=Valor.
 ''' </summary>
 Public Class csUtilsNotificaciones
+	' Beside connBralador.exe: the viewer's own exe, or its copy beside 003's and 004's exe (under
+	' mono-service Application.StartupPath is Mono's folder).
+	Private Shared ReadOnly archivoIni As String = Path.Combine(Path.GetDirectoryName(GetType(csUtilsNotificaciones).Assembly.Location), "BraladorNotifier.ini")
 	Private _notificaciones As Boolean
 	Private _frecuencia As Integer
 	Private _duracion As Integer
@@ -53,8 +56,8 @@ Public Class csUtilsNotificaciones
 	Public Sub New()
 		Dim sr As StreamReader
 		Try
-			If File.Exists(Application.StartupPath + "/BraladorNotifier.ini") Then
-				sr = New StreamReader(Application.StartupPath + "/BraladorNotifier.ini")
+			If File.Exists(archivoIni) Then
+				sr = New StreamReader(archivoIni)
 				Dim linea As String = ""
 				Dim opcion() As String
 				Dim cadena As ArrayList = New ArrayList
@@ -94,6 +97,7 @@ Public Class csUtilsNotificaciones
 			End If
 
 		Catch ex As Exception
+			If sr IsNot Nothing Then sr.Close()
 			NotificacionesActivadas = True
 			FrecuenciaMin = 1
 			DuracionSeg = 10
@@ -107,7 +111,7 @@ Public Class csUtilsNotificaciones
 
 		Dim sw As StreamWriter
 		Dim cadena As String
-		sw = New StreamWriter(Application.StartupPath + "/BraladorNotifier.ini")
+		sw = New StreamWriter(archivoIni)
 		' This overwrites the whole file. Keep these values equal to the defaults set in the Catch
 		' of New.
 		cadena = "Notificar=1" + vbNewLine + "Frecuencia=1" + vbNewLine + "Duracion=10" + vbNewLine + "MostrarMes=N"
@@ -123,8 +127,8 @@ Public Class csUtilsNotificaciones
 	End Function
 
 	Public Function eliminarArchivoConfiguracion() As Boolean
-		If File.Exists(Application.StartupPath + "/BraladorNotifier.ini") Then
-			File.Delete(Application.StartupPath + "/BraladorNotifier.ini")
+		If File.Exists(archivoIni) Then
+			File.Delete(archivoIni)
 		End If
 		Return True
 	End Function
@@ -136,7 +140,7 @@ Public Class csUtilsNotificaciones
 	Public Function modificaArchivoConfiguracion(ByVal frecuencia As String, ByVal duracion As String) As Boolean
 		Dim sw As StreamWriter
 		Dim cadena As String
-		sw = New StreamWriter(Application.StartupPath + "/BraladorNotifier.ini")
+		sw = New StreamWriter(archivoIni)
 		cadena = _
 		"Notificar=1" + vbNewLine + _
 		"Frecuencia=" + frecuencia + vbNewLine + _
@@ -159,7 +163,7 @@ Public Class csUtilsNotificaciones
 	Public Function desactivaNotificaciones() As Boolean
 		Dim sw As StreamWriter
 		Dim cadena As String
-		sw = New StreamWriter(Application.StartupPath + "/BraladorNotifier.ini")
+		sw = New StreamWriter(archivoIni)
 		cadena = "Notificar=0" + vbNewLine + "Frecuencia=1" + vbNewLine + "Duracion=10" + vbNewLine + "MostrarMes=" + MostrarMes
 		Try
 			sw.WriteLine(cadena)
