@@ -33,7 +33,7 @@ Public Class EnvioTests
             p.Emisor(p.Rfc)
             p.Campo("MuestraPorMes") = "S"   ' month folders: the stamping service files each CFDI under the month it stamped it
             Dim mes As String = Date.Now.ToString("MMyyyy"), fechas As Date() = {Date.Now, Date.Now.AddMonths(-1)}
-            Dim ids As Integer() = {p.Factura(p.Rfc, 1, fechas(0), "uno@" & p.Rfc & ".test", carpeta:=mes), p.Factura(p.Rfc, 2, fechas(1), "dos@" & p.Rfc & ".test", carpeta:=mes)}
+            Dim ids As Integer() = {p.Factura(p.Rfc, 1, fechas(0), "uno@" & p.Rfc & ".test;;", carpeta:=mes), p.Factura(p.Rfc, 2, fechas(1), "dos@" & p.Rfc & ".test", carpeta:=mes)}
             p.Pasada()
             For Each folio As Integer In {1, 2}
                 Dim nombre As String = p.Rfc & "_A" & folio & "_" & fechas(folio - 1).ToString("yyyyMMdd")
@@ -93,7 +93,7 @@ Public Class EnvioTests
     <Fact>
     Public Sub AvisoDeCancelacionLlegaAlEmisorYQuedaEnviado()
         Using p As New EnvioPrueba
-            p.Emisor(p.Rfc, "avisos@" & p.Rfc & ".test")
+            p.Emisor(p.Rfc, "avisos@" & p.Rfc & ".test;")   ' an empty entry after the last ";" is skipped
             Dim peticion As String = "PET" & p.Rfc
             p.Sql("INSERT INTO peticionescanc (IdPeticion, RfcEmisor, Notificacion) VALUES (@p0, @p1, 'P')", peticion, p.Rfc)
             p.Sql("INSERT INTO peticionescancdetalle (IdPeticion, Uuid, RfcReceptor, Estatus, Estado) VALUES (@p0, 'AAAA-1111', 'XAXX010101000', 2, 'Cancelado')", peticion)

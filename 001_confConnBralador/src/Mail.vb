@@ -22,12 +22,11 @@ Public Class Mail
                          ByVal BuzonEntrada As String)
         Try
             Dim msgMail As New MailMessage
-            ' Recipients are separated by ';'. An empty entry, such as one from a trailing ';',
-            ' makes To.Add throw, and the whole send fails.
+            ' Recipients are separated by ';'. Empty entries (a trailing ';', ';;') are skipped.
             Dim arrCorreos As String() = Split(destinatario, ";")
             Dim correo As String
             For Each correo In arrCorreos
-                msgMail.To.Add(correo)
+                If correo.Trim <> "" Then msgMail.To.Add(correo)
             Next
 
             ' The sender copy goes into To, not Bcc, so every recipient sees the sender's address.
@@ -238,7 +237,7 @@ Public Class Mail
             Dim arrCorreos As String() = Split(destinatario, ";")
             Dim correo As String
             For Each correo In arrCorreos
-                msgMail.To.Add(correo)
+                If correo.Trim <> "" Then msgMail.To.Add(correo)
             Next
 
             If remitente.CopiaCorreo Then
@@ -354,7 +353,7 @@ Public Class Mail
             Dim arrCorreos As String() = Split(destinatario, ";")
             Dim correo As String
             For Each correo In arrCorreos
-                msgMail.To.Add(correo)
+                If correo.Trim <> "" Then msgMail.To.Add(correo)
             Next
 
             If remitente.CopiaCorreo Then

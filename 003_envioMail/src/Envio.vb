@@ -717,11 +717,10 @@ Public Class Envio
     Public Function EnviaMailSimple(ByVal destinatario As String, ByVal msgNotificacion As String, ByRef mensaje As String, ByVal remitente As UtileriasBuzon.rfcBE, ByVal BuzonEntrada As String) As Boolean
         Try
             Dim MailMessage As New System.Net.Mail.MailMessage
-            ' Recipients are separated by ";". An empty entry, such as one from a trailing ";",
-            ' makes To.Add throw, and the method returns False.
+            ' Recipients are separated by ";". Empty entries (a trailing ";", ";;") are skipped.
             Dim splited As String() = Split(destinatario, ";")
             For Each indMail As String In splited
-                MailMessage.To.Add(indMail)
+                If indMail.Trim <> "" Then MailMessage.To.Add(indMail)
             Next
             If remitente.CopiaCorreo Then
                 MailMessage.To.Add(remitente.Mail)
