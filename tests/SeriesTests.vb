@@ -54,7 +54,8 @@ Public Class SeriesTests
     End Sub
 
     ' A new certificate for a series: one of another RFC, with a wrong password and another key,
-    ' is refused with each fault named; the right one is copied under ruta\Cert and recorded.
+    ' is refused with each fault named; the right one is copied under ruta\Cert and recorded, and
+    ' (online: the internet probe, setting UrlInternet, answers) the Series service is told.
     <Fact>
     Public Sub CertificadoNuevoRevisadoYRegistrado()
         Dim rfc = RfcPrueba(), ruta = CarpetaRuta()
@@ -76,6 +77,7 @@ Public Class SeriesTests
             Assert.Equal("30001000000300023709", a.noCertificado)
             Assert.Equal(File.ReadAllBytes(nuevo(0)), File.ReadAllBytes(a.rutaCert))
             Assert.StartsWith(ruta & "\Cert\A", a.rutaKey)
+            Assert.Equal("30001000000300023709", XElement.Load(Guardado("SERIES", rfc & ".xml")).<serie>.Single(Function(s) s.@nombre = "A").@certificado)
         Finally
             BorraContribuyente(rfc, ruta)
         End Try

@@ -5,9 +5,10 @@ Public Module Sustitutos
 
     Public Const Servidor As String = "http://127.0.0.1:8090/"
 
+    Private ReadOnly raiz As String = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", ".."))
+
     ''' <summary>Starts the stand-in server when it is not running (.ci/servicios.sh servidor, idempotent).</summary>
     Public Sub ArrancaServidor()
-        Dim raiz = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", ".."))
         Using p = Process.Start(New ProcessStartInfo("bash", ".ci/servicios.sh servidor") With {.WorkingDirectory = raiz, .UseShellExecute = False})
             p.WaitForExit()
         End Using
@@ -20,5 +21,10 @@ Public Module Sustitutos
             cliente.UploadString(Servidor & "control/" & ruta, cuerpo)
         End Using
     End Sub
+
+    ''' <summary>A file that a stand-in service keeps (datos/&lt;ruta&gt;/ beside the server that ArrancaServidor starts).</summary>
+    Public Function Guardado(ByVal ruta As String, ByVal archivo As String) As String
+        Return IO.Path.Combine(raiz, "stubs", "Servidor", "bin", "Debug", "net48", "datos", ruta, archivo)
+    End Function
 
 End Module

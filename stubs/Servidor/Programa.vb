@@ -51,7 +51,10 @@ Public Module Programa
                     End If
                 Next
             Next
-            If servicio Is Nothing Then
+            If p.Ruta = "" Then
+                ' Its home page: what confConnBralador asks to know it is online (setting UrlInternet).
+                p.Responde("Servidor de sustitutos", 200, "text/plain; charset=utf-8")
+            ElseIf servicio Is Nothing Then
                 p.Responde("No hay servicio en /" & p.Ruta, 404, "text/plain; charset=utf-8")
             Else
                 p.Resto = ruta.Substring(prefijo.Length).TrimStart("/"c)

@@ -94,6 +94,16 @@ Namespace My
             End Set
         End Property
 
+        <Global.System.Configuration.UserScopedSettingAttribute(), Global.System.Configuration.DefaultSettingValueAttribute("http://127.0.0.1:8090/")> _
+        Public Property UrlInternet() As String
+            Get
+                Return CType(Me("UrlInternet"), String)
+            End Get
+            Set
+                Me("UrlInternet") = value
+            End Set
+        End Property
+
         <Global.System.Configuration.UserScopedSettingAttribute(), Global.System.Configuration.DefaultSettingValueAttribute("http://127.0.0.1:8090/LICENCIAS")> _
         Public Property UrlLicencias() As String
             Get
