@@ -176,6 +176,29 @@ Public Class SeriesTests
         End Try
     End Sub
 
+    ' Importar series: after a numeric column, the RFC and certificate-number columns sort as text.
+    <Fact>
+    Public Sub ImportarSeriesOrdenaComoTextoElRfcYElCertificado()
+        Dim rfcs = {RfcPrueba(), RfcPrueba()}
+        Try
+            Contribuyente(rfcs(0), "A")
+            Contribuyente(rfcs(1), "A")
+            Dim f As New frmImportaSeries
+            f.Show()
+            Dim lista = Campo(Of ListView)(f, "lvDatos")
+            Assert.Empty(Mensajes(Sub()
+                                      For Each c In {0, 5, 2}
+                                          Dialogos.Llama(f, "lvDatos_ColumnClick", lista, New ColumnClickEventArgs(c))
+                                      Next
+                                  End Sub))
+            Dim columna = lista.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(2).Text).ToList()
+            Assert.Equal(columna.OrderBy(Function(r) r, StringComparer.CurrentCultureIgnoreCase), columna)
+        Finally
+            BorraContribuyente(rfcs(0), "")
+            BorraContribuyente(rfcs(1), "")
+        End Try
+    End Sub
+
     ' The folios that global invoices consumed, listed for the RFC and series.
     <Fact>
     Public Sub ConsumoDeFacturasGlobalesListado()

@@ -191,16 +191,17 @@ Public Class frmImportaSeries
     Private Sub lvDatos_ColumnClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs) Handles lvDatos.ColumnClick
         Try
             ' The sort type is chosen by header text, so renaming a column in inicializaFormulario
-            ' requires the same change here. RFC is in neither list and keeps the SortType left by
-            ' the previous click.
+            ' requires the same change here. No. Certificado (20 digits, too long for the numeric
+            ' sort's Integer) sorts as text.
             If lvDatos.Columns(e.Column).Text = "Serie" Or _
+                    lvDatos.Columns(e.Column).Text = "RFC" Or _
+                    lvDatos.Columns(e.Column).Text = "No. Certificado" Or _
                     lvDatos.Columns(e.Column).Text = "Certificado" Or _
                         lvDatos.Columns(e.Column).Text = "Sello" Then
 
                 lvwColumnSorter.SortType = ListViewColumnSorter.enumSortType.AlphaSort
 
-            ElseIf lvDatos.Columns(e.Column).Text = "No. Certificado" Or _
-                    lvDatos.Columns(e.Column).Text = "F.Inicial" Or _
+            ElseIf lvDatos.Columns(e.Column).Text = "F.Inicial" Or _
                         lvDatos.Columns(e.Column).Text = "F.Final" Or _
                         lvDatos.Columns(e.Column).Text = "Cant." Or _
                         lvDatos.Columns(e.Column).Text = "Exped." Or _
