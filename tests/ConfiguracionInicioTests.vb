@@ -57,6 +57,28 @@ Public Class ConfiguracionInicioTests
         End Using
     End Sub
 
+    ' Behind the licence check, the update check at start with the program's own version
+    ' (Application.ProductVersion): a published version newer than it is told to the user, the
+    ' running one itself is not.
+    <Fact>
+    Public Sub LaVersionNuevaPublicadaSeAvisa()
+        Dim actual As String = GetType(confConnBralador.frmMenu).Assembly.GetCustomAttribute(Of AssemblyInformationalVersionAttribute)().InformationalVersion
+        Dim nueva As String = New Version(New Version(actual).Major + 1, 0).ToString()
+        Using d As New Dialogos, f As New confConnBralador.frmMenu
+            Try
+                Control("ACTUALIZACION/publica", "B|" & actual)
+                Dialogos.Llama(f, "buscaActualizacion", "EQUIPO-PRUEBA", actual)
+                Assert.Empty(d.Mensajes)
+                Control("ACTUALIZACION/publica", "B|" & nueva)
+                Dialogos.Llama(f, "buscaActualizacion", "EQUIPO-PRUEBA", actual)
+                Assert.Equal("Hay una nueva versión del programa: " & nueva & " (versión instalada: " & actual & ").", d.Todo())
+            Finally
+                Control("ACTUALIZACION/retira", "B|" & actual)
+                Control("ACTUALIZACION/retira", "B|" & nueva)
+            End Try
+        End Using
+    End Sub
+
     ' Started by a setup with "True <RFC>": the licence server (stand-in) refuses to register the workstation.
     <Fact>
     Public Sub LaInstalacionNoRegistraElEquipoSiElServidorDeLicenciasRechaza()

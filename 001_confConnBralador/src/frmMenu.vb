@@ -54,9 +54,7 @@ Public Class frmMenu
             beRuta = dalRuta.getRutaByNombre("SERIES", conexion)
             beEquipo = DaoEquipo.getEquipo(conexion)
             If beEquipo IsNot Nothing Then
-                ' The update check uses the folder of the executing assembly and the server
-                ' settings from My.Settings.
-                BuscarVersion.ConectarWeb.ObtenerActualizacion(beEquipo.Clave, version, "B", IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location), My.Settings.Servidor, My.Settings.Puerto, My.Settings.Usuario, My.Settings.Password)
+                buscaActualizacion(beEquipo.Clave, version)
                 numSeries = dalSerie.getNumeroSeries(conexion)
                 If numSeries < 1 Then
                     Dim serie As New cuentaBralador.frmConfigBralador(beEquipo.Clave, beEquipo.Descripcion, Application.StartupPath, If(beRuta Is Nothing, "", beRuta.Url))
@@ -142,6 +140,15 @@ Public Class frmMenu
             version = Nothing
 
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' The update check: uses the folder of the executing assembly and the server settings from
+    ''' My.Settings, and tells the user when a version newer than the running one exists.
+    ''' </summary>
+    Private Sub buscaActualizacion(ByVal clave As String, ByVal version As String)
+        Dim nueva As String = BuscarVersion.ConectarWeb.ObtenerActualizacion(clave, version, "B", IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location), My.Settings.Servidor, My.Settings.Puerto, My.Settings.Usuario, My.Settings.Password)
+        If nueva <> "" Then MessageBox.Show("Hay una nueva versión del programa: " & nueva & " (versión instalada: " & version & ").", "Actualización", MessageBoxButtons.OK, MessageBoxIcon.Information)
     End Sub
 
     ''' <summary>
