@@ -54,7 +54,8 @@ Public Class SeriesTests
     End Sub
 
     ' A new certificate for a series: one of another RFC, with a wrong password and another key,
-    ' is refused with each fault named; the right one is copied under ruta\Cert and recorded.
+    ' is refused with each fault named; the right one is copied under ruta\Cert and recorded, and
+    ' (online: the internet probe, setting UrlInternet, answers) the Series service is told.
     <Fact>
     Public Sub CertificadoNuevoRevisadoYRegistrado()
         Dim rfc = RfcPrueba(), ruta = CarpetaRuta()
@@ -76,6 +77,7 @@ Public Class SeriesTests
             Assert.Equal("30001000000300023709", a.noCertificado)
             Assert.Equal(File.ReadAllBytes(nuevo(0)), File.ReadAllBytes(a.rutaCert))
             Assert.StartsWith(ruta & "\Cert\A", a.rutaKey)
+            Assert.Equal("30001000000300023709", XElement.Load(Guardado("SERIES", rfc & ".xml")).<serie>.Single(Function(s) s.@nombre = "A").@certificado)
         Finally
             BorraContribuyente(rfc, ruta)
         End Try
@@ -171,6 +173,29 @@ Public Class SeriesTests
         Finally
             If id > 0 Then Call New serieDAL().EliminaSerieLib(id, "", Conexion)
             BorraContribuyente(rfc, ruta)
+        End Try
+    End Sub
+
+    ' Importar series: after a numeric column, the RFC and certificate-number columns sort as text.
+    <Fact>
+    Public Sub ImportarSeriesOrdenaComoTextoElRfcYElCertificado()
+        Dim rfcs = {RfcPrueba(), RfcPrueba()}
+        Try
+            Contribuyente(rfcs(0), "A")
+            Contribuyente(rfcs(1), "A")
+            Dim f As New frmImportaSeries
+            f.Show()
+            Dim lista = Campo(Of ListView)(f, "lvDatos")
+            Assert.Empty(Mensajes(Sub()
+                                      For Each c In {0, 5, 2}
+                                          Dialogos.Llama(f, "lvDatos_ColumnClick", lista, New ColumnClickEventArgs(c))
+                                      Next
+                                  End Sub))
+            Dim columna = lista.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(2).Text).ToList()
+            Assert.Equal(columna.OrderBy(Function(r) r, StringComparer.CurrentCultureIgnoreCase), columna)
+        Finally
+            BorraContribuyente(rfcs(0), "")
+            BorraContribuyente(rfcs(1), "")
         End Try
     End Sub
 
