@@ -104,7 +104,7 @@ Friend Class CasoServicio
         llama("EnviaLayout", Nothing, Nothing)
     End Sub
 
-    Private Shared ReadOnly Property archivoLog As String
+    Friend Shared ReadOnly Property archivoLog As String
         Get
             Return Path.Combine(csUtilsServicio.ApplicationPath(), "Logs", "log" & Date.Now.ToString("yyyyMMdd") & ".txt")
         End Get

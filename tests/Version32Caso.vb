@@ -197,7 +197,7 @@ Friend Class CasoCfdi32
         Assert.NotNull(enEntrada("*-" & rfc & "_A1_*_FA.pdf"))
     End Sub
 
-    Public Sub NominaXmlSeTimbraYArchiva()
+    Public Sub NominaXmlSeValidaTimbraYArchiva()
         Dim comp As New version3_2.Comprobante, msg = "", cont = True, addenda As XmlNode = Nothing, cadena = "", fb As WSFacturadorService.FacturadorBE = Nothing, f(11) As Boolean
         Dim layout = Path.Combine(raiz, "n.txt")
         File.WriteAllText(layout, Layout32(rfc, serie))
@@ -206,12 +206,17 @@ Friend Class CasoCfdi32
         comp.folio = "5"
         Dim xml = New Global.UtileriasBuzon.XML.csUtilsXML().formaXmlBaseCFDI_Version3_X(comp, Date.Now, False, False, False, False, False, False, False, False, False, True, False, False, msg)
         Dim complemento = CType(xml.DocumentElement.AppendChild(xml.CreateElement("cfdi", "Complemento", version3_2.Comprobante.Ns)), XmlElement)
-        Dim nomina = CType(complemento.AppendChild(xml.CreateElement("nomina12", "Nomina", "http://www.sat.gob.mx/nomina12")), XmlElement)
-        nomina.SetAttribute("FechaPago", "2026-12-15")
-        Dim receptor = CType(nomina.AppendChild(xml.CreateElement("nomina12", "Receptor", "http://www.sat.gob.mx/nomina12")), XmlElement)
-        receptor.SetAttribute("Departamento", "Ventas")
-        CType(receptor.AppendChild(xml.CreateElement("nomina12", "SubContratacion", "http://www.sat.gob.mx/nomina12")), XmlElement).SetAttribute("RfcLabora", "XAXX010101000")
+        ' first outside the complement's rules (TipoNomina neither O nor E): refused with nomina12.xsd's message
+        complemento.InnerXml = "<nomina12:Nomina xmlns:nomina12=""http://www.sat.gob.mx/nomina12"" Version=""1.2"" TipoNomina=""Z"" FechaPago=""2026-12-15"" FechaInicialPago=""2026-12-01"" " &
+            "FechaFinalPago=""2026-12-15"" NumDiasPagados=""15""><nomina12:Receptor Curp=""XEXX010101HNEXXXA4"" TipoContrato=""01"" TipoRegimen=""02"" NumEmpleado=""7"" " &
+            "Departamento=""Ventas"" PeriodicidadPago=""04"" ClaveEntFed=""JAL""><nomina12:SubContratacion RfcLabora=""XAXX010101000"" PorcentajeTiempo=""100""/></nomina12:Receptor></nomina12:Nomina>"
         Directory.CreateDirectory(buzon("Pendientes"))
+        xml.Save(Path.Combine(buzon("Pendientes"), rfc & ".xml"))
+        llama("timbraXmlNomina", Path.Combine(buzon("Pendientes"), rfc & ".xml"), "XML", equipo)
+        Assert.True(File.Exists(Path.Combine(buzon("Erroneos"), rfc & ".xml")))
+        Assert.Contains("Moviendo archivo " & rfc & ".xml al Buzón de Erroneos. XML del comprobante inválido: The 'TipoNomina' attribute is invalid",
+                        File.ReadAllText(CasoServicio.archivoLog))
+        CType(complemento.FirstChild, XmlElement).SetAttribute("TipoNomina", "O")
         xml.Save(Path.Combine(buzon("Pendientes"), "nomina.xml"))
         llama("timbraXmlNomina", Path.Combine(buzon("Pendientes"), "nomina.xml"), "XML", equipo)
         Dim id = CInt(csConexionBD.escalar(conexion, "SELECT IdCFDFacturas FROM cfdfacturas WHERE RfcCont=@r AND TipoDocto='RN' AND Status='A'", "@r", rfc))

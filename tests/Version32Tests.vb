@@ -35,9 +35,12 @@ Public Class Version32Tests
         EnServicio32.Corre()
     End Sub
 
-    ''' <summary>A payroll CFDI XML in Pendientes: sealed, stored as RN, stamped and filed under month\week\department\RfcLabora.</summary>
+    ''' <summary>
+    ''' A payroll CFDI XML in Pendientes: one breaking nomina12.xsd goes to Erroneos with the schema's message; a good one is
+    ''' sealed, stored as RN, stamped and filed under month\week\department\RfcLabora.
+    ''' </summary>
     <Fact>
-    Public Sub NominaXmlSeTimbraYArchiva()
+    Public Sub NominaXmlSeValidaTimbraYArchiva()
         EnServicio32.Corre()
     End Sub
     ''' <summary>The delivery folders an addenda names serve only its own CFDI: the next one's response stays in TXTRESPUESTA.</summary>
