@@ -230,8 +230,8 @@ Public Class VisorTests
             Assert.False(leidas.NotificacionesActivadas)
             Assert.Equal("S", leidas.MostrarMes)
         Finally
-            f.Close()
             If previo Is Nothing Then File.Delete(ini) Else File.WriteAllText(ini, previo)
+            f.Close()
         End Try
     End Sub
 
