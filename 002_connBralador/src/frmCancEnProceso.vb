@@ -334,19 +334,25 @@ Public Class frmCancEnProceso
         rutaTXTResp = Path.Combine(rutaTXTResp, "TXT_RESP_IDPETCANC\" & idPeticion & ".txt")
 
         If File.Exists(rutaTXTResp) Then
-            ' Process.Start opens the file with its associated program and may return Nothing.
-            ' Close only releases the handle and leaves the viewer open.
-            Try
-                Dim p As Process = Process.Start(rutaTXTResp)
-                If p IsNot Nothing Then
-                    p.Close()
-                End If
-            Catch ex As Exception
-                MessageBox.Show(String.Format("No fue posible abrir el TXT de Respuesta ({0}), el archivo se encuentra en: {1}", ex.Message, rutaTXTResp), "Atención!", MessageBoxButtons.OK, MessageBoxIcon.Information)
-            End Try
+            abreArchivo(rutaTXTResp, "el TXT de Respuesta")
         Else
             MessageBox.Show(String.Format("PENDIENTE GENERAR EL TXT DE RESPUESTA!!! El archivo de Resultados correspondiente a la Solicitud de cancelación <{0}> no se encuentra en la ruta predeterminada!!!", idPeticion), "Atención!", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End If
+    End Sub
+
+    ''' <summary>
+    ''' Process.Start opens the file with its associated program and may return Nothing; Close only
+    ''' releases the handle and leaves the viewer open. When the shell cannot open it, a message says where it is.
+    ''' </summary>
+    Private Sub abreArchivo(ByVal ruta As String, ByVal nombre As String)
+        Try
+            Dim p As Process = Process.Start(ruta)
+            If p IsNot Nothing Then
+                p.Close()
+            End If
+        Catch ex As Exception
+            MessageBox.Show(String.Format("No fue posible abrir {0} ({1}), el archivo se encuentra en: {2}", nombre, ex.Message, ruta), "Atención!", MessageBoxButtons.OK, MessageBoxIcon.Information)
+        End Try
     End Sub
 
     Private Sub muestraAcuse(ByVal fechaProcInic As DateTime, ByVal idPeticion As String)
@@ -357,14 +363,7 @@ Public Class frmCancEnProceso
         rutaAcuse = Path.Combine(rutaAcuse, "PDF_AC_SOL\" & idPeticion & ".pdf")
 
         If File.Exists(rutaAcuse) Then
-            Try
-                Dim p As Process = Process.Start(rutaAcuse)
-                If p IsNot Nothing Then
-                    p.Close()
-                End If
-            Catch ex As Exception
-                MessageBox.Show(String.Format("No fue posible abrir el Acuse ({0}), el archivo se encuentra en: {1}", ex.Message, rutaAcuse), "Atención!", MessageBoxButtons.OK, MessageBoxIcon.Information)
-            End Try
+            abreArchivo(rutaAcuse, "el Acuse")
         Else
             MessageBox.Show(String.Format("PENDIENTE GENERAR EL ACUSE!!! El archivo del Acuse correspondiente a la Solicitud de cancelación <{0}> no se encuentra en la ruta predeterminada!!!", idPeticion), "Atención!", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End If
