@@ -35,11 +35,15 @@ Public Module SeriesAyudas
         End Using
     End Sub
 
-    ''' <summary>A CSD for the RFC: {.cer (DER, RFC in the subject, 20-digit number), .key (PKCS#8 DER, password pwd)}.</summary>
-    Public Function Csd(ByVal rfc As String, ByVal pwd As String, ByVal carpeta As String, ByVal numero As String) As String()
+    ''' <summary>
+    ''' A CSD for the RFC: {.cer (DER, RFC in the subject, 20-digit number), .key (PKCS#8 DER, password pwd)};
+    ''' extension adds one to the certificate (e.g. a FIEL's key usage).
+    ''' </summary>
+    Public Function Csd(ByVal rfc As String, ByVal pwd As String, ByVal carpeta As String, ByVal numero As String, Optional ByVal extension As String = "") As String()
         Dim base = Path.Combine(carpeta, rfc & numero.Substring(numero.Length - 4))
         Dim serie = String.Concat(numero.Select(Function(c) AscW(c).ToString("x2")))
-        Openssl(String.Format("req -x509 -newkey rsa:2048 -keyout {0}.pem -passout pass:{1} -subj /CN=PRUEBA/x500UniqueIdentifier={2} -set_serial 0x{3} -days 365 -outform DER -out {0}.cer", base, pwd, rfc, serie))
+        Openssl(String.Format("req -x509 -newkey rsa:2048 -keyout {0}.pem -passout pass:{1} -subj /CN=PRUEBA/x500UniqueIdentifier={2} -set_serial 0x{3} -days 365 -outform DER -out {0}.cer", base, pwd, rfc, serie) &
+                If(extension = "", "", " -addext " & extension))
         Openssl(String.Format("pkcs8 -topk8 -in {0}.pem -passin pass:{1} -passout pass:{1} -outform DER -out {0}.key", base, pwd))
         File.Delete(base & ".pem")
         Return {base & ".cer", base & ".key"}

@@ -216,21 +216,26 @@ Public Class SeriesTests
         End Try
     End Sub
 
-    ' CFD22 to CFDI32 with a new CSD: refused unpaid; paid, the RFC's series become CFDI32 and status R
+    ' CFD22 to CFDI32 with a new CSD (a FIEL is refused): refused unpaid; paid, the RFC's series become CFDI32 and status R
     ' (another scheme is refused plainly).
     <Fact>
     Public Sub EsquemaCfd22ACfdi32ConPago()
         Dim rfc = RfcPrueba(), ruta = CarpetaRuta()
         Dim csd = SeriesAyudas.Csd(rfc, "12345678a", ruta, "30001000000300023714")
+        ' a FIEL: its key usage has the encipherment and key agreement bits a CSD lacks
+        Dim certificado = SeriesAyudas.Csd(rfc, "12345678a", ruta, "30001000000300023715",
+                                           "keyUsage=digitalSignature,nonRepudiation,keyEncipherment,dataEncipherment,keyAgreement")
         Try
             Contribuyente(rfc, "A")
             Call New serieDAL().actualizaVersion("CFD22", rfc, Conexion)
             Dim cambia = Function(esquema As String) As String
                              Dim f As New frmActualizaEsquema(rfc, esquema, Equipo.Clave, New serieDAL().getSeriesByRfc(rfc, Conexion, ""))
                              f.Show()
-                             Escribe(f, "txtCert", csd(0), "txtKey", csd(1), "txtPwd", "12345678a")
+                             Escribe(f, "txtCert", certificado(0), "txtKey", certificado(1), "txtPwd", "12345678a")
                              Return String.Join("|", Mensajes(AddressOf Campo(Of Button)(f, "btnGuardar").PerformClick))
                          End Function
+            Assert.Contains("corresponde a una FIEL", cambia("CFD22"))
+            certificado = csd
             Assert.Contains("no tiene un pago registrado", cambia("CFD22"))
             Assert.Equal("CFD22", SerieDe(rfc, "A").Esquema)
             Pagada(rfc)

@@ -46,9 +46,9 @@ Public Class csUtilsCertificados
         Try
             Dim zCertificate As New X509Certificate2(pRutaCert)
 
-            ' The extension is looked up by its display name, which depends on the Windows
-            ' language. If it is not found, RawData throws and the catch returns True.
-            Dim UsoClave As Byte() = zCertificate.Extensions("Uso de la clave").RawData
+            ' The extension is looked up by its OID (key usage). If it is not found, RawData
+            ' throws and the catch returns True.
+            Dim UsoClave As Byte() = zCertificate.Extensions("2.5.29.15").RawData
 
             Dim TipoLlave As String = zCertificate.GetKeyAlgorithm()
 
@@ -94,6 +94,7 @@ Public Class csUtilsCertificados
     ''' </summary>
     Public Shared Function esKeyDeCert(ByVal pRutaCer As String, ByVal pRutaKey As String, ByVal pIdSerie As Integer, _
                                             ByVal ppwd As String) As Boolean
+        Dim ccPathKeyFile As String = ""
         Try
 
             Dim ProcessStartInfo As New ProcessStartInfo
@@ -105,7 +106,7 @@ Public Class csUtilsCertificados
             Dim pResult As Boolean = False
             'Verificar si el certificado es el mismo que el de la llave privada 
             Dim ccPathKey As String = Application.StartupPath & "\Cert\"
-            Dim ccPathKeyFile As String = ccPathKey & Path.GetFileName(pRutaKey) & ".pem"
+            ccPathKeyFile = ccPathKey & Path.GetFileName(pRutaKey) & ".pem"
             Dim ccCertModulus As String = ""
             Dim ccPKeyModulus As String = ""
             If Not Directory.Exists(ccPathKey) Then
@@ -117,9 +118,9 @@ Public Class csUtilsCertificados
             ' the call and cleared right after it.
             Environment.SetEnvironmentVariable("KEY_PASSIN", ppwd)
             ccShellParam = "openssl.exe pkcs8 -passin env:KEY_PASSIN -inform DER -in """ & pRutaKey & """ -out """ & ccPathKeyFile & """"
-            ' Waits at most 5000 ms. If openssl is still running, Shell returns anyway, the PEM
-            ' may not exist yet, and the result is False.
-            Shell(ccShellParam, AppWinStyle.MinimizedFocus, True, 5000)
+            ' Waits at most 5000 ms. If openssl is still running, it is stopped, its output is
+            ' removed, and the result is False.
+            detenerOpenssl(Shell(ccShellParam, AppWinStyle.MinimizedFocus, True, 5000), ccPathKeyFile)
             Environment.SetEnvironmentVariable("KEY_PASSIN", Nothing)
 
             Dim ccResultadoArchivoPassword As Boolean = False
@@ -176,6 +177,13 @@ Public Class csUtilsCertificados
             Return pResult
         Catch ex As Exception
             Return False
+        Finally
+            Try
+                If ccPathKeyFile <> "" AndAlso System.IO.File.Exists(ccPathKeyFile) Then
+                    System.IO.File.Delete(ccPathKeyFile)
+                End If
+            Catch ex As Exception
+            End Try
         End Try
     End Function
     
@@ -230,7 +238,7 @@ Public Class csUtilsCertificados
 
             Environment.SetEnvironmentVariable("KEY_PASSIN", pPwd)
             ccShellParam = "openssl.exe pkcs8 -passin env:KEY_PASSIN -inform DER -in """ & pRutaKey & """ -out """ & ccPathKey & """"
-            Shell(ccShellParam, AppWinStyle.MinimizedFocus, True, 5000)
+            detenerOpenssl(Shell(ccShellParam, AppWinStyle.MinimizedFocus, True, 5000), ccPathKey)
             Environment.SetEnvironmentVariable("KEY_PASSIN", Nothing)
 
             If System.IO.File.Exists(ccPathKey) Then
@@ -255,4 +263,25 @@ Public Class csUtilsCertificados
             Return False
         End Try
     End Function
+    ''' <summary>
+    ''' Stops an openssl process still running after the wait and removes what it wrote.
+    ''' </summary>
+    Private Shared Sub detenerOpenssl(ByVal pIdProceso As Integer, ByVal pRutaArchivo As String)
+        If pIdProceso = 0 Then Return
+        Try
+            Using zProceso As Process = Process.GetProcessById(pIdProceso)
+                If Not zProceso.HasExited Then
+                    zProceso.Kill()
+                End If
+                zProceso.WaitForExit()
+            End Using
+        Catch ex As Exception
+        End Try
+        Try
+            If System.IO.File.Exists(pRutaArchivo) Then
+                System.IO.File.Delete(pRutaArchivo)
+            End If
+        Catch ex As Exception
+        End Try
+    End Sub
 End Class
