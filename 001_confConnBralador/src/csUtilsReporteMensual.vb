@@ -31,7 +31,7 @@ Public Class csUtilsReporteMensual
             End If
             Dim objCFDDAL As New UtileriasBuzon.cfdDAL
             ' Overwrites any existing file; Encoding.UTF8 writes a byte-order mark.
-            Dim sWriter As New StreamWriter(pRutaRpt & ccNomFile, False, Encoding.UTF8)
+            Using sWriter As New StreamWriter(pRutaRpt & ccNomFile, False, Encoding.UTF8)
 
             'Se obtienen los Cancelados del Mes
             Dim dtCFD As DataTable = objCFDDAL.getCFDsForReport(pRfcContr, ccFIni, ccFFin, True, connStr)
@@ -67,6 +67,7 @@ Public Class csUtilsReporteMensual
 
 
             sWriter.Close()
+            End Using
             Return System.IO.File.Exists(pRutaRpt & ccNomFile)
         Catch ex As Exception
             pError = ex.Message
@@ -104,11 +105,11 @@ Public Class csUtilsReporteMensual
             cfRenglon = cfRenglon & String.Format("{0:0.00}", row("Total")) & "|"
             
             tipoIVA = row("tipoIVA").ToString
-            ' Types 1 and 2 write the tax amount, type 3 writes an empty field, and any other
-            ' value writes no field.
+            ' Types 1 and 2 write the tax amount; type 3 and any other value write an empty
+            ' field.
             If tipoIVA = "1" OrElse tipoIVA = "2" Then
                 cfRenglon = cfRenglon & String.Format("{0:0.00}", row("Impuesto")) & "|"
-            ElseIf tipoIVA = "3" Then
+            Else
                 cfRenglon = cfRenglon & "|"
             End If
             cfRenglon = cfRenglon & pStatus & "|"
