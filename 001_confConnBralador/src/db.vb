@@ -91,11 +91,9 @@ Public Class db
                         ret = -1
                     Else
                         ret = 0
+                        ' Any other error is rethrown with its original type and stack.
+                        Throw
                     End If
-
-                    ' The rethrow carries only the message text, so callers get a plain Exception
-                    ' whatever the original type was.
-                    Throw New Exception(ex.Message)
                 End Try
             End Using
         End Using
