@@ -166,6 +166,8 @@ Public Class frmConfig
                 nombreBuzon = "Erroneos"
             Case "btnBzPend"
                 nombreBuzon = "Pendientes"
+            Case "BtnUbicacionResguardos"
+                nombreBuzon = "Resguardos"
         End Select
 
         Dim folderDialog As New FolderBrowserDialog()
@@ -191,6 +193,9 @@ Public Class frmConfig
                     Case "Pendientes"
                         txtBzPend.Text = folderDialog.SelectedPath
                         txtBzEntr_Leave(txtBzPend, New System.EventArgs)
+                    Case "Resguardos"
+                        TxtUbicacionResguardos.Text = folderDialog.SelectedPath
+                        txtBzEntr_Leave(TxtUbicacionResguardos, New System.EventArgs)
                 End Select
             End If
 
@@ -200,7 +205,10 @@ Public Class frmConfig
     Private Sub control_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtUrl.KeyPress, txtPwd.KeyPress, ckbProcesaSA.KeyPress
         ' KeyPress fires before the key is applied, so the text is trimmed first and the key is
         ' then added after the trimmed text.
-        If TypeOf sender Is TextBox Then DirectCast(sender, TextBox).Text = DirectCast(sender, TextBox).Text.Trim()
+        If TypeOf sender Is TextBox AndAlso DirectCast(sender, TextBox).Text <> DirectCast(sender, TextBox).Text.Trim() Then
+            DirectCast(sender, TextBox).Text = DirectCast(sender, TextBox).Text.Trim()
+            DirectCast(sender, TextBox).SelectionStart = DirectCast(sender, TextBox).Text.Length
+        End If
         csValidaciones.sendTab(sender, e)
     End Sub
     Private Sub txtUsuario_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtUsuario.KeyPress
@@ -472,6 +480,7 @@ Public Class frmConfig
             txtHrsCicloCanc.Text = "0"
         Else
             If IsNumeric(txtHrsCicloCanc.Text) Then
+                txtHrsCicloCanc.Text = CInt(txtHrsCicloCanc.Text).ToString()
                 If CInt(txtHrsCicloCanc.Text) > 72 Then txtHrsCicloCanc.Text = "72"
             Else
                 txtHrsCicloCanc.Text = "0"
