@@ -103,6 +103,17 @@ Public Class ConfiguracionEnviosTests
                                      End Using
                                      Dim guardado As ftpBE = New ftpDAL().getFTP(conexion).Single(Function(s) s.RfcCont = rfc)
                                      Assert.Equal({"SORIANA", "ftp://127.0.0.1/edi", "secreta"}, {guardado.ADDENDA, guardado.URL, RijndaelSimple.desencriptaDefault(guardado.Contrasena)})
+                                     ' A record stored without a password, opened after one with it, shows no password.
+                                     Call New ftpDAL().registraFtp(New ftpBE With {.RfcCont = rfc, .Usuario = "otro", .ADDENDA = "DICONSA"}, conexion)
+                                     Using d As New Dialogos, f As New confConnBralador.frmEnvioFTP
+                                         f.Show()
+                                         Dim grid As DataGridView = Dialogos.Campo(Of DataGridView)(f, "dgvRegistro")
+                                         For Each addenda In {"SORIANA", "DICONSA"}
+                                             Dialogos.Llama(f, "dgvRegistro_CellDoubleClick", grid, New DataGridViewCellEventArgs(0, grid.Rows.Cast(Of DataGridViewRow)().Single(
+                                                 Function(r) CStr(r.Cells("RfcCont").Value) = rfc AndAlso CStr(r.Cells("Addenda").Value) = addenda).Index))
+                                         Next
+                                         Assert.Equal("", Dialogos.Campo(Of TextBox)(f, "TxtContraseña").Text)
+                                     End Using
                                  End Sub)
     End Sub
 

@@ -155,10 +155,11 @@ Public Class frmEnvioFTP
                 ' addenda therefore has to be set after this line, never before.
                 CmbRfc.SelectedValue = dgvRegistro.Rows(e.RowIndex).Cells("RfcCont").Value.ToString()
                 TxtUsuario.Text = dgvRegistro.Rows(e.RowIndex).Cells("Usuario").Value.ToString()
-                ' An empty stored password is not decrypted, and the password box keeps its
-                ' current text.
+                ' An empty stored password is not decrypted, and the password box is cleared.
                 If dgvRegistro.Rows(e.RowIndex).Cells("Contrasena").Value.ToString() <> "" Then
                     TxtContraseña.Text = RijndaelSimple.desencriptaDefault(dgvRegistro.Rows(e.RowIndex).Cells("Contrasena").Value.ToString())
+                Else
+                    TxtContraseña.Text = ""
                 End If
                 TxtUrl.Text = dgvRegistro.Rows(e.RowIndex).Cells("Url").Value.ToString()
                 ' The cell value is assigned straight to Checked, so it has to be a Boolean.

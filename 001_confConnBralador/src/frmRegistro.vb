@@ -355,10 +355,11 @@ Public Class frmRegistro
 
             txtId.Text = dgvRegistro.Rows(e.RowIndex).Cells("ID").Value.ToString
 
-            ' Only non-empty values are decoded. An empty cell leaves the password field as it
-            ' was.
+            ' Only non-empty values are decoded. An empty cell clears the password field.
             If dgvRegistro.Rows(e.RowIndex).Cells("Contrasena").Value.ToString <> "" Then
                 txtContrasena.Text = RijndaelSimple.desencriptaDefault(dgvRegistro.Rows(e.RowIndex).Cells("Contrasena").Value.ToString)
+            Else
+                txtContrasena.Text = ""
             End If
 
             txtRfc.Text = dgvRegistro.Rows(e.RowIndex).Cells("Rfc").Value.ToString
@@ -379,6 +380,8 @@ Public Class frmRegistro
 
             If dgvRegistro.Rows(e.RowIndex).Cells("MailPassword").Value.ToString <> "" Then
                 txtMailContrasena.Text = RijndaelSimple.desencriptaDefault(dgvRegistro.Rows(e.RowIndex).Cells("MailPassword").Value.ToString)
+            Else
+                txtMailContrasena.Text = ""
             End If
 
             txtSMTP.Text = dgvRegistro.Rows(e.RowIndex).Cells("SMTP").Value.ToString
