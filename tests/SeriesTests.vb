@@ -130,6 +130,17 @@ Public Class SeriesTests
             c = SerieDe(rfc, "C")
             Assert.Equal({ruta & "\Cert\" & c.Id & ".cer", "12345678a"}, {c.rutaCert, c.pwd})
             Assert.True(File.Exists(c.rutaKey))
+            ' A series whose files are stored outside Cert, saved with those same files and its password, gets them copied to Cert.
+            c.rutaCert = csd(0) : c.rutaKey = csd(1)
+            Call New serieDAL().actualizaSerie(c, Conexion)
+            Directory.Delete(Path.Combine(ruta, "Cert"), True)
+            Dim g As New frmImportaSeries
+            g.Show()
+            Campo(Of ComboBox)(g, "cmbSerie").SelectedValue = c.Id
+            Escribe(g, "txtPwd", "12345678a")
+            Assert.Contains("se registraron correctamente", String.Join("|", Mensajes(AddressOf Campo(Of Button)(g, "btnGuardar").PerformClick)))
+            c = SerieDe(rfc, "C")
+            Assert.True(File.Exists(c.rutaCert) AndAlso File.Exists(c.rutaKey))
         Finally
             BorraContribuyente(rfc, ruta)
         End Try

@@ -319,13 +319,13 @@ Public Class frmImportaSeries
                                 Directory.CreateDirectory(ruta & "\Cert\")
                             End If
                             ' A file is copied only when the chosen path differs, ignoring case,
-                            ' from the one already stored for the series. Copying overwrites
+                            ' from the series file in the Cert folder. Copying overwrites
                             ' earlier files for the same series, e.g. Id 7 becomes Cert\7.cer and
                             ' Cert\7.key.
-                            If txtCert.Text.ToUpper <> vSerie.rutaCert.ToUpper Then
+                            If txtCert.Text.ToUpper <> (ruta & "\Cert\" & vSerie.Id.ToString & ".cer").ToUpper Then
                                 File.Copy(txtCert.Text, ruta & "\Cert\" & vSerie.Id.ToString & ".cer", True)
                             End If
-                            If txtKey.Text.ToUpper <> vSerie.rutaKey.ToUpper Then
+                            If txtKey.Text.ToUpper <> (ruta & "\Cert\" & vSerie.Id.ToString & ".key").ToUpper Then
                                 File.Copy(txtKey.Text, ruta & "\Cert\" & vSerie.Id.ToString & ".key", True)
                             End If
                             ' The stored paths always point into the Cert folder, whether or not a
