@@ -26,6 +26,7 @@ Public Class frmMenu
             fInstall.Show()
         Else
             verificaEquipo()
+            If Me.IsDisposed Then Return
 
         End If
         ' verificaPAC must run first, because the three addenda checks read btnPFX.Visible and
