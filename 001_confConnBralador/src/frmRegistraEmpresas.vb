@@ -173,7 +173,7 @@ Public Class frmRegistraEmpresas
 
             If equiposBE IsNot Nothing Then
                 '''' Obtiene la serie y el RFC con los archivos de Satélite y la Alb
-                Dim selectorSeries = New cuentaBralador.frmConfigBralador(equiposBE.Clave, equiposBE.Descripcion, Application.StartupPath, urlSeries)
+                Using selectorSeries As New cuentaBralador.frmConfigBralador(equiposBE.Clave, equiposBE.Descripcion, Application.StartupPath, urlSeries)
                 selectorSeries.ShowDialog()
 
                 ' If the selector did not finish, or finished for another RFC than the one checked
@@ -262,6 +262,7 @@ Public Class frmRegistraEmpresas
                 Else
                     Me.Close()
                 End If
+                End Using
             Else
                 MessageBox.Show("Información incoherente, no se tiene un equipo registrado", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End If
