@@ -170,6 +170,7 @@ Public Class frmRegistroRFC2
             ' already set are cleared.
             llenaGrid()
         Catch ex As Exception
+            MessageBox.Show("Hubo un error al cargar los RFCs: " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 End Class
