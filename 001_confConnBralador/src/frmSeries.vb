@@ -244,6 +244,9 @@ Public Class frmSeries
                     ' from the Id the database returns. Only then are the files copied and the row
                     ' updated with the final paths. For example, Id 7 gives ruta\Cert\7.cer
                     ' and ruta\Cert\7.key.
+                    Dim datosCert As Byte() = System.IO.File.ReadAllBytes(txtCert.Text)
+                    Dim datosKey As Byte() = System.IO.File.ReadAllBytes(txtKey.Text)
+
                     serie.Id = serDAL.registraSerie(serie, conexion)
 
                     ' If registration returns an Id of 0 or less, no files are copied and no
@@ -256,8 +259,8 @@ Public Class frmSeries
                         serie.rutaCert = ruta + "\Cert\" + serie.Id.ToString() + ".cer"
                         serie.rutaKey = ruta + "\Cert\" + serie.Id.ToString() + ".key"
 
-                        System.IO.File.Copy(txtCert.Text, serie.rutaCert, True)
-                        System.IO.File.Copy(txtKey.Text, serie.rutaKey, True)
+                        System.IO.File.WriteAllBytes(serie.rutaCert, datosCert)
+                        System.IO.File.WriteAllBytes(serie.rutaKey, datosKey)
 
                         serDAL.actualizaSerie(serie, conexion)
                     End If
@@ -271,8 +274,13 @@ Public Class frmSeries
                     serie.Serie = txtSerie.Text.Trim()
                     serie.noAprobacion = txtNoAprob.Text
 
-                    ' The comparison ignores case. When the box still holds the stored path,
-                    ' nothing is copied, so the file is never copied onto itself.
+                    ' The stored paths are always rebuilt from the Id, whatever path the user
+                    ' picked.
+                    serie.rutaCert = ruta + "\Cert\" + serie.Id.ToString() + ".cer"
+                    serie.rutaKey = ruta + "\Cert\" + serie.Id.ToString() + ".key"
+
+                    ' The comparison ignores case. When the box already holds the series file in
+                    ' the Cert folder, nothing is copied, so the file is never copied onto itself.
                     If (txtCert.Text.ToUpper() <> serie.rutaCert.ToUpper()) Then
                         System.IO.File.Copy(txtCert.Text, serie.rutaCert, True)
                     End If
@@ -281,10 +289,6 @@ Public Class frmSeries
                         System.IO.File.Copy(txtKey.Text, serie.rutaKey, True)
                     End If
 
-                    ' The stored paths are always rebuilt from the Id, whatever path the user
-                    ' picked.
-                    serie.rutaCert = ruta + "\Cert\" + serie.Id.ToString() + ".cer"
-                    serie.rutaKey = ruta + "\Cert\" + serie.Id.ToString() + ".key"
                     serie.pwd = txtPwd.Text
 
                     serDAL.actualizaSerie(serie, conexion)
