@@ -79,6 +79,7 @@ Partial Public Class clsConnBralador
                 ' The partial XML is keyed by IdCFDFacturas, not by the layout name.
                 rutaXmlPar = strBzEntrada & "/XML_PARCIAL/" & RowFact("IdCFDFacturas").ToString & ".xml"
                 If IO.File.Exists(rutaXmlPar) Then
+                    If xmlFinal Is Nothing Then xmlFinal = New XmlDocument
                     xmlFinal.Load(rutaXmlPar)
 
                     ' A stored GUID means a login already succeeded for this invoice on an earlier
@@ -266,15 +267,14 @@ Partial Public Class clsConnBralador
         Dim Comun As csUtilsCFDI2
         ' FIN
         Try
-            ' The equipment record is read once for the whole batch. The RFC record, by contrast,
-            ' is reread for every row.
+            ' The equipment record and the RFC record are both reread for every row.
             tblFacturas = cfdiDAL.getCFDIsForTimbre("P", conexion)
-            oEquipo = equipoDAL.getEquipo(conexion)
             For Each RowFact As DataRow In tblFacturas.Rows
                 Dim version As String = RowFact("VersionCfdi").ToString
                 ' Only CFDI 3.2 rows: csServicio.enviaCfdisPendientes retries the 3.3 ones.
                 If version <> "3.2" Then Continue For
 
+                oEquipo = equipoDAL.getEquipo(conexion)
                 oRFC = rfcDAL.getRFCByRFC(RowFact("RfcCont").ToString, conexion)
 
                 Dim msgError As String = ""
