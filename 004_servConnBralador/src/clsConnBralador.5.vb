@@ -67,12 +67,12 @@ Partial Public Class clsConnBralador
                 Directory.CreateDirectory(System.IO.Path.GetDirectoryName(archivoParcial))
             End If
 
-            ' GetDirectoryName drops the last segment, so this checks and creates Carpeta itself.
-            ' The TXT check below runs only when Carpeta did not exist yet.
-            If Not Directory.Exists(System.IO.Path.GetDirectoryName(Carpeta & "/XML")) Then
-                Directory.CreateDirectory(System.IO.Path.GetDirectoryName(Carpeta & "/XML"))
-                If Not Directory.Exists(System.IO.Path.GetDirectoryName(Carpeta & "/TXT")) Then
-                    Directory.CreateDirectory(System.IO.Path.GetDirectoryName(Carpeta & "/TXT"))
+            ' This checks and creates the XML subfolder, and Carpeta with it.
+            ' The TXT check below runs only when the XML subfolder did not exist yet.
+            If Not Directory.Exists(Carpeta & "/XML") Then
+                Directory.CreateDirectory(Carpeta & "/XML")
+                If Not Directory.Exists(Carpeta & "/TXT") Then
+                    Directory.CreateDirectory(Carpeta & "/TXT")
                 End If
             End If
 
@@ -269,6 +269,8 @@ Partial Public Class clsConnBralador
 
                     rep.ExportToDisk(CrystalDecisions.Shared.ExportFormatType.PortableDocFormat, rutaSaveCFD & "PDF\" & System.IO.Path.GetFileNameWithoutExtension(rutaXml) & ".pdf")
                     writeLog("Pdf generado para el CFDI " & rutaXml)
+                    rep.Close()
+                    rep.Dispose()
 
                 Else
                     writeLog("No hay correspondencia entre los sellos de la BD y el timbre")
@@ -319,8 +321,8 @@ Partial Public Class clsConnBralador
                             Dim xmlNew As New XmlDocument
                             ' Loaded before deleting, so the content survives the delete.
                             xmlNew.Load(strBzEntrada & "\TXT_PARCIAL\" & nombreLayout)
-                            IO.File.Delete(strBzEntrada & "\TXT_PARCIAL\" & nombreLayout)
                             xmlNew.Save(rutaxmlParcial)
+                            IO.File.Delete(strBzEntrada & "\TXT_PARCIAL\" & nombreLayout)
                         Else
                             mueveLayoutABuzon(strBzEntrada & "\TXT_PARCIAL\" & nombreLayout, rutaSaveCFD & "TXT\", "Procesado, timbrado", "", "", "", ControlaBralador, False, "Se ha generado correctamente el CFDI")
                         End If
@@ -445,6 +447,8 @@ Partial Public Class clsConnBralador
                         '---------------------------------------------------------------------------'
                         '-------------------- FIN IMPRESION DE LA FACTURA --------------------------'
                         '---------------------------------------------------------------------------'
+                        rep.Close()
+                        rep.Dispose()
 
                     Else
                         writeLog("No hay correspondencia entre los sellos de la BD y el timbre")
@@ -570,6 +574,8 @@ Partial Public Class clsConnBralador
                         '---------------------------------------------------------------------------'
                         '-------------------- FIN IMPRESION DE LA FACTURA --------------------------'
                         '---------------------------------------------------------------------------'
+                        rep.Close()
+                        rep.Dispose()
                     Else
                         writeLog("No hay correspondencia entre los sellos de la BD y el timbre")
                     End If
@@ -632,6 +638,8 @@ Partial Public Class clsConnBralador
 
                     rep.ExportToDisk(CrystalDecisions.Shared.ExportFormatType.PortableDocFormat, rutaSaveCFD & "PDF\" & System.IO.Path.GetFileNameWithoutExtension(rutaPdf) & ".pdf")
                     writeLog("Pdf generado para el CFDI " & rutaPdf)
+                    rep.Close()
+                    rep.Dispose()
 
                 Else
                     writeLog("No hay correspondencia entre los sellos de la BD y el timbre")

@@ -497,6 +497,8 @@ Public Class csServicio
 
                         csUtilsArchivoRespuesta.procesaArchivosDeRespuesta(rfc.CreaTxtResp, xml, arcXML, arcPDF, idCfdi, csUtBuzones.getRutaCompletaBuzon(csUtilsBuzones.tipoBuzon.Entrada, csUtilsBuzones.tipoArchivoEntrada.TxtRespuesta))
                         Call imprimeReporte(rfc.ImprimeReporte, xml.GetElementsByTagName("cfdi:Addenda"), rfc.Rfc, report, arcXML)
+                        report.Close()
+                        report.Dispose()
 
                     End If
                 Else

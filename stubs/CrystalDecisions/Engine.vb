@@ -62,6 +62,13 @@ Namespace CrystalReports.Engine
             File.WriteAllBytes(fileName, PdfSimple.Genera(Lineas()))
         End Sub
 
+        ''' <summary>Releases the loaded report: its name, parameters and data.</summary>
+        Public Sub Close()
+            _ruta = ""
+            _datos = Nothing
+            _parametros.Clear()
+        End Sub
+
         ''' <summary>Nothing is sent to a printer: the request is recorded in impresiones.log.</summary>
         Public Sub PrintToPrinter(ByVal nCopies As Integer, ByVal collated As Boolean, ByVal startPageN As Integer, ByVal endPageN As Integer)
             File.AppendAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "impresiones.log"),
