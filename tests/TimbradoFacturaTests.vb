@@ -1,5 +1,6 @@
 Imports System.IO
 Imports System.Xml
+Imports servConnBralador
 Imports UtileriasBuzon
 
 Public Class TimbradoFacturaTests
@@ -32,6 +33,11 @@ Public Class TimbradoFacturaTests
             Assert.True(File.Exists(Path.Combine(carpeta, "TXT", Path.GetFileName(layout))))
             Assert.Equal(uuid, File.ReadAllLines(Path.Combine(b.Ruta("Entrada", "TXTRESPUESTA"), e.Serie & "_" & args(4).ToString() & "_R.txt"))(0))
             Assert.True(File.Exists(Path.Combine(copias, e.Serie & "_" & args(4).ToString() & "_R.txt")))
+            ' A layout already in its mailbox, named by a path of another form, stays there.
+            Dim parcial = b.Ruta("Entrada", "TXT_PARCIAL", "ya.txt")
+            File.WriteAllText(parcial, "")
+            b.Buzones.mueveLayoutABuzon(b.Ruta("Entrada", ".", "TXT_PARCIAL", "ya.txt"), csUtilsBuzones.tipoBuzon.Entrada, "", "", False, "", False, csUtilsBuzones.tipoArchivoEntrada.TxtParcial)
+            Assert.True(File.Exists(parcial))
         Finally
             Limpia(e, b)
         End Try
