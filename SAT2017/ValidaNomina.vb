@@ -6,7 +6,7 @@ Namespace SAT2017
         End Sub
 
         Public Function esComprobanteNominaValidoReglasSAT(ByRef msg As String) As Boolean
-            Throw New NotImplementedException("issue 8")
+            Throw New NotImplementedException()
         End Function
     End Class
 End Namespace

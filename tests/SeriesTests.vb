@@ -4,7 +4,7 @@ Imports UtileriasBuzon
 Imports confConnBralador
 
 ''' <summary>
-''' The series and certificate jobs of confConnBralador (issue 4), each opened directly behind the
+''' The series and certificate jobs of confConnBralador, each opened directly behind the
 ''' licence check, against the local database and the stand-in Series service (route SERIES).
 ''' </summary>
 Public Class SeriesTests

@@ -1,6 +1,6 @@
 Namespace UtileriasBuzon
     Namespace Detallista
-        ''' <summary>Retail (detallista) complement of a CFDI 3.2 layout (issue 8).</summary>
+        ''' <summary>Retail (detallista) complement of a CFDI 3.2 layout.</summary>
         Public Class detallista
         End Class
     End Namespace
