@@ -81,7 +81,7 @@ Public Class csUtilsArchivoRespuesta
             If Not Directory.Exists(Path.GetDirectoryName(pRutaDestino)) Then
                 Directory.CreateDirectory(Path.GetDirectoryName(pRutaDestino))
             End If
-            If Not String.Equals(Path.GetFullPath(pRutaArchivo), Path.GetFullPath(pRutaDestino), StringComparison.OrdinalIgnoreCase) Then
+            If Not csUtilsServicio.esMismoArchivo(pRutaArchivo, pRutaDestino) Then
                 If File.Exists(pRutaDestino) Then
                     File.Delete(pRutaDestino)
                     writeLog("Borrando archivo " & pRutaDestino)

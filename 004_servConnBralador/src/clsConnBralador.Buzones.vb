@@ -165,7 +165,7 @@ Partial Public Class clsConnBralador
             ' The destination folder is joined with "\", so pBuzonDest is expected without a
             ' trailing separator.
             Dim rutaDestino As String = pBuzonDest & "\" & Path.GetFileName(pRutaArchivo)
-            If Not String.Equals(Path.GetFullPath(pRutaArchivo), Path.GetFullPath(rutaDestino), StringComparison.OrdinalIgnoreCase) Then
+            If Not csUtilsServicio.esMismoArchivo(pRutaArchivo, rutaDestino) Then
                 ' File.Move throws when the target exists, so an earlier copy with the same name
                 ' is replaced.
                 If File.Exists(rutaDestino) Then

@@ -247,7 +247,7 @@ Public Class csUtilsBuzones
 
             ' When the file already sits in the destination, nothing is moved or logged and the
             ' Erroneos actions are skipped.
-            If Not String.Equals(Path.GetFullPath(pRutaArchivo), Path.GetFullPath(strRutaDestino), StringComparison.OrdinalIgnoreCase) Then
+            If Not csUtilsServicio.esMismoArchivo(pRutaArchivo, strRutaDestino) Then
                 'Si ya existe, eliminarlo
                 If System.IO.File.Exists(strRutaDestino) Then
                     System.IO.File.Delete(strRutaDestino)
@@ -273,7 +273,7 @@ Public Class csUtilsBuzones
     Public Sub mueveLayoutABuzonEntradaFinal(pRutaArchivo As String, pRutaEnBuzonDest As String, pObserv As String, pDescrBzn As String)
         If System.IO.File.Exists(pRutaArchivo) Then
             Dim rutaArchDest As String = Path.Combine(pRutaEnBuzonDest, Path.GetFileName(pRutaArchivo))
-            If Not String.Equals(Path.GetFullPath(pRutaArchivo), Path.GetFullPath(rutaArchDest), StringComparison.OrdinalIgnoreCase) Then
+            If Not csUtilsServicio.esMismoArchivo(pRutaArchivo, rutaArchDest) Then
                 'Si ya existe, eliminarlo
                 If System.IO.File.Exists(rutaArchDest) Then
                     System.IO.File.Delete(rutaArchDest)

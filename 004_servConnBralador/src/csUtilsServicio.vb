@@ -17,6 +17,13 @@ Public Class csUtilsServicio
     End Function
 
     ''' <summary>
+    ''' True when both paths name the same file, whatever their letter case or form (e.g. a "." segment).
+    ''' </summary>
+    Public Shared Function esMismoArchivo(ByVal ruta1 As String, ByVal ruta2 As String) As Boolean
+        Return String.Equals(Path.GetFullPath(ruta1), Path.GetFullPath(ruta2), StringComparison.OrdinalIgnoreCase)
+    End Function
+
+    ''' <summary>
     ''' Appends to one file per day, "log" plus yyyyMMdd, in a Logs folder beside the entry
     ''' assembly, created when missing. Every exception is swallowed, so messages are lost if the
     ''' write fails.
