@@ -318,20 +318,20 @@ Public Class frmImportaSeries
                             If Not Directory.Exists(ruta & "\Cert\") Then
                                 Directory.CreateDirectory(ruta & "\Cert\")
                             End If
+                            ' The stored paths always point into the Cert folder, whether or not a
+                            ' copy happens below.
+                            vSerie.rutaCert = ruta & "\Cert\" & vSerie.Id.ToString & ".cer"
+                            vSerie.rutaKey = ruta & "\Cert\" & vSerie.Id.ToString & ".key"
                             ' A file is copied only when the chosen path differs, ignoring case,
                             ' from the series file in the Cert folder. Copying overwrites
                             ' earlier files for the same series, e.g. Id 7 becomes Cert\7.cer and
                             ' Cert\7.key.
-                            If txtCert.Text.ToUpper <> (ruta & "\Cert\" & vSerie.Id.ToString & ".cer").ToUpper Then
-                                File.Copy(txtCert.Text, ruta & "\Cert\" & vSerie.Id.ToString & ".cer", True)
+                            If txtCert.Text.ToUpper <> vSerie.rutaCert.ToUpper Then
+                                File.Copy(txtCert.Text, vSerie.rutaCert, True)
                             End If
-                            If txtKey.Text.ToUpper <> (ruta & "\Cert\" & vSerie.Id.ToString & ".key").ToUpper Then
-                                File.Copy(txtKey.Text, ruta & "\Cert\" & vSerie.Id.ToString & ".key", True)
+                            If txtKey.Text.ToUpper <> vSerie.rutaKey.ToUpper Then
+                                File.Copy(txtKey.Text, vSerie.rutaKey, True)
                             End If
-                            ' The stored paths always point into the Cert folder, whether or not a
-                            ' copy happened above.
-                            vSerie.rutaCert = ruta & "\Cert\" & vSerie.Id.ToString & ".cer"
-                            vSerie.rutaKey = ruta & "\Cert\" & vSerie.Id.ToString & ".key"
                             ' The password typed is saved (serieDAL stores it encrypted), only after
                             ' validaCertificado has accepted it against the key.
                             vSerie.pwd = txtPwd.Text
