@@ -205,9 +205,10 @@ Public Class frmConfig
     Private Sub control_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtUrl.KeyPress, txtPwd.KeyPress, ckbProcesaSA.KeyPress
         ' KeyPress fires before the key is applied, so the text is trimmed first and the key is
         ' then added after the trimmed text.
-        If TypeOf sender Is TextBox AndAlso DirectCast(sender, TextBox).Text <> DirectCast(sender, TextBox).Text.Trim() Then
-            DirectCast(sender, TextBox).Text = DirectCast(sender, TextBox).Text.Trim()
-            DirectCast(sender, TextBox).SelectionStart = DirectCast(sender, TextBox).Text.Length
+        Dim caja As TextBox = TryCast(sender, TextBox)
+        If caja IsNot Nothing AndAlso caja.Text <> caja.Text.Trim() Then
+            caja.Text = caja.Text.Trim()
+            caja.SelectionStart = caja.Text.Length
         End If
         csValidaciones.sendTab(sender, e)
     End Sub
