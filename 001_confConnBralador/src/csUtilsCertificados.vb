@@ -178,12 +178,7 @@ Public Class csUtilsCertificados
         Catch ex As Exception
             Return False
         Finally
-            Try
-                If ccPathKeyFile <> "" AndAlso System.IO.File.Exists(ccPathKeyFile) Then
-                    System.IO.File.Delete(ccPathKeyFile)
-                End If
-            Catch ex As Exception
-            End Try
+            borraArchivo(ccPathKeyFile)
         End Try
     End Function
     
@@ -277,6 +272,12 @@ Public Class csUtilsCertificados
             End Using
         Catch ex As Exception
         End Try
+        borraArchivo(pRutaArchivo)
+    End Sub
+    ''' <summary>
+    ''' Deletes the file when it exists; a file that cannot be deleted is left.
+    ''' </summary>
+    Private Shared Sub borraArchivo(ByVal pRutaArchivo As String)
         Try
             If System.IO.File.Exists(pRutaArchivo) Then
                 System.IO.File.Delete(pRutaArchivo)
