@@ -183,6 +183,9 @@ Friend Class CasoCfdi32
         Assert.Equal("A", status(id))
         Assert.Contains("tfd:TimbreFiscalDigital", File.ReadAllText(enEntrada(nombre & ".xml")))
         Assert.Equal(1, CInt(csConexionBD.escalar(conexion, "SELECT COUNT(*) FROM timbre WHERE IdCFDFacturas=@id", "@id", id)))
+        ' a failed connection that names an address is retried; a CCE code with its text is final
+        Assert.True(CBool(llama("verificaConexion", "No es posible conectar con el servidor remoto 10.0.0.150:8080")))
+        Assert.False(CBool(llama("verificaConexion", "CCE101 - El atributo Version no tiene el valor 1.1")))
     End Sub
 
     Public Sub FacturaPendienteConGuidSeTimbra()
@@ -214,6 +217,10 @@ Friend Class CasoCfdi32
             "FechaFinalPago=""2026-12-15"" NumDiasPagados=""15""><nomina12:Receptor Curp=""XEXX010101HNEXXXA4"" TipoContrato=""01"" TipoRegimen=""02"" NumEmpleado=""7"" " &
             "Departamento=""Ventas"" PeriodicidadPago=""04"" ClaveEntFed=""JAL""><nomina12:SubContratacion RfcLabora=""XAXX010101000"" PorcentajeTiempo=""100""/></nomina12:Receptor></nomina12:Nomina>"
         Directory.CreateDirectory(buzon("Pendientes"))
+        ' the service's tick takes an XML that lies alone in Pendientes (here the tick's licence check refuses it)
+        xml.Save(Path.Combine(buzon("Pendientes"), "solo.xml"))
+        llama("EnviaLayout", Nothing, Nothing)
+        Assert.True(File.Exists(Path.Combine(buzon("Erroneos"), "solo.xml")))
         xml.Save(Path.Combine(buzon("Pendientes"), rfc & ".xml"))
         llama("timbraXmlNomina", Path.Combine(buzon("Pendientes"), rfc & ".xml"), "XML", equipo)
         Assert.True(File.Exists(Path.Combine(buzon("Erroneos"), rfc & ".xml")))

@@ -44,12 +44,12 @@ Partial Public Class clsConnBralador
 
         Try
             dt = cfdDB.getRetenForTimbre("P", conexion)
-            equipoBE = equipoDB.getEquipo(conexion)
             For Each row As DataRow In dt.Rows
 
-                ' The RFC record is reloaded for every row, so the demo overrides below never
-                ' carry over to the next row's RFC or password.
+                ' The RFC and equipment records are reloaded for every row, so the demo overrides
+                ' below never carry over to the next row's RFC, password or equipment key.
                 rfcBE = rfcDB_m.getRFCByRFC(row("RFCEmisor").ToString, conexion)
+                equipoBE = equipoDB.getEquipo(conexion)
 
                 certificado = ""
                 direNombreArchivoSinExt = ""
@@ -80,8 +80,7 @@ Partial Public Class clsConnBralador
                 Dim serieEmision = row("Serie").ToString
                 Dim utils As New csUtilsCFDI2
                 ' For the demo RFC the endpoint, credentials, serie and equipment key are all
-                ' replaced before the document is sent. equipoBE is loaded once before the loop,
-                ' not per row.
+                ' replaced before the document is sent.
                 If rfcBE.Rfc = demos.CfdiDemo Then
                     ws = New WSBraladorRetencion.conectaWS(demos.RutaRetDemo)
                     rfcBE.Rfc = "XDM010101AB2"

@@ -33,6 +33,7 @@ Partial Public Class clsConnBralador
         Dim equipo As equipoBE
         Dim utf8Xml As Boolean
         Dim Falla As Boolean = False
+        Dim folioAsignado As Boolean = False
         Dim continua As Boolean
         Dim referencia724 As Boolean
         Dim ListaConceptos As List(Of conceptosBE)
@@ -163,6 +164,7 @@ Partial Public Class clsConnBralador
                         ' A folio of zero or less means none was obtained. The layout is moved to
                         ' Erroneos and nothing is generated or stored.
                         If pFolioLayout > 0 Then
+                            folioAsignado = True
                             xmlDocResp = ValidaLayout_GeneraXml.GeneraXML_Version3_X(CadenaLog, CadenaResp, serieLayout, comprobante, pFolioLayout,
                                                 ApplicationPath() & "\CFDI\XsltSat\Version3_2\cadenaoriginal_3_2.xslt",
                                                ApplicationPath() & "\CFDI\Xsd\cfdv3_2.xsd",
@@ -285,7 +287,6 @@ Partial Public Class clsConnBralador
                         ' The web invoicing path needs the document returned by validation.
                         ' Without it, the layout contradicts the configuration and is rejected.
                         If Not (pDocumentoRes Is Nothing) Then
-                            Dim pCadena As String = ""
                             Dim docXmlXBase As XmlDocument = ValidaLayout_GeneraXml.GeneraXML_Version3_X(CadenaLog, CadenaResp, serieLayout, comprobante, pFolioLayout,
                                                 ApplicationPath() & "\CFDI\XsltSat\Version3_2\cadenaoriginal_3_2.xslt",
                                                ApplicationPath() & "\CFDI\Xsd\cfdv3_2.xsd",
@@ -321,8 +322,8 @@ Partial Public Class clsConnBralador
                                 End If
                             End If
 
-                            If docXmlXBase Is Nothing Or pCadena <> "" Then
-                                writeLog("Error al formar el XML Base: " & pCadena)
+                            If docXmlXBase Is Nothing Or CadenaLog <> "" Then
+                                writeLog("Error al formar el XML Base: " & CadenaLog)
                                 mueveLayoutABuzon(pNombreLayout, strBzErroneos, "Erroneos", Serie, pFolioLayout.ToString, pRuta, ControlaBralador, False, "El Layout no cumple con la estructura requerida por el XML Base")
                             Else
                                 ''Validar que exista la carpeta de trabajo
@@ -345,6 +346,7 @@ Partial Public Class clsConnBralador
                 mueveLayoutABuzon(pNombreLayout, strBzErroneos, "Erroneos", Serie, pFolioLayout.ToString, "", ControlaBralador, False, CadenaLog)
             End If
         Catch ex As Exception
+            Falla = folioAsignado
             ' The layout is filed as erroneous with whatever CadenaLog holds, which may be empty
             ' when the exception did not come from a validation step. The exception text and stack
             ' trace go only to the log.
@@ -352,11 +354,10 @@ Partial Public Class clsConnBralador
             writeLog("Ocurrió un error al procesar el Layout localmente: " & ex.Message & vbNewLine & ex.StackTrace)
         End Try
 
-        ' Only the two failure paths that set Falla reach this halt. An exception thrown after a
-        ' folio was assigned goes to the Catch, leaves Falla False, and does not stop processing.
-        ' When it does run, continuaProcesando is saved as False for idConfig with an observation
-        ' naming the layout, so no further layouts are processed while a folio is held by a
-        ' document that was never invoiced.
+        ' The two failure paths that set Falla reach this halt, and so does an exception thrown
+        ' after a folio was assigned. When it runs, continuaProcesando is saved as False for
+        ' idConfig with an observation naming the layout, so no further layouts are processed
+        ' while a folio is held by a document that was never invoiced.
         If pFolioLayout > 0 And Falla = True Then
             continuaProcesando = False
             observaciones = "Se asignó folio al comprobante " & Path.GetFileName(pNombreLayout) & " , el cual no pudo facturarse"
@@ -383,6 +384,7 @@ Partial Public Class clsConnBralador
         Dim equipo As equipoBE
         Dim utf8Xml As Boolean
         Dim Falla As Boolean = False
+        Dim folioAsignado As Boolean = False
         Dim versionCFDI As String
 
         versionCFDI = tipoComprobante(pNombreLayout)
@@ -439,6 +441,7 @@ Partial Public Class clsConnBralador
                         End If
 
                         If pFolioLayout > 0 Then
+                            folioAsignado = True
                             xmlDocResp = ValidaLayout_GeneraXml.GeneraXML_Retencion(CadenaLog, CadenaResp, pFolioLayout,
                                                 ApplicationPath() & "\CFDI\XsltSat\Version3_2\retenciones.xslt",
                                                ApplicationPath() & "\CFDI\Xsd\retencionpagov1.xsd",
@@ -544,6 +547,8 @@ Partial Public Class clsConnBralador
                             mueveLayoutABuzon(pNombreLayout, strBzErroneos, "Erroneos", Serie, pFolioLayout.ToString, "", ControlaBralador, False, "No se obtuvio Folio válido desde el WS Bralador. Favor de contactar al administrador del Sistema")
                         End If
                         versionCFDI = Nothing
+                    Else
+                        mueveLayoutABuzon(pNombreLayout, strBzErroneos, "Erroneos", Serie, pFolioLayout.ToString, "", ControlaBralador, False, "No se ha definido timbrado de Retenciones hacia FACTURADOR WEB")
                     End If
                 Else
                     mueveLayoutABuzon(pNombreLayout, strBzErroneos, "Erroneos", Serie, pFolioLayout.ToString, "", ControlaBralador, False, "Con los RFC Demo solo se permite timbrar con bralador, por favor, verifique su timbrador.")
@@ -552,13 +557,14 @@ Partial Public Class clsConnBralador
                 mueveLayoutABuzon(pNombreLayout, strBzErroneos, "Erroneos", Serie, pFolioLayout.ToString, "", ControlaBralador, False, CadenaLog)
             End If
         Catch ex As Exception
+            Falla = folioAsignado
             writeLog(ex.Message & vbNewLine & ex.StackTrace)
             mueveLayoutABuzon(pNombreLayout, strBzErroneos, "Erroneos", Serie, pFolioLayout.ToString, "", ControlaBralador, False, CadenaLog)
         End Try
 
-        ' Same halt as for invoices: only the failure paths that set Falla reach it, and the
-        ' configuration is then saved with continuaProcesando False and an observation naming the
-        ' layout.
+        ' Same halt as for invoices: the failure paths that set Falla and an exception after the
+        ' folio was assigned reach it, and the configuration is then saved with
+        ' continuaProcesando False and an observation naming the layout.
         If pFolioLayout > 0 And Falla = True Then
             continuaProcesando = False
             observaciones = "Se asignó folio al comprobante " & Path.GetFileName(pNombreLayout) & " , el cual no pudo facturarse"

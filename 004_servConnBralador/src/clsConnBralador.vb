@@ -514,8 +514,6 @@ Partial Public Class clsConnBralador
                 servicio.procesaPeticionesPendientesCancelacion(CancelaOtros)
             End If
 
-            ' The payroll XML loop sits inside this check, so XML files are only scanned on ticks
-            ' when at least one .txt file is waiting in the pending folder.
             If existenArchivosPorEnviar(strBzPendientes, "*.txt") Then
                 writeLog("inicia recorrido pendientes")
                 For Each archivo As String In Directory.GetFiles(strBzPendientes, "*.txt", SearchOption.TopDirectoryOnly)
@@ -590,9 +588,10 @@ Partial Public Class clsConnBralador
                         writeLog("Deteniendo procesamiento de layouts: " & observaciones)
                     End If
                 Next
+            End If
 
-                'Procesamiento para la prueba de XML de NOMINA
-
+            'Procesamiento para la prueba de XML de NOMINA
+            If existenArchivosPorEnviar(strBzPendientes, "*.xml") Then
                 For Each archivo As String In Directory.GetFiles(strBzPendientes, "*.xml", SearchOption.TopDirectoryOnly)
                     If continuaProcesando Then
                         If csUtilsArchivo.archivoListoParaUsar(archivo) Then

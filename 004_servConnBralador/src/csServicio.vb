@@ -245,7 +245,7 @@ Public Class csServicio
                 rfcCont = "JGE080430LN8"
                 pass = RijndaelSimple.encriptaDefault("DEMO_PASSWORD")
                 serieFG = "A"
-                equipo.Clave = "DEMO_EQUIPO_CLAVE"
+                equipo = New equipoBE With {.Clave = "DEMO_EQUIPO_CLAVE"}
             End If
 
             If rfc.RutaFacturador.Equals("PRFR", StringComparison.InvariantCultureIgnoreCase) Then  'Ruta Preferente
