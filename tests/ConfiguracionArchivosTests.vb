@@ -37,8 +37,13 @@ Public Class ConfiguracionArchivosTests
                                f.Show()
                                Dialogos.Campo(Of ComboBox)(f, "cmbRfc").SelectedValue = rfc
                                Dialogos.Campo(Of TextBox)(f, "txtRuta").Text = jpg
+                               ' a save that fails (a file stands where the Logos folder goes) is reported
+                               IO.File.WriteAllText(IO.Path.Combine(carpeta, "Logos"), "")
                                Dialogos.Campo(Of Button)(f, "btnGuardar").PerformClick()
-                               Assert.Equal("El Logo fue actualizado", d.Todo())
+                               Assert.StartsWith("Ocurrió un error al actualizar el Logo", d.Todo())
+                               IO.File.Delete(IO.Path.Combine(carpeta, "Logos"))
+                               Dialogos.Campo(Of Button)(f, "btnGuardar").PerformClick()
+                               Assert.EndsWith(" | El Logo fue actualizado", d.Todo())
                                Dialogos.Campo(Of ComboBox)(f, "cmbRfc").SelectedValue = rfc
                                Assert.Equal(New Size(37, 23), Dialogos.Campo(Of PictureBox)(f, "pcbLogo").Image.Size)
                            End Using

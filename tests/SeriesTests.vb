@@ -359,10 +359,12 @@ Public Class SeriesTests
             rfcs.Show()
             Dim fila = Campo(Of DataGridView)(rfcs, "dgvRFC").Rows.Cast(Of DataGridViewRow).First(Function(r) r.Cells("RFC").Value.ToString = rfc)
             fila.Cells(0).Value = True
-            Dim peticion = rfcs.generaXML(Equipo)
+            ' a key with an accent and a "+" reaches the server whole (the form value is encoded)
+            Dim equipoAcentos As New equipoBE With {.Clave = "EQUIPO-Ñ+1", .Descripcion = Equipo.Descripcion}
+            Dim peticion = rfcs.generaXML(equipoAcentos)
             Assert.Equal({rfc, "cuenta"}, {peticion.SelectSingleNode("//catclientescfd/RfcCont").InnerText, peticion.SelectSingleNode("//catclientescfd/Clave").InnerText})
             Dim f As New frmActivarSeries With {.XML = peticion}
-            Assert.Contains("El servidor de licencias rechazó la solicitud del equipo " & Equipo.Clave, String.Join("|", Mensajes(AddressOf f.Show)))
+            Assert.Contains("El servidor de licencias rechazó la solicitud del equipo " & equipoAcentos.Clave, String.Join("|", Mensajes(AddressOf f.Show)))
             Assert.True(f.IsDisposed OrElse Not f.Visible)
         Finally
             BorraContribuyente(rfc, "")

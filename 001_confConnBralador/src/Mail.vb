@@ -366,11 +366,11 @@ Public Class Mail
 
             Dim bodyMail As String = ""
 
-            ' The template file name is ConfNotifCanc + RFC. Its [MENSAJE] token receives mensaje,
-            ' not msgNotificacion, which only appears in the built-in body.
+            ' The template file name is ConfNotifCanc + RFC. Its [MENSAJE] token receives
+            ' msgNotificacion, as the built-in body does.
             Dim fileEntries() As String = Directory.GetFiles(BuzonEntrada, "ConfNotifCanc" + remitente.Rfc + ".*")
             If fileEntries.Length > 0 Then
-                bodyMail = System.IO.File.ReadAllText(fileEntries(0).ToString()).Replace("[MENSAJE]", mensaje)
+                bodyMail = System.IO.File.ReadAllText(fileEntries(0).ToString()).Replace("[MENSAJE]", msgNotificacion)
             Else
                 bodyMail = "<table style='width:600px; border:5px solid #004080;-moz-border-radius: 5px;" & _
                                                 "    -webkit-border-radius: 5px;  border='0' cellpadding='5px'" & _

@@ -245,7 +245,7 @@ Public Class eligeSerie
     ''' <summary>
     ''' A series counts as a duplicate only when serie, approval number and approval year all match.
     ''' On success mensaje is overwritten with the scheme of the first registered series, and that
-    ''' value becomes the Esquema of the new one.
+    ''' value becomes the Esquema of the new one. An RFC with no series yet leaves it empty.
     ''' </summary>
     Private Function validaSeries(ByRef mensaje As String, ByVal rfc As String) As Boolean
         Dim listaSeries As New List(Of serieBE)
@@ -261,7 +261,7 @@ Public Class eligeSerie
                     validaSeries = False
                 End If
             Next
-            If validaSeries Then
+            If validaSeries AndAlso listaSeries.Count > 0 Then
                 mensaje = listaSeries(0).Esquema
             End If
             Return validaSeries

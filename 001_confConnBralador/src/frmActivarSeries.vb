@@ -31,7 +31,7 @@ Public Class frmActivarSeries
             Dim xmlRespuesta As Xml.XmlDocument
             Dim datosRespues As Xml.XmlNodeList
             url = New UtileriasBuzon.RutaDAL().getRutaByNombre("ACTIVACION", conexion).Url & "/series_disp_online.php"
-            paramXml &= GetXmlString()
+            paramXml &= WebUtility.UrlEncode(GetXmlString())
             dtDatos = generaDTSeries()
             dtErrores = generaDTError()
             xmlRespuesta = New Xml.XmlDocument
@@ -151,7 +151,7 @@ Public Class frmActivarSeries
     Private Sub btnEnviaSeries_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnEnviaSeries.Click
         Try
             Dim respuesta As String = ""
-            Dim params As String = "xml=<?xml version='1.0'?> " & _
+            Dim params As String = "<?xml version='1.0'?> " & _
                                    " <config_series> <IdEquipo> " & idEquipo & " </IdEquipo> "
             For Each seleccionado As DataGridViewRow In Me.dgvSeries.Rows
                 Dim activar As Boolean = Convert.ToBoolean(CType(seleccionado.Cells(0), DataGridViewCheckBoxCell).Value)
@@ -171,7 +171,7 @@ Public Class frmActivarSeries
                 End If
             Next
             params &= "</config_series>"
-            respuesta = enviaPOSTXML(params, New UtileriasBuzon.RutaDAL().getRutaByNombre("ACTIVACION", conexion).Url & "/config_series_online.php")
+            respuesta = enviaPOSTXML("xml=" & WebUtility.UrlEncode(params), New UtileriasBuzon.RutaDAL().getRutaByNombre("ACTIVACION", conexion).Url & "/config_series_online.php")
             Dim xmlRespSeries As Xml.XmlDocument = New Xml.XmlDocument
             xmlRespSeries.XmlResolver = Nothing
             xmlRespSeries.LoadXml(respuesta)

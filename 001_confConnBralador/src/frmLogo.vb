@@ -160,7 +160,7 @@ Public Class frmLogo
                 theLogo = Nothing
             End If
         Catch ex As Exception
-
+            MessageBox.Show("Ocurrió un error al actualizar el Logo: " & ex.Message, "Atención", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 

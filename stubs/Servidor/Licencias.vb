@@ -20,8 +20,10 @@ Public Class Licencias
 
     Public Overrides Sub Atiende(ByVal p As Peticion)
         ' The workstation named in the request (ClaveEquipo, IdEquipo or equipo=), if any.
-        Dim equipo = Regex.Match(p.Cuerpo, "<(?:ClaveEquipo|IdEquipo)>\s*([^<]*?)\s*</|equipo=([^&]*)")
-        Dim nombre = If(equipo.Success, Uri.UnescapeDataString((equipo.Groups(1).Value & equipo.Groups(2).Value).Replace("+", " ")).Trim(), "")
+        ' A form "xml=<XML>" is read as its decoded value.
+        Dim cuerpo = If(p.Cuerpo.StartsWith("xml="), Net.WebUtility.UrlDecode(p.Cuerpo.Substring(4)), p.Cuerpo)
+        Dim equipo = Regex.Match(cuerpo, "<(?:ClaveEquipo|IdEquipo)>\s*([^<]*?)\s*</|equipo=([^&]*)")
+        Dim nombre = If(equipo.Success, (equipo.Groups(1).Value & Uri.UnescapeDataString(equipo.Groups(2).Value.Replace("+", " "))).Trim(), "")
         Dim rechazo = "El servidor de licencias rechazó la solicitud" & If(nombre <> "", " del equipo " & nombre, "") &
                       ": el equipo no tiene una licencia que activar. Comuníquese con su distribuidor."
         If p.Cuerpo.Contains(MensajeSoap.Soap11.NamespaceName) Then
