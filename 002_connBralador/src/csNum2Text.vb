@@ -1,9 +1,9 @@
 Public Class csNum2Text
 
     ''' <summary>
-    ''' Example: "1234.5" gives "MIL DOSCIENTOS TREINTA Y CUATRO PESOS 50/100  M.N.". The cents are
-    ''' the last two characters of the formatted amount. CDbl and Corta both expect "." as the
-    ''' decimal separator.
+    ''' Example: "1234.5" gives "MIL DOSCIENTOS TREINTA Y CUATRO PESOS 50/100  M.N.". Pesos and
+    ''' cents are both taken from the amount rounded to two decimals, so "12.999" gives "TRECE
+    ''' PESOS 00/100". CDbl and Corta both expect "." as the decimal separator.
     ''' </summary>
     Public Function Num2TextWithDecim(ByVal num As String) As String
 
@@ -12,7 +12,7 @@ Public Class csNum2Text
         Dim cn As Long
         iLen = Len(Format(CDbl(num), "#,###.00"))
         cd = Mid(Format(CDbl(num), "#,###.00"), iLen - 2)
-        cn = Corta(num)
+        cn = Corta(Format(CDbl(num), "0.00"))
         Num2TextWithDecim = Num2Text(cn) & " PESOS " & Mid(cd, Len(cd) - 1) & "/100  M.N."
 
     End Function

@@ -54,16 +54,17 @@ Public Class csUtilsArchivo
 			If Not IO.File.Exists(fsource) Then
 				Return data
 			End If
-			Dim myImage As System.Drawing.Image = System.Drawing.Image.FromFile(fsource)
+			Using myImage As System.Drawing.Image = System.Drawing.Image.FromFile(fsource)
 
-			' Create a byte array and copy the data of the image into it.
-			Dim oMemoryStream As New IO.MemoryStream
+				' Create a byte array and copy the data of the image into it.
+				Dim oMemoryStream As New IO.MemoryStream
 
-			' RawFormat keeps the image in its original encoding.
-			myImage.Save(oMemoryStream, myImage.RawFormat)
-			data = oMemoryStream.ToArray
-			oMemoryStream.Close()
-			Return data
+				' RawFormat keeps the image in its original encoding.
+				myImage.Save(oMemoryStream, myImage.RawFormat)
+				data = oMemoryStream.ToArray
+				oMemoryStream.Close()
+				Return data
+			End Using
 
 		Catch ex As Exception
 			Return Nothing
