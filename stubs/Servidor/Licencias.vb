@@ -23,7 +23,7 @@ Public Class Licencias
         ' A form "xml=<XML>" is read as its decoded value.
         Dim cuerpo = If(p.Cuerpo.StartsWith("xml="), Net.WebUtility.UrlDecode(p.Cuerpo.Substring(4)), p.Cuerpo)
         Dim equipo = Regex.Match(cuerpo, "<(?:ClaveEquipo|IdEquipo)>\s*([^<]*?)\s*</|equipo=([^&]*)")
-        Dim nombre = If(equipo.Success, (equipo.Groups(1).Value & Uri.UnescapeDataString(equipo.Groups(2).Value.Replace("+", " "))).Trim(), "")
+        Dim nombre = If(equipo.Success, (equipo.Groups(1).Value & Net.WebUtility.UrlDecode(equipo.Groups(2).Value)).Trim(), "")
         Dim rechazo = "El servidor de licencias rechazó la solicitud" & If(nombre <> "", " del equipo " & nombre, "") &
                       ": el equipo no tiene una licencia que activar. Comuníquese con su distribuidor."
         If p.Cuerpo.Contains(MensajeSoap.Soap11.NamespaceName) Then
